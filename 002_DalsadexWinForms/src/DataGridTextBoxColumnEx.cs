@@ -1,0 +1,267 @@
+using System;
+using System.ComponentModel;
+using System.Data;
+using System.Windows.Forms;
+using System.Drawing;
+namespace Dalsadex.WinForms
+{
+	#region public delegate DataGridCellChangeEventHandler
+	public delegate void DataGridCellChangeEventHandler(object sender,DataGridCellChangeEventArgs e);
+	#endregion
+	#region public delegate DataGridCellPaintEventHandler
+	public delegate void DataGridCellPaintEventHandler(object sender,DataGridCellPaintEventArgs e);
+	#endregion
+	/// <summary>
+	/// Text column that lets handlers recolor or refont a cell before painting, veto entering edit
+	/// mode, and veto or observe a commit.
+	/// </summary>
+	public class DataGridTextBoxColumnEx : DataGridTextBoxColumn	{
+		#region public event CellPainting
+		/// <summary>
+		/// Represents the method that will handle the CellPainting event of a NDataGridColumn.
+		/// </summary>
+		public event DataGridCellPaintEventHandler CellPainting;
+		/// <summary>
+		/// Represents the method that will handle the CellPainting event of a NDataGridColumn.
+		/// </summary>
+		/// <param name="e"><see cref="T:DataGridCellPaintEventArgs"/> that contains the event data</param>
+		protected virtual void OnCellPainting(DataGridCellPaintEventArgs e)
+		{
+			if (CellPainting != null)
+				CellPainting(this,e);
+		}
+		#endregion
+		#region CellEditing
+		public event DataGridCellChangeEventHandler CellEditing;
+		/// <summary>
+		/// Represents the method that will handle the CellEditing event of a NDataGridColumn.
+		/// </summary>
+		/// <param name="e"><see cref="T:DataGridCellChangeEventArgs"/> that contains the event data</param>
+		protected virtual void OnCellEditing(DataGridCellChangeEventArgs e)
+		{
+			if (CellEditing != null)
+				CellEditing(this,e);
+		}
+		#endregion
+		#region public event CellValueChanging
+		public event DataGridCellChangeEventHandler CellValueChanging;
+		protected virtual void OnCellCommitting(DataGridCellChangeEventArgs e)
+		{
+			if (CellValueChanging != null)
+				CellValueChanging(this,e);
+		}
+		#endregion
+		#region CellValueChanged
+		public event DataGridCellChangeEventHandler CellValueChanged;
+		protected virtual void OnCellCommitted(DataGridCellChangeEventArgs e)
+		{
+			if (CellValueChanged != null)
+				CellValueChanged(this,e);
+		}
+		#endregion
+		#region Public protected method Edit
+		/// <summary>
+		/// Called when the <see cref="P:DataGridTextBoxColumn.TextBox"/> enters edit mode
+		/// </summary>
+		/// <param name="source">Underlying currency manager for the row cell being entered into edit mode</param>
+		/// <param name="rowNum">Line that contains the cell that started the edit mode</param>
+		/// <param name="bounds">On screen coordinates of text entry area</param>
+		/// <param name="readOnly">Edit mode is read-only</param>
+		/// <param name="cellIsVisible">Cell visibility</param>
+		protected override void Edit(CurrencyManager source, int rowNum, Rectangle bounds, bool readOnly, string instantText, bool cellIsVisible)
+		{
+			// The column index is looked up on every call, so it follows the column's current
+			// position in the table style.
+			DataGridCellChangeEventArgs ge=new DataGridCellChangeEventArgs(rowNum,
+				DataGridTableStyle.GridColumnStyles.IndexOf(this),GetColumnValueAtRow(source,rowNum));
+			OnCellEditing(ge);
+			// A handler that sets Cancel keeps the cell out of edit mode; the base edit never
+			// runs.
+			if (!ge.Cancel)
+				base.Edit (source, rowNum, bounds, readOnly, instantText, cellIsVisible);
+		}
+		#endregion
+		#region Public protected method Commit
+		/// <summary>
+		/// Commits new value to backing store
+		/// </summary>
+		/// <param name="dataSource">Currency manager of container</param>
+		/// <param name="rowNum">Row number being edited</param>
+		protected override bool Commit(CurrencyManager dataSource, int rowNum)
+		{
+			bool ge=true;
+			DataGridCellChangeEventArgs gce=new DataGridCellChangeEventArgs(rowNum,
+				DataGridTableStyle.GridColumnStyles.IndexOf(this),TextBox.Text,
+				GetColumnValueAtRow(dataSource,rowNum));
+			// Handlers see the typed text as the proposed value and the stored value as the
+			// current one, and can veto the commit.
+			OnCellCommitting(gce);
+			// When the commit is vetoed, no base commit runs, no committed event is raised, and
+			// true is returned.
+			if (!gce.Cancel)
+			{
+				ge=base.Commit (dataSource, rowNum);
+				// Writing the row back can move the currency position, so the grid is put back on
+				// the edited row.
+				if (rowNum!=dataSource.Position)
+					DataGridTableStyle.DataGrid.CurrentRowIndex=rowNum;
+				gce.Cancel=false;
+				// After the commit, the event reports the stored value as the proposed one, so
+				// committed handlers see the new value in both.
+				gce.CurrentValue=gce.ProposedValue;
+				OnCellCommitted(gce);
+			}
+			return ge;
+		}
+		#endregion
+		#region Public protected method Paint
+		/// <summary>
+		/// Draw the cell contents of a <see cref="NDataGridTableStyle"/>
+		/// </summary>
+		/// <param name="g">Graphics to draw</param>
+		/// <param name="bounds">Area of cell on screen (in total coordinates grid)</param>
+		/// <param name="source">Data table container</param>
+		/// <param name="rowNum">Row number</param>
+		/// <param name="backBrush">Brush for background</param>
+		/// <param name="foreBrush">Brush for foreground</param>
+		/// <param name="alignToRight">Block column alignay right</param>
+		protected override void Paint(Graphics g, Rectangle bounds, CurrencyManager source, int rowNum, 
+			Brush backBrush, Brush foreBrush,bool alignToRight)
+		{
+			object ge = GetColumnValueAtRow(source, rowNum);
+			int gci=DataGridTableStyle.GridColumnStyles.IndexOf (this);
+			DataGridCellPaintEventArgs pce=new DataGridCellPaintEventArgs(rowNum,gci,ge);
+			OnCellPainting(pce);
+			if (pce!=null)
+			{
+				if (pce.BackBrush!=null)
+					backBrush=pce.BackBrush;
+				if (pce.ForeBrush!=null)
+					foreBrush=pce.ForeBrush;
+			}
+			// A custom font switches to self-drawn text, cut to the number of whole character
+			// cells that fit.
+			if (pce!=null && pce.TextFont!=null)
+			{
+				g.FillRectangle (backBrush, bounds);
+				// The width of one "c" is taken as the cell width of every character, so narrower
+				// letters may leave space and wider ones may overflow.
+				SizeF sizeChar=g.MeasureString("c",pce.TextFont,20,StringFormat.GenericTypographic);
+				int lenChar = Convert.ToInt32(Math.Ceiling(sizeChar.Width));
+				string str=pce.CellValue.ToString();
+				// For example, a 75-pixel cell with 8-pixel characters shows at most 9 characters.
+				int numVisibleChars=Math.Min(str.Length,
+					(bounds.Width/lenChar));
+				g.DrawString (str.Substring(0,numVisibleChars) , pce.TextFont, foreBrush, bounds.X,bounds.Y+2);
+			}
+			else
+				base.Paint (g,bounds,source,rowNum,backBrush,foreBrush,alignToRight);
+			// The args are disposed only when the painting handler asked for it through
+			// DisposeByPainter.
+			if (pce!=null && pce.DisposeByPainter)
+				pce.Dispose();
+		}
+		#endregion
+		#region protected override GetColumnValueAtRow
+		protected override object GetColumnValueAtRow(CurrencyManager source, int rowNum)
+		{
+			// A failed lookup or a null value is returned as DBNull, so painting and event code
+			// never receive null.
+			object ge=DBNull.Value;
+			try
+			{
+				ge=base.GetColumnValueAtRow (source, rowNum);
+			}
+			catch {};
+			if (ge==null)
+				ge=DBNull.Value;
+			return ge;
+		}
+		#endregion
+		#region protected override SetColumnValueAtRow
+		protected override void SetColumnValueAtRow(CurrencyManager source, int rowNum, object value)
+		{
+			// is a DataView?
+			DataView dv=source.List as DataView;
+			if (dv!=null)
+			{
+				// The row count is recorded first, because a set that makes the row leave the
+				// filtered view shows up as a lower count.
+				int countBefore=source.Count;
+				try
+				{
+					base.SetColumnValueAtRow (source, rowNum, value);
+				}
+					catch {};
+				// The row dropped out of the view, so a new row carrying the value is added, and
+				// any extra row past the old count is deleted.
+				if (source.Count<countBefore)
+				{
+					DataRowView nr=dv.AddNew();
+					nr.BeginEdit();
+					nr[this.MappingName]=value;
+					nr.EndEdit();
+					if (source.Count>countBefore)
+						dv.Delete (countBefore);
+					source.Refresh();
+				}
+				else
+				{
+					try
+					{
+						// This is a reference comparison, so boxed values that are equal still get
+						// written again.
+						object test=dv[rowNum][this.MappingName];
+						if (test!=value)
+							dv[rowNum][this.MappingName]=value;
+						if (source.Count>countBefore)
+							dv.Delete (countBefore);
+						source.Refresh();
+					}
+					catch {};
+				}
+			}
+		}
+		#endregion
+		/// <summary>
+		/// Behavior MaxLength of TextBox
+		/// </summary>
+		[DefaultValue(0), 
+			Category("TextBox"), 
+			Description("Specifies the maximum number of characters that can be entered into the control.")]
+		public int MaxLength
+		{
+			get{return this.TextBox.MaxLength;}
+			set{this.TextBox.MaxLength=value;}
+		}
+		[Category("TextBox")]
+		[DefaultValue(typeof(CharacterCasing), "Normal")] 
+		public CharacterCasing CharacterCasing
+		{
+			get	{return this.TextBox.CharacterCasing;	}
+			set{this.TextBox.CharacterCasing=value;}
+		}
+		[Category("TextBox")]
+		[Description("Gets or sets the shortcut menu associated with the control.")]
+		[DefaultValue(null)]
+		public System.Windows.Forms.ContextMenu ContextMenu
+		{
+			get{return this.TextBox.ContextMenu;}
+			set{this.TextBox.ContextMenu=value;}
+		}
+		[Category("TextBox")]
+		[Description("The foreground color used to display text on the control")]
+		public Color ForeColor
+		{
+			get{return this.TextBox.ForeColor;}
+			set{this.TextBox.ForeColor=value;}
+		}
+		[Category("TextBox")]
+		[Description("The background color used to display the face of the control")]
+		public Color BackColor
+		{
+			get{return this.TextBox.BackColor;}
+			set{this.TextBox.BackColor=value;}
+		}
+	}
+}

@@ -1,0 +1,30 @@
+Namespace Xml
+    Public Class XmlUtility
+
+        ''' <summary>
+        ''' A missing attribute returns Nothing before the value reaches Formatter.ToNullString.
+        ''' </summary>
+        Public Shared Function GetAttributeValue(ByVal attr As System.Xml.XmlAttribute) As String
+            If attr Is Nothing Then
+                Return Nothing
+            Else
+                Return Formatter.ToNullString(attr.Value)
+            End If
+        End Function
+
+        ''' <summary>
+        ''' A missing node returns Nothing, so callers must check the result before using it.
+        ''' </summary>
+        Public Shared Function GetNodeText(ByVal node As System.Xml.XmlNode) As String
+            If node Is Nothing Then
+                Return Nothing
+            Else
+                ' chg 20080104, to avoid returning zero length string
+                ' but null for missing nodes.
+                ' from node.innerText to "ToNullString(node.innerText)"
+                Return Formatter.ToNullString(node.InnerText)
+            End If
+        End Function
+
+    End Class
+End Namespace

@@ -1,0 +1,46 @@
+Imports System.Text.RegularExpressions
+
+Imports Infrastructure.Formatter
+
+Public Class WinSerCommonHandler
+
+	Public Sub New()
+
+	End Sub
+
+	Function GetMailAddressFromSource(ByVal emailContent As String) As MatchCollection
+		Dim matchCollection As MatchCollection = Regex.Matches(emailContent, "[a-zA-Z0-9._-]+@[a-zA-Z0-9-]+\.[a-zA-Z.]?[a-zA-Z0-9-.]+")
+
+		Return matchCollection
+
+	End Function
+
+	Function isUnsubscribMail(ByVal emailSubject As String) As Boolean
+		' Case-sensitive: the subject must contain the marker and end with "]".
+		If emailSubject.IndexOf("Unsubscribe From Mailing List[") >= 0 AndAlso emailSubject.EndsWith("]") Then
+			Return True
+		End If
+
+		Return False
+
+	End Function
+
+	Function GetUnsubscribAddressFromSubject(ByVal emailSubject As String) As String
+
+		Dim address As Object = ""
+		Dim stratindex As Integer
+		Dim endindex As Integer
+
+		If String.Compare(ReplaceNullString(emailSubject), "") <> 0 AndAlso _
+		String.Compare(emailSubject, "Unsubscribe From Mailing List[", True) <> 0 AndAlso emailSubject.EndsWith("]") Then
+			stratindex = emailSubject.IndexOf("[")
+			endindex = emailSubject.LastIndexOf("]")
+			address = emailSubject.Substring((stratindex + 1), endindex - (stratindex + 1))
+			Return address
+		End If
+
+		Return address
+
+	End Function
+
+End Class

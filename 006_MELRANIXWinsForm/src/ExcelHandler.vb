@@ -1,0 +1,7 @@
+Public Class ExcelHandler
+
+    Public Function ExcelReader() As Object
+
+    End Function
+
+End Class
