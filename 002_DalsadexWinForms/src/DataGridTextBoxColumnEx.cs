@@ -5,12 +5,7 @@ using System.Windows.Forms;
 using System.Drawing;
 namespace Dalsadex.WinForms
 {
-	#region public delegate DataGridCellChangeEventHandler
-	public delegate void DataGridCellChangeEventHandler(object sender,DataGridCellChangeEventArgs e);
-	#endregion
-	#region public delegate DataGridCellPaintEventHandler
-	public delegate void DataGridCellPaintEventHandler(object sender,DataGridCellPaintEventArgs e);
-	#endregion
+	// The delegates DataGridCellChangeEventHandler and DataGridCellPaintEventHandler are declared in DataGridCheckBoxXColumn.cs.
 	/// <summary>
 	/// Text column that lets handlers recolor or refont a cell before painting, veto entering edit
 	/// mode, and veto or observe a commit.

@@ -57,7 +57,7 @@ Namespace Data
             End Set
         End Property
 
-        Public ReadOnly Property RecordCount() As Integer
+        Public ReadOnly Property RecordCount() As Integer Implements IDataCacheObject.RecordCount
             Get
                 ' A cache with no table counts as 0 rows.
                 If Data Is Nothing Then

@@ -33,6 +33,10 @@ Namespace Data
             ''' Specifies <b>Object</b> type in terms of the system data types. i.e. a type can not be categorized in any types specified above.
             ''' </summary>
             GDTObject
+            ''' <summary>
+            ''' Text fields of the file layouts: the same as <b>GDTString</b>.
+            ''' </summary>
+            GDText = GDTString
         End Enum
 
 #End Region

@@ -13,6 +13,8 @@ Namespace Data
         Function ToDataTable() As DataTable
 
         Property CursorIndex() As Int32
+
+        ReadOnly Property RecordCount() As Integer
         ' index pointer to the current pointing tuple in the resultset 
         ' kept in memory
 

@@ -591,7 +591,7 @@ Namespace Data
             End Set
         End Property
 
-        Public ReadOnly Property RecordCount() As Integer
+        Public ReadOnly Property RecordCount() As Integer Implements IDataCacheObject.RecordCount
             Get
                 Return 1
             End Get

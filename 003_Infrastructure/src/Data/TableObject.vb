@@ -55,7 +55,7 @@ Namespace Data
         ''' <summary>
         ''' The interface count is active records only, unlike the public RecordCount.
         ''' </summary>
-        Private ReadOnly Property IDataCacheObject_RecordCount() As Integer Implements IDataCacheObject.RecordCount
+        Public ReadOnly Property ActiveRecordCount() As Integer Implements IDataCacheObject.RecordCount
             Get
                 Return CType(m_ActiveRecords.Count, Integer)
             End Get

@@ -7,7 +7,7 @@ Namespace Db
 
         Protected Sub FillRecordByRow(ByVal recordObj As Data.RecordObject, ByVal rowData As DataRow)
             For Each fieldName As String In recordObj.DataFieldNames
-                recordObj.Item(fieldName) = Formatter.ReplaceDBNull(rowData(fieldName))
+                recordObj.DataFieldValue(fieldName) = Formatter.ReplaceDBNull(rowData(fieldName))
             Next
             UpdateConcurrency(recordObj)
         End Sub
@@ -368,7 +368,7 @@ Namespace Db
         Protected Sub UpdateConcurrency(ByVal recordObj As Infrastructure.Data.RecordObject)
             If GetType(Infrastructure.Data.ConcurrentRecordObject).IsInstanceOfType(recordObj) Then
                 Dim cRecord As Infrastructure.Data.ConcurrentRecordObject = recordObj
-                cRecord.OriginalLastUpdateDTTM = cRecord.Item("last_modify_dttm")
+                cRecord.OriginalLastUpdateDTTM = cRecord.DataFieldValue("last_modify_dttm")
             End If
         End Sub
 

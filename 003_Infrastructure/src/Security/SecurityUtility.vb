@@ -107,7 +107,7 @@ Public Class SecurityUtility
 		Dim s As String
 		For i As Integer = 0 To str.Length - 2 Step 2
 			s = str.Substring(i, 2)
-			byteSet.Add(Byte.Parse(s, Globalization.NumberStyles.AllowHexSpecifier))
+			byteSet.Add(Byte.Parse(s, System.Globalization.NumberStyles.AllowHexSpecifier))
 		Next
 		Return CType(byteSet.ToArray(GetType(Byte)), Byte())
 	End Function

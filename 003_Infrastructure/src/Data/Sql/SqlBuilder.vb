@@ -275,7 +275,7 @@ Public Class SqlBuilder
         Dim i As Integer
         Dim argList() As Object
 
-        Dim blnConcurrentRecObject As Boolean = GetType(Infrastructure.ConcurrentRecordObject).IsInstanceOfType(recordObj)
+        Dim blnConcurrentRecObject As Boolean = GetType(Infrastructure.Data.ConcurrentRecordObject).IsInstanceOfType(recordObj)
 
         sqlText = "UPDATE {0} SET {1} WHERE {2}"
         condGrp = New SqlConditionGroup(SqlElement.SqlRelationship.RELAnd)
@@ -458,7 +458,7 @@ Public Class SqlBuilder
                                         String.Empty)
         For Each colName As String In recordObj.DataFieldNames
             condGrp.AddCondition(New SqlCondition( _
-                String.Concat(tablePrefix, colName), SqlElement.SqlOperator.OPREquals, recordObj.Item(colName)))
+                String.Concat(tablePrefix, colName), SqlElement.SqlOperator.OPREquals, recordObj.DataFieldValue(colName)))
 
         Next
         Return condGrp.ToSqlText(Me)
@@ -474,7 +474,7 @@ Public Class SqlBuilder
             Dim valuesArray() As Object = recordObj.DataFieldValues
             Dim i As Integer
             For Each colName As String In recordObj.DataFieldNames()
-                Dim value As Object = recordObj.Item(colName)
+                Dim value As Object = recordObj.DataFieldValue(colName)
                 Dim gdt As GenericDataType.GDType
                 If (value Is Nothing) Then
                     gdt = GenericDataType.GDType.GDTObject
@@ -486,7 +486,7 @@ Public Class SqlBuilder
                         condGrp.AddCondition(New SqlCondition( _
                                              colName, _
                                             SqlElement.SqlOperator.OPREquals, _
-                                            recordObj.Item(colName)))
+                                            recordObj.DataFieldValue(colName)))
                     Else
                         condGrp.AddCondition(New SqlLikeCondition( _
                                             colName, _
@@ -495,7 +495,7 @@ Public Class SqlBuilder
                     End If
                 Else
                     condGrp.AddCondition(New SqlCondition( _
-                        String.Concat(tablePrefix, colName), SqlElement.SqlOperator.OPREquals, recordObj.Item(colName)))
+                        String.Concat(tablePrefix, colName), SqlElement.SqlOperator.OPREquals, recordObj.DataFieldValue(colName)))
                 End If
             Next
         End If

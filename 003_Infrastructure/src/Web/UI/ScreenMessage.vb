@@ -16,6 +16,16 @@ Public Class ScreenMessage
         Info = 0
         Warning = 1
         ErrorMsg = 99
+        ' The names the WinForms programs pass: the same kinds under their own names, plus two
+        ' that show no icon.
+        Information = Info
+        InfoMessage = Info
+        Alert = Warning
+        [Error] = ErrorMsg
+        Errors = ErrorMsg
+        Exception = 100
+        Success = 2
+        OnlyOKButton = 3
     End Enum
 
     Private m_MsgType As Byte
