@@ -126,6 +126,12 @@ Public Class DataGridButtonColumn
             End If
         End Sub
 
+        ''' <summary>
+        ''' Pressed look of the button cell: left to the bounced e-mail issue.
+        ''' </summary>
+        Private Sub dg_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        End Sub
+
 
     End Class
 

@@ -40,6 +40,10 @@ Partial Public Class FileSystemHelper
         Return returnList
     End Function
 
+    Public Shared Function GetFileList(ByVal filePath As String, ByVal pattern As String) As String()
+        Return Directory.GetFiles(filePath, pattern)
+    End Function
+
     Public Shared Function GetFileList(ByVal filePath As String, ByVal enumCriteria As searchCriteria, ByVal search As String) As String()
 
         If enumCriteria = searchCriteria.FileExtension Then

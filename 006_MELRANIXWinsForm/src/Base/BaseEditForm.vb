@@ -1,5 +1,6 @@
 Imports MELRANIX.WinsForm.Common.Message
 Imports Infrastructure.Web.UI
+Imports MenuItem = System.Windows.Forms.MenuItem
 Imports System.Resources
 
 Namespace Base

@@ -43,7 +43,7 @@ Public Class ExportFileForm
             'load all label from resource file
             LoadLabel()
             ' Only the first 30 characters of the campaign name are passed to the Excel writer.
-            m_CampaignName = Left(m_CampaignName, 30)
+            m_CampaignName = Strings.Left(m_CampaignName, 30)
         Catch ex As System.Exception
             'write to log
             MessageHelper.ShowExceptionWithLog(ex, Me.Name, ex.Message)

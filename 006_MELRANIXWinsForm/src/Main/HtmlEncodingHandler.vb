@@ -20,7 +20,7 @@ Public Class HtmlEncodingHandler
     End Enum
 #End Region
 
-    Default Public ReadOnly Property GetCharSetEncoding(ByVal index As Integer) As Encoding
+    Default Public ReadOnly Property Item(ByVal index As Integer) As Encoding
         Get
             Dim c As Encoding = Nothing
             Select Case index
@@ -60,7 +60,7 @@ Public Class ImportEncodingHandler
     End Enum
 #End Region
 
-    Default Public ReadOnly Property GetCharSetEncoding(ByVal index As Integer) As Encoding
+    Default Public ReadOnly Property Item(ByVal index As Integer) As Encoding
         Get
             Select Case index
                 Case setCharSet.Defaults

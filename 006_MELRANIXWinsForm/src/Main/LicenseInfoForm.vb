@@ -181,11 +181,7 @@ Public Class LicenseInfoForm
         Else
 
             '2, Web site for Request activation code
-#If DEBUG Then
-            Dim v_WebSiteForActiveCode = "support.vendor.example"
-#Else
-            Dim v_WebSiteForActiveCode = "support.vendor.example"
-#End If
+            Dim v_WebSiteForActiveCode = LicenseManager.GetOnlineServerAddress()
 
 
             ' Each value is URL-encoded so that spaces or "&" in a field cannot split the query

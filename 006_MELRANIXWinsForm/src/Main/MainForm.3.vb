@@ -38,6 +38,9 @@ Partial Public Class MainForm
     Private Const DG_CUSTOM_7_COL_IDX As Integer = 4 + 7
     Private Const DG_CUSTOM_28_COL_IDX As Integer = 3 + 29
     Private Const DG_CUSTOM_29_COL_IDX As Integer = 4 + 29
+    Private Const DG_CUSTOM_11_COL_IDX As Integer = 4 + 11
+    Private Const DG_CUSTOM_13_COL_IDX As Integer = 4 + 13
+    Private Const DG_CUSTOM_16_COL_IDX As Integer = 4 + 16
     Public dtEmail As DataTable
     Public m_firstTimeOpen As Boolean
 #End Region
@@ -54,7 +57,7 @@ Partial Public Class MainForm
 #End Region
 
 #Region "Form Events Handle"
-    Private Sub MainForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MainForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The form stays hidden while it loads. Any error is logged and shown instead of ending
         ' the load.
         Visible = False

@@ -6,6 +6,7 @@ Imports Infrastructure.Data
 Imports Infrastructure.GUI
 Imports Infrastructure.Application
 Imports Infrastructure.Web.UI
+Imports UIUtility = Infrastructure.GUI.UIUtility
 Imports MELRANIX.App
 Imports MELRANIX.WinsForm.Common.Config
 Imports MELRANIX.WinsForm.Common.ApplicationHandler

@@ -9,6 +9,8 @@ Imports MELRANIX.App.Campaign.Entity
 Imports MELRANIX.WinsForm.Common.Message
 Imports Infrastructure.GUI
 Imports Infrastructure.Web.UI
+Imports MenuItem = System.Windows.Forms.MenuItem
+Imports UIUtility = Infrastructure.GUI.UIUtility
 Imports MELRANIX.WinsForm.Base
 Imports Infrastructure.Application
 Imports MELRANIX.WinsForm.Common.IO
@@ -406,7 +408,7 @@ Namespace Main
         ''' <summary>
         ''' Closing is cancelled unless m_DirectExit is set or ExitApplication returns True.
         ''' </summary>
-        Private Sub MainForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+        Private Sub MainForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
             If Not m_DirectExit Then
                 e.Cancel = True
                 If ExitApplication() Then
@@ -548,7 +550,7 @@ Namespace Main
             End If
         End Sub
 
-        Private Sub MainForm_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        Private Sub MainForm_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.SizeChanged
             If Me.WindowState = FormWindowState.Minimized Then
                 HideToTray()
             End If
@@ -623,7 +625,7 @@ Namespace Main
             End If
         End Sub
 
-        Private Sub MainForm_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+        Private Sub MainForm_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyUp
             ShowKeyStatus()
         End Sub
 

@@ -6,6 +6,64 @@ Partial Public Class MainForm
     Implements MELRANIX.WinsForm.Common.ISearchListParent
     Implements ICallableApplication
 #Region "Windows Form Designer generated code "
+    'Form overrides dispose to clean up the component list.
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+    Friend WithEvents GrpBoxMailRecList As System.Windows.Forms.GroupBox
+    Friend WithEvents CmdDeleteRow As System.Windows.Forms.Button
+    Friend WithEvents DataGridTableStyle1 As System.Windows.Forms.DataGridTableStyle
+    Friend WithEvents DataGridTextBoxColumn1 As System.Windows.Forms.DataGridTextBoxColumn
+    Friend WithEvents DataGridTextBoxColumn2 As System.Windows.Forms.DataGridTextBoxColumn
+    Friend WithEvents DataGridTextBoxColumn3 As System.Windows.Forms.DataGridTextBoxColumn
+    Friend WithEvents DataGridTextBoxColumn4 As System.Windows.Forms.DataGridTextBoxColumn
+    Friend WithEvents CmdSendTest As System.Windows.Forms.Button
+    Friend WithEvents LblSubject As System.Windows.Forms.Label
+    Friend WithEvents CmdLoadHTML As System.Windows.Forms.Button
+    Friend WithEvents MenuFile As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuNewCampaign As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuLoadCampaign As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuSaveCampaign As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem6 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuExit As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuImport As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuImportMail As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem11 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuImportOptOut As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem19 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuSend As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuLang As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuLangEN As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuLangCHT As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuHelp As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuAbout As System.Windows.Forms.MenuItem
+    Friend WithEvents CmdNewCampaign As System.Windows.Forms.ToolBarButton
+    Friend WithEvents CmdSaveCampaign As System.Windows.Forms.ToolBarButton
+    Friend WithEvents CmdSep1 As System.Windows.Forms.ToolBarButton
+    Friend WithEvents CmdSep2 As System.Windows.Forms.ToolBarButton
+    Friend WithEvents CmdSend As System.Windows.Forms.ToolBarButton
+    Friend WithEvents CmdImportMailList As System.Windows.Forms.ToolBarButton
+    Friend WithEvents CmdExportMailList As System.Windows.Forms.ToolBarButton
+    Friend WithEvents CmdExportMailListTemplate As System.Windows.Forms.ToolBarButton
+    Friend WithEvents DataTable1 As System.Data.DataTable
+    Friend WithEvents DataColumn1 As System.Data.DataColumn
+    Friend WithEvents DataColumn2 As System.Data.DataColumn
+    Friend WithEvents DataColumn3 As System.Data.DataColumn
+    Friend WithEvents DataColumn4 As System.Data.DataColumn
+    Friend WithEvents DataTable2 As System.Data.DataTable
+    Friend WithEvents DataColumn5 As System.Data.DataColumn
+    Friend WithEvents DataColumn6 As System.Data.DataColumn
+    Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents ToolTip As System.Windows.Forms.ToolTip
+
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.
     'Do not modify it using the code editor.

@@ -10,12 +10,13 @@ Namespace Common.Message
     Public Class MessageHelper
         ''' <summary>
         ''' Shared managers are created once and read resources embedded in this assembly by base
-        ''' name.
+        ''' name: the assembly's name, which is its root namespace, then Message or CommonLabel (the
+        ''' main program compiles this file too).
         ''' </summary>
         Protected Shared m_Message As New ResourceManager( _
-                "MELRANIX.BackupRestore.Message", GetType(MessageHelper).Assembly)
+                GetType(MessageHelper).Assembly.GetName().Name & ".Message", GetType(MessageHelper).Assembly)
         Protected Shared m_CommonLabel As New ResourceManager( _
-                "MELRANIX.BackupRestore.CommonLabel", GetType(MessageHelper).Assembly)
+                GetType(MessageHelper).Assembly.GetName().Name & ".CommonLabel", GetType(MessageHelper).Assembly)
 
         ''' <summary>
         ''' A lookup that throws yields "". A key missing from an existing resource gives Nothing

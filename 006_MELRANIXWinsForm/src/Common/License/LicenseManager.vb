@@ -494,19 +494,26 @@ Namespace Common.License
 
         Private Shared Function GetOnlineValidationAdapter() As OnlineValidationWS.OnlineValidationWS
             Dim validationService As OnlineValidationWS.OnlineValidationWS = New OnlineValidationWS.OnlineValidationWS
+
+            validationService.Url = "http://" + GetOnlineServerAddress() + "/OnlineValidation/OnlineValidationWS.asmx"
+
+
+            Return validationService
+        End Function
+
+        ''' <summary>
+        ''' The licence server's host (and port) comes from the setting ONLINE_VALIDATION_SERVER;
+        ''' none given means localhost.
+        ''' </summary>
+        Public Shared Function GetOnlineServerAddress() As String
             Dim onlineServerAddress As String
 
-            onlineServerAddress = "support.vendor.example"
+            onlineServerAddress = Formatter.ReplaceNullString(ConfigManager.GetConfig("ONLINE_VALIDATION_SERVER"))
 
             If String.Compare(onlineServerAddress, "") = 0 Then
                 onlineServerAddress = "localhost"
             End If
-
-
-            validationService.Url = "http://" + onlineServerAddress + "/OnlineValidation/OnlineValidationWS.asmx"
-
-
-            Return validationService
+            Return onlineServerAddress
         End Function
 
 
