@@ -45,6 +45,8 @@ Public Class HardwareInfoUtility
                 HarddiskSN = CStr(MO("VolumeSerialNumber"))
             Next
         Catch mgex As ManagementException
+        Catch ex As NotImplementedException
+            ' Mono has no WMI: no drive serial, as when the query fails.
         End Try
         ' The result is left-padded with zeros to 16 characters, e.g. "ABCD1234" becomes
         ' "00000000ABCD1234". A longer value is returned as is, and a failed query gives sixteen
