@@ -228,14 +228,14 @@ Namespace Data
         ''' </summary>
         Public Sub DeleteAllRecords()
             Dim i As Integer
-            For i = RecordCount - 1 To 0 Step -1
+            For i = ActiveRecordCount - 1 To 0 Step -1
                 ActiveRecord(i).Delete()
             Next
         End Sub
 
         Public Sub DeleteDetailRecords(ByVal upperLevelIndex As Integer)
             Dim i As Integer
-            For i = RecordCount - 1 To 0 Step -1
+            For i = ActiveRecordCount - 1 To 0 Step -1
                 Dim rec As RecordObject = ActiveRecord(i)
                 If rec.UpperLevelIndex = upperLevelIndex Then
                     ActiveRecord(i).Delete()
