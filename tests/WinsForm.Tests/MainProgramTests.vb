@@ -1,0 +1,114 @@
+Imports System.Globalization
+Imports System.IO
+Imports System.Net.Sockets
+Imports System.Resources
+Imports MELRANIX.WinsForm.Common
+Imports MELRANIX.WinsForm.Main
+Imports Xunit
+
+''' <summary>
+''' The program's start and main window, driven through its own forms.
+''' </summary>
+Public Class MainProgramTests
+    Private Shared ReadOnly MenuLabel As New ResourceManager("MELRANIX.WinsForm.MenuLabel", GetType(MainForm).Assembly)
+    Private Shared ReadOnly MessageText As New ResourceManager("MELRANIX.WinsForm.Message", GetType(MainForm).Assembly)
+
+    Private Shared Function NewSession() As MELRANIXSession
+        Return New MELRANIXSession("en-US", "", "", "", Nothing, Nothing, Date.Now, True, 0, "", False, False, Nothing, Nothing)
+    End Function
+
+    ''' <summary>The main window as the dispatcher opens it; no message box may come up.</summary>
+    Private Shared Function OpenMainWindow() As MainForm
+        Dim root As String = TestHost.Root
+        Dim main As New MainForm(New DispatcherForm, NewSession())
+        Assert.Equal("", Answering(DialogResult.OK, Sub() main.Show()))
+        Return main
+    End Function
+
+    ''' <summary>Leaves through File, Exit, answering Yes.</summary>
+    Private Shared Sub ExitProgram(ByVal main As MainForm)
+        Answering(DialogResult.Yes, Sub() Part(Of MenuItem)(main, "MenuExit").PerformClick())
+        WaitFor(Function() main.IsDisposed)
+    End Sub
+
+    <Fact>
+    Public Sub LicenceFormGatesTheStartAndTheRefusalKeepsIt()
+        Dim root As String = TestHost.Root
+        Dim here As String = Path.GetDirectoryName(GetType(MainProgramTests).Assembly.Location)
+        Dim server As Process = Process.Start(New ProcessStartInfo("python3", "license_server.py 8732") With {.UseShellExecute = False, .WorkingDirectory = here})
+        Try
+            WaitFor(Function()
+                        Try
+                            Using client As New TcpClient("127.0.0.1", 8732)
+                                Return True
+                            End Using
+                        Catch ex As SocketException
+                            Return False
+                        End Try
+                    End Function)
+            Dim dispatcher As New DispatcherForm
+            dispatcher.Show()
+            WaitFor(Function() OpenForm("LicenseInfoForm") IsNot Nothing)
+            Dim licence As Form = OpenForm("LicenseInfoForm")
+            Assert.NotNull(licence)
+            Part(Of TextBox)(licence, "TxtLiveSN").Text = "SN-0001"
+            Part(Of TextBox)(licence, "TxtRegistrationName").Text = "Tester"
+            Part(Of TextBox)(licence, "TxtContactEmail").Text = "tester@example.com"
+            Part(Of TextBox)(licence, "TxtActivationCode").Text = "0123456789ABCDEF"
+
+            ' OK and Online validation both ask the licence server, which refuses.
+            Assert.Contains("grants no licence", Answering(DialogResult.OK, Sub() Part(Of Button)(licence, "CmdOK").PerformClick()))
+            Assert.Contains("grants no licence", Answering(DialogResult.OK, Sub() Part(Of Button)(licence, "CmdOnlineValidation").PerformClick()))
+            Assert.Null(OpenForm("MainForm"))
+            Assert.True(licence.Visible)
+
+            ' Close quits the program.
+            Part(Of Button)(licence, "CmdClose").PerformClick()
+            WaitFor(Function() dispatcher.IsDisposed)
+            Assert.True(dispatcher.IsDisposed)
+        Finally
+            server.Kill()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub MainWindowOpensWithCaptionsFromTheResources()
+        Dim main As MainForm = OpenMainWindow()
+        Try
+            Assert.Equal(MenuLabel.GetString("MenuExit", CultureInfo.GetCultureInfo("en-US")), Part(Of MenuItem)(main, "MenuExit").Text)
+            Assert.NotEqual("LblTotalRecipientMsg", Part(Of Label)(main, "LblTotalRecipientMsg").Text)
+            Assert.Equal("0", Part(Of Label)(main, "LblTotRecipient").Text)
+            Assert.Equal(35, Part(Of Object)(main, "dgEmail").TableStyles(0).GridColumnStyles.Count)
+        Finally
+            ExitProgram(main)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LanguageSwitchChangesTheMenuCaptions()
+        Dim main As MainForm = OpenMainWindow()
+        Try
+            Part(Of MenuItem)(main, "MenuLangCHT").PerformClick()
+            Assert.Equal(MenuLabel.GetString("MenuFile", CultureInfo.GetCultureInfo("zh-TW")), Part(Of MenuItem)(main, "MenuFile").Text)
+            Part(Of MenuItem)(main, "MenuLangEN").PerformClick()
+            Assert.Equal(MenuLabel.GetString("MenuFile", CultureInfo.GetCultureInfo("en-US")), Part(Of MenuItem)(main, "MenuFile").Text)
+            Assert.NotEqual(MenuLabel.GetString("MenuFile", CultureInfo.GetCultureInfo("zh-TW")), Part(Of MenuItem)(main, "MenuFile").Text)
+        Finally
+            ExitProgram(main)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ExitAnsweredNoKeepsTheWindow()
+        Dim main As MainForm = OpenMainWindow()
+        Try
+            Dim shown As String = Answering(DialogResult.No, Sub() Part(Of MenuItem)(main, "MenuExit").PerformClick())
+            Assert.Contains(MessageText.GetString("35", CultureInfo.GetCultureInfo("en-US")), shown)
+            Assert.False(main.IsDisposed)
+            Assert.True(main.Visible)
+        Finally
+            ExitProgram(main)
+        End Try
+        Assert.True(main.IsDisposed)
+    End Sub
+End Class
