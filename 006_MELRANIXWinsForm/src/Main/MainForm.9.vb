@@ -106,7 +106,7 @@ Namespace Main
         ''' language.
         ''' </summary>
         Public Sub ChangeInterfaceLanguage(ByVal langCode As String)
-            Threading.Thread.CurrentThread.CurrentUICulture = New Globalization.CultureInfo(langCode)
+            Threading.Thread.CurrentThread.CurrentUICulture = New System.Globalization.CultureInfo(langCode)
             Try
                 Resource.ConfigManager.SetRegConfig("Lang Code", langCode)
             Catch ex As Exception
