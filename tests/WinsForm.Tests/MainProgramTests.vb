@@ -10,6 +10,7 @@ Imports Xunit
 ''' The program's start and main window, driven through its own forms.
 ''' </summary>
 Public Class MainProgramTests
+    Private Shared ReadOnly MainLabel As New ResourceManager("MELRANIX.WinsForm.MainLabel", GetType(MainForm).Assembly)
     Private Shared ReadOnly MenuLabel As New ResourceManager("MELRANIX.WinsForm.MenuLabel", GetType(MainForm).Assembly)
     Private Shared ReadOnly MessageText As New ResourceManager("MELRANIX.WinsForm.Message", GetType(MainForm).Assembly)
 
@@ -76,7 +77,7 @@ Public Class MainProgramTests
         Dim main As MainForm = OpenMainWindow()
         Try
             Assert.Equal(MenuLabel.GetString("MenuExit", CultureInfo.GetCultureInfo("en-US")), Part(Of MenuItem)(main, "MenuExit").Text)
-            Assert.NotEqual("LblTotalRecipientMsg", Part(Of Label)(main, "LblTotalRecipientMsg").Text)
+            Assert.Equal(MainLabel.GetString("CmdSendTest", CultureInfo.GetCultureInfo("en-US")), Part(Of Button)(main, "CmdSendTest").Text)
             Assert.Equal("0", Part(Of Label)(main, "LblTotRecipient").Text)
             Assert.Equal(35, Part(Of Object)(main, "dgEmail").TableStyles(0).GridColumnStyles.Count)
         Finally
