@@ -17,7 +17,7 @@ Namespace Db
             strConn.Append("Provider=")
             strConn.Append(ConfigManager.GetConfig("DB_PROVIDER"))
             strConn.Append(";Data Source=")
-            strConn.Append(fs.GetAppPath() & "..\PR-TORRADOR.dbm")
+            strConn.Append(fs.GetAppPath() & InfConstant.DB_DATASOURCE)
             strConn.Append(";User ID=")
             strConn.Append("")
             strConn.Append(";Jet OLEDB:Database Password=")
