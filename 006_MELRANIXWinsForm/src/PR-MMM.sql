@@ -1,6 +1,7 @@
 -- PR-MMM.dbm schema: every table the programs read or write, with the rows they need to start.
 -- The database stand-in (stubs/OleDb) makes PR-MMM.dbm from this file when the file is missing.
--- Columns are named as the entity classes' FLD_ fields (without FLD_); text fields are text columns.
+-- Columns are named as the entity classes' FLD_ fields (without FLD_); text fields are text columns, which the
+-- stand-in makes compare without case, as Jet's do.
 -- The mail_list_<campaign id> tables are made by the program itself.
 
 CREATE TABLE campaign (

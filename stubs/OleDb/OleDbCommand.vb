@@ -1,7 +1,8 @@
 ' Stand-in for System.Data.OleDb.OleDbCommand (Jet/Access through OLE DB, which Mono lacks): runs the command on
 ' the connection's SQLite file through Mono.Data.Sqlite. The Jet SQL the code sends is turned into SQLite's:
-' #MM-dd-yyyy HH:mm:ss# and #MM-dd-yyyy# literals become 'yyyy-MM-dd HH:mm:ss' text, UCASE( becomes UPPER(;
-' ? parameters are bound by position. As Jet, ExecuteNonQuery gives 0 or more for a SELECT or DDL.
+' #MM-dd-yyyy HH:mm:ss# and #MM-dd-yyyy# literals become 'yyyy-MM-dd HH:mm:ss' text, UCASE( becomes UPPER(, and
+' TEXT columns compare without case, as Jet's do; ? parameters are bound by position. As Jet, ExecuteNonQuery
+' gives 0 or more for a SELECT or DDL.
 Imports System.Text.RegularExpressions
 Imports Mono.Data.Sqlite
 
@@ -11,7 +12,7 @@ Namespace Global.System.Data.OleDb
         Implements IDbCommand
 
         ' A quoted text is matched first so that it stays as it is.
-        Private Shared ReadOnly m_JetSyntax As New Regex("'[^']*'|#(\d{2})-(\d{2})-(\d{4})(?: (\d{2})\D(\d{2})\D(\d{2}))?#|\bUCASE\s*\(", RegexOptions.IgnoreCase)
+        Private Shared ReadOnly m_JetSyntax As New Regex("'[^']*'|#(\d{2})-(\d{2})-(\d{4})(?: (\d{2})\D(\d{2})\D(\d{2}))?#|\bUCASE\s*\(|\b(?:LONG)?TEXT\b(?:\s*\(\s*\d+\s*\))?", RegexOptions.IgnoreCase)
 
         Friend Sub New(ByVal connection As OleDbConnection)
             Me.Connection = connection
@@ -36,7 +37,8 @@ Namespace Global.System.Data.OleDb
                 Dim g As GroupCollection = m.Groups
                 Return "'" & g(3).Value & "-" & g(1).Value & "-" & g(2).Value & If(g(4).Success, " " & g(4).Value & ":" & g(5).Value & ":" & g(6).Value, "") & "'"
             End If
-            Return "UPPER("
+            If m.Value.StartsWith("U", StringComparison.OrdinalIgnoreCase) Then Return "UPPER("
+            Return m.Value & " COLLATE NOCASE"
         End Function
 
         Private Function Run(Of T)(ByVal work As Func(Of SqliteCommand, T)) As T

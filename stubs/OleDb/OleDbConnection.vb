@@ -56,7 +56,7 @@ Namespace Global.System.Data.OleDb
             Dim temp As String = m_File & "." & Guid.NewGuid().ToString("N") & ".tmp"
             Using conn As New SqliteConnection(New SqliteConnectionStringBuilder() With {.DataSource = temp}.ToString())
                 conn.Open()
-                Using tx As SqliteTransaction = conn.BeginTransaction(), cmd As New SqliteCommand(File.ReadAllText(script), conn)
+                Using tx As SqliteTransaction = conn.BeginTransaction(), cmd As New SqliteCommand(OleDbCommand.ToSqlite(File.ReadAllText(script)), conn)
                     cmd.ExecuteNonQuery()
                     tx.Commit()
                 End Using

@@ -54,7 +54,7 @@ Public Class DatabaseTests
         rec.FLD_CREATE_DTTM = created
         Try
             Assert.Equal(1, dao.Insert(rec))
-            Dim found As CampaignRow = dao.FindByPrimaryKey(Campaign("R1"))
+            Dim found As CampaignRow = dao.FindByPrimaryKey(Campaign("r1"))
             Assert.Equal(CObj(created), found.FLD_CREATE_DTTM)
 
             ' UCASE(CAMPAIGN_NAME) LIKE UCASE('%ring sa%')
@@ -101,7 +101,8 @@ Public Class DatabaseTests
     End Sub
 
     ''' <summary>As CampaignDao: the mail list table is made and dropped in a transaction, its existence probed
-    ''' with "select *" through ExecuteNonQuery (>= 0 present, an exception missing), numbers set into its text.</summary>
+    ''' with "select *" through ExecuteNonQuery (>= 0 present, an exception missing); as in Jet, its text matches
+    ''' without case and takes numbers as text.</summary>
     <Fact>
     Public Sub MailListTableIsCreatedProbedAndDroppedInTransactions()
         Dim root As String = TestHost.Root
@@ -115,7 +116,7 @@ Public Class DatabaseTests
 
             conn = New DbConn()
             Assert.True(conn.ExecuteNonQuery("select * from mail_list_D1") >= 0)
-            Assert.Equal(1, conn.ExecuteNonQuery("Update mail_list_D1 set status = 3 where  email in ('a@b.c')"))
+            Assert.Equal(1, conn.ExecuteNonQuery("Update mail_list_D1 set status = 3 where  email in ('A@B.c')"))
             Assert.Equal(CObj("3"), conn.ExecuteScalar("select status from MAIL_LIST_D1"))
 
             trans.BeginTrans()
