@@ -4,4 +4,10 @@ set -euo pipefail
 cd "$(dirname "$0")/.."
 runner="$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
 export MONO_IOMAP=all
-xvfb-run -a mono "$runner" out/tests/*.Tests.dll -noshadow -parallel none
+# One runner process per assembly: Mono crashes when a WinForms test assembly shares the runner
+# process with another test assembly (each gets its own AppDomain there).
+status=0
+for dll in out/tests/*.Tests.dll; do
+  xvfb-run -a mono "$runner" "$dll" -noshadow -parallel none || status=1
+done
+exit $status

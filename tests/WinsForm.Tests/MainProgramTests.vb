@@ -1,6 +1,8 @@
+Imports System.Configuration
 Imports System.Globalization
 Imports System.IO
 Imports System.Net.Sockets
+Imports System.Reflection
 Imports System.Resources
 Imports MELRANIX.WinsForm.Common
 Imports MELRANIX.WinsForm.Main
@@ -37,6 +39,10 @@ Public Class MainProgramTests
         Dim root As String = TestHost.Root
         Dim here As String = Path.GetDirectoryName(GetType(MainProgramTests).Assembly.Location)
         Dim server As Process = Process.Start(New ProcessStartInfo("python3", "license_server.py 8732") With {.UseShellExecute = False, .WorkingDirectory = here})
+        ' Under Mono the web-service call installs the web configuration system, which hides the
+        ' appSettings from the tests that run after this one: the test puts the first one back.
+        Dim configSystem As FieldInfo = GetType(ConfigurationManager).GetField("configSystem", BindingFlags.Static Or BindingFlags.NonPublic)
+        Dim appConfigSystem As Object = configSystem.GetValue(Nothing)
         Try
             WaitFor(Function()
                         Try
@@ -69,6 +75,7 @@ Public Class MainProgramTests
             Assert.True(dispatcher.IsDisposed)
         Finally
             server.Kill()
+            configSystem.SetValue(Nothing, appConfigSystem)
         End Try
     End Sub
 

@@ -502,13 +502,19 @@ Namespace Common.License
         End Function
 
         ''' <summary>
+        ''' Read once, before the first web-service call: under Mono that call swaps the
+        ''' configuration system, and the program's appSettings are no longer seen after it.
+        ''' </summary>
+        Private Shared ReadOnly m_OnlineServerSetting As String = Formatter.ReplaceNullString(ConfigManager.GetConfig("ONLINE_VALIDATION_SERVER"))
+
+        ''' <summary>
         ''' The licence server's host (and port) comes from the setting ONLINE_VALIDATION_SERVER;
         ''' none given means localhost.
         ''' </summary>
         Public Shared Function GetOnlineServerAddress() As String
             Dim onlineServerAddress As String
 
-            onlineServerAddress = Formatter.ReplaceNullString(ConfigManager.GetConfig("ONLINE_VALIDATION_SERVER"))
+            onlineServerAddress = m_OnlineServerSetting
 
             If String.Compare(onlineServerAddress, "") = 0 Then
                 onlineServerAddress = "localhost"
