@@ -47,7 +47,14 @@ Namespace Lesnikowski.Client
         End Sub
 
         Public Sub ConnectSSL(ByVal host As String)
-            Run(Sub() m_Client.Connect(host, 995, SecureSocketOptions.SslOnConnect))
+            ConnectSSL(host, 995)
+        End Sub
+        Public Sub ConnectSSL(ByVal host As String, ByVal port As Integer)
+            Run(Sub() m_Client.Connect(host, port, SecureSocketOptions.SslOnConnect))
+        End Sub
+        ''' <summary>Plain POP3 (no TLS) to host:port.</summary>
+        Public Sub Connect(ByVal host As String, ByVal port As Integer)
+            Run(Sub() m_Client.Connect(host, port, SecureSocketOptions.None))
         End Sub
         Public Sub Login()
             Run(Sub() m_Client.Authenticate(User, Password))

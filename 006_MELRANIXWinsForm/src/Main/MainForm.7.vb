@@ -358,10 +358,19 @@ Namespace Main
             Dim frmMailServerConfig As New MailServerConfig(MELRANIXSession)
             frmMailServerConfig.TabMailServerConfig.SelectedIndex = intPageIndex
             frmMailServerConfig.ShowDialog()
+            ' The mailbox service reads the bounce and opt-out mailboxes: a change to them restarts it.
+            If frmMailServerConfig.m_ServiceSettingChanged Then
+                Dim msgList As New MessageList
+                If Not (StopService(msgList) AndAlso StartService(msgList)) Then MessageHelper.ShowMsg(ScreenMessage.ScreenMessageType.Error, msgList)
+            End If
         End Sub
 
         Private Sub MenuPOP3Management_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuPOP3Management.Click
             OpenMailConfigTabPage(1)
+        End Sub
+
+        Private Sub MenuSMTPConfigure_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuSMTPConfigure.Click
+            OpenMailConfigTabPage(0)
         End Sub
 
         Private Sub MenuResetSentToNotSend_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuResetAllToNotSent.Click
