@@ -234,7 +234,12 @@ Namespace Main
             Dim services() As ServiceController
             Dim service As ServiceController
 
-            services = ServiceController.GetServices()
+            Try
+                services = ServiceController.GetServices()
+            Catch ex As NotImplementedException
+                ' Mono has no service manager to ask (its mono-service hosts are not listed).
+                Return False
+            End Try
 
             For Each service In services
 
