@@ -4,6 +4,8 @@ set -euo pipefail
 cd "$(dirname "$0")/.."
 runner="$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
 export MONO_IOMAP=all
+# A registry of this run's own (the code reads and writes HKLM\SOFTWARE\SolriTia\PR-MMM).
+export MONO_REGISTRY_PATH="$(mktemp -d)"
 # One runner process per assembly: Mono crashes when a WinForms test assembly shares the runner
 # process with another test assembly (each gets its own AppDomain there).
 status=0
