@@ -32,7 +32,7 @@ Public Module FormDriver
 
     ''' <summary>
     ''' Runs the action; every message box it opens is answered with the given button. Returns the
-    ''' texts of those boxes, one a line.
+    ''' texts of those boxes, one a line (another dialog gives its type name in brackets).
     ''' </summary>
     Public Function Answering(ByVal answer As DialogResult, ByVal action As Action) As String
         Dim texts As New Text.StringBuilder
@@ -43,6 +43,11 @@ Public Module FormDriver
                                            Dim text As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
                                            texts.AppendLine(CStr(text.GetValue(f)))
                                            f.DialogResult = answer
+                                       ElseIf f.Modal AndAlso f.Visible Then
+                                           ' Any other dialog is unexpected: it is named and closed
+                                           ' rather than left to block the test.
+                                           texts.AppendLine("[" & f.GetType().Name & "]")
+                                           f.Close()
                                        End If
                                    Next
                                End Sub
