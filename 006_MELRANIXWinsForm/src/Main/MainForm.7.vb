@@ -361,7 +361,11 @@ Namespace Main
             ' The mailbox service reads the bounce and opt-out mailboxes: a change to them restarts it.
             If frmMailServerConfig.m_ServiceSettingChanged Then
                 Dim msgList As New MessageList
-                If Not (StopService(msgList) AndAlso StartService(msgList)) Then MessageHelper.ShowMsg(ScreenMessage.ScreenMessageType.Error, msgList)
+                Try
+                    If Not (StopService(msgList) AndAlso StartService(msgList)) Then MessageHelper.ShowMsg(ScreenMessage.ScreenMessageType.Error, msgList)
+                Catch ex As Exception
+                    MessageHelper.ShowExceptionWithLog(ex, Me.Name, ex.Message)
+                End Try
             End If
         End Sub
 
