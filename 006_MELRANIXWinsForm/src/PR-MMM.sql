@@ -137,7 +137,7 @@ INSERT INTO bounce_msg_list (BOUNCE_MSG, BOUNCE_TYPE) VALUES ('try again later',
 INSERT INTO bounce_msg_list (BOUNCE_MSG, BOUNCE_TYPE) VALUES ('message size exceeds', '1');
 INSERT INTO bounce_msg_list (BOUNCE_MSG, BOUNCE_TYPE) VALUES ('connection timed out', '1');
 
--- Running numbers (SequenceCatalog); the undetermined bounce and opt-out mails are numbered from here.
+-- Running numbers (SequenceCatalog); campaigns and the undetermined bounce and opt-out mails are numbered from here.
 CREATE TABLE sys_running_no (
   RUNNING_CD TEXT(255) NOT NULL PRIMARY KEY,
   RUNNING_DESC TEXT(255),
@@ -152,6 +152,9 @@ INSERT INTO sys_running_no (RUNNING_CD, RUNNING_DESC, LAST_USED_NO, MIN_VALUE, M
   VALUES ('bounceUndetermineID', 'Undetermined bounce mail', 0, 1, 9999999999, 1, 1);
 INSERT INTO sys_running_no (RUNNING_CD, RUNNING_DESC, LAST_USED_NO, MIN_VALUE, MAX_VALUE, IS_RECYCLE, INCREMENT_BY)
   VALUES ('optOutUndetermineID', 'Undetermined opt-out mail', 0, 1, 9999999999, 1, 1);
+-- Campaign ids (CampaignRO.RUNTYPE_CAMPAIGN_ID): a saved new campaign takes the next one.
+INSERT INTO sys_running_no (RUNNING_CD, RUNNING_DESC, LAST_USED_NO, MIN_VALUE, MAX_VALUE, IS_RECYCLE, INCREMENT_BY)
+  VALUES ('campaignID', 'Campaign', 0, 1, 9999999999, 0, 1);
 
 -- Bounced addresses with their counts (BounceListRO).
 CREATE TABLE bounce_list (

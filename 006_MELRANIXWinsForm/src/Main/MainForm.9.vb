@@ -196,7 +196,7 @@ Namespace Main
         ''' A campaign search hands back the chosen campaign id, which is then loaded.
         ''' </summary>
         Public Sub SearchResultReturnAction(ByVal sender As Object, ByVal callerID As String) Implements ISearchListParent.SearchResultReturnAction
-            TxtCampaignID.Text = Formatter.ReplaceNullString(sender)
+            TxtCampaignID.Text = Formatter.ReplaceNullString(CType(sender, CampaignSearchListForm).SelectedCampaignID)
             DoEnquiryQueryAction()
         End Sub
 #End Region
@@ -214,15 +214,6 @@ Namespace Main
 #End Region
 
 #Region "Jobs of the other issues (empty until those issues fill them)"
-        Private Sub NewCampaginForm(ByVal isNew As Boolean)
-        End Sub
-
-        Private Sub LoadCampaign()
-        End Sub
-
-        Private Sub SaveRecords()
-        End Sub
-
         Public Sub SendEmail()
         End Sub
 
@@ -250,19 +241,6 @@ Namespace Main
         Private Function GetOptOutList() As OptOutTO
             Return Nothing
         End Function
-
-        Private Function ConvertTOToDT(ByVal campaignDtlTO As CampaignDtlTO) As DataTable
-            Return dtEmail
-        End Function
-
-        Private Sub InvisibleColumns(ByVal dt As DataTable)
-        End Sub
-
-        Private Sub InitGridRow()
-        End Sub
-
-        Public Sub CalTotalCount()
-        End Sub
 #End Region
 
     End Class
