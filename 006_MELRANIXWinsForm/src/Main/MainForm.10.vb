@@ -262,7 +262,9 @@ Namespace Main
                         Dim v_messageList As New MessageList
                         If Not ValidateEmailChange(newCurrentRow, v_messageList, cellValue) Then
                             MessageHelper.ShowMsg(Infrastructure.Web.UI.ScreenMessage.ScreenMessageType.Warning, v_messageList)
-                            dgEmail.CurrentCell = New DataGridCell(newCurrentRow, newCurrentCol)
+                            ' The grid ignores a new current cell while it is still changing
+                            ' it, so the move back waits for the message loop.
+                            Me.BeginInvoke(New MethodInvoker(AddressOf ReturnToEmailCell))
                             Exit Sub
                         End If
                     End If
@@ -274,6 +276,15 @@ Namespace Main
                     m_EnteredEmail = Formatter.ReplaceNullString(CType(currencyMgr.List(newCurrentRow), DataRowView)(CampaignDtlImportRO.FN_EMAIL))
                 End If
                 CalTotalCount()
+            Finally
+                okToValidate = True
+            End Try
+        End Sub
+
+        Private Sub ReturnToEmailCell()
+            okToValidate = False
+            Try
+                dgEmail.CurrentCell = New DataGridCell(newCurrentRow, newCurrentCol)
             Finally
                 okToValidate = True
             End Try

@@ -1,0 +1,259 @@
+Imports System.Globalization
+Imports System.IO
+Imports System.Reflection
+Imports System.Resources
+Imports MELRANIX.App.Campaign.Entity
+Imports MELRANIX.App.Campaign.Handler
+Imports MELRANIX.WinsForm.Common
+Imports MELRANIX.WinsForm.Main
+Imports Xunit
+
+''' <summary>
+''' Campaigns through the main window: new, save, load, save as, remove, the recipient grid and
+''' the column rename, over the database made from PR-MMM.sql.
+''' </summary>
+Public Class CampaignTests
+    Private Shared ReadOnly MessageText As New ResourceManager("MELRANIX.WinsForm.Message", GetType(MainForm).Assembly)
+
+    Private Shared Function Msg(ByVal id As String) As String
+        Return MessageText.GetString(id, CultureInfo.GetCultureInfo("en-US"))
+    End Function
+
+    Private Shared Function NewSession() As MELRANIXSession
+        Return New MELRANIXSession("en-US", "", "", "", Nothing, Nothing, Date.Now, True, 0, "", False, False, Nothing, Nothing)
+    End Function
+
+    Private Shared Function OpenMainWindow() As MainForm
+        Dim root As String = TestHost.Root
+        Dim main As New MainForm(New DispatcherForm, NewSession())
+        Assert.Equal("", Answering(DialogResult.OK, Sub() main.Show()))
+        Return main
+    End Function
+
+    Private Shared Sub ExitProgram(ByVal main As MainForm)
+        Answering(DialogResult.Yes, Sub() Part(Of MenuItem)(main, "MenuExit").PerformClick())
+        WaitFor(Function() main.IsDisposed)
+    End Sub
+
+    ''' <summary>Runs the action; the dialog of that type it opens is handled by onDialog.</summary>
+    Private Shared Sub WithDialog(ByVal typeName As String, ByVal onDialog As Action(Of Form), ByVal action As Action)
+        Dim handled As Boolean = False
+        Dim timer As New Timer With {.Interval = 100}
+        AddHandler timer.Tick, Sub()
+                                   Dim dialog As Form = OpenForm(typeName)
+                                   If Not handled AndAlso dialog IsNot Nothing AndAlso dialog.Visible Then
+                                       handled = True
+                                       onDialog(dialog)
+                                   End If
+                               End Sub
+        timer.Start()
+        Try
+            action()
+        Finally
+            timer.Stop()
+            timer.Dispose()
+        End Try
+        Assert.True(handled, typeName & " did not open")
+    End Sub
+
+    Private Shared Sub ClickToolbar(ByVal main As MainForm, ByVal index As Integer)
+        Dim toolbar As ToolBar = Part(Of ToolBar)(main, "ToolBar1")
+        GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(toolbar, New Object() {New ToolBarButtonClickEventArgs(toolbar.Buttons(index))})
+    End Sub
+
+    ''' <summary>File, New: the header dialog is filled in and applied.</summary>
+    Private Shared Sub NewCampaign(ByVal main As MainForm, ByVal name As String)
+        WithDialog("CampaignHeaderForm", Sub(header)
+                                             Part(Of TextBox)(header, "TxtCampaignName").Text = name
+                                             Part(Of TextBox)(header, "TxtSendFromName").Text = "Sales"
+                                             Part(Of TextBox)(header, "TxtSendFrom").Text = "sales@example.com"
+                                             Part(Of Button)(header, "CmdOK").PerformClick()
+                                         End Sub, Sub() Part(Of MenuItem)(main, "MenuNewCampaign").PerformClick())
+    End Sub
+
+    Private Shared Sub AddRecipient(ByVal main As MainForm, ByVal email As String, Optional ByVal status As String = "1")
+        Dim row As DataRow = main.dtEmail.NewRow()
+        row(CampaignDtlImportRO.FN_EMAIL) = email
+        row(CampaignDtlImportRO.FN_USER_NAME) = email.Split("@"c)(0)
+        row(CampaignDtlImportRO.FN_CUSTOM_1) = "ref-" & email.Split("@"c)(0)
+        row(CampaignDtlRO.FN_STATUS) = status
+        main.dtEmail.Rows.Add(row)
+    End Sub
+
+    Private Shared Function Emails(ByVal main As MainForm) As String
+        Return String.Join(",", main.dtEmail.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(CampaignDtlImportRO.FN_EMAIL))))
+    End Function
+
+    Private Shared Function CampaignID(ByVal main As MainForm) As String
+        Return Part(Of TextBox)(main, "TxtCampaignID").Text
+    End Function
+
+    <Fact>
+    Public Sub NewCampaignSavedLoadsBackIntoAFreshWindow()
+        Dim name As String = "Spring " & Guid.NewGuid().ToString("N")
+        Dim attachment As String = Path.Combine(TestHost.Root, "price-list.txt")
+        File.WriteAllText(attachment, "prices")
+        Dim main As MainForm = OpenMainWindow()
+        Try
+            NewCampaign(main, name)
+            AddRecipient(main, "ann@example.com")
+            AddRecipient(main, "bob@example.com")
+            AddRecipient(main, "cy@example.com")
+            Part(Of TextBox)(main, "TxtSubject").Text = "Spring offers"
+            Part(Of ListView)(main, "LVAttachment").Items.Add(New ListViewItem("price-list.txt(1KB)") With {.Tag = attachment})
+            ' Toolbar 12 renames the first custom field.
+            WithDialog("ColumnRenameForm", Sub(rename)
+                                               rename.Controls.Find("TxtCustom1", True)(0).Text = "Reference"
+                                               Part(Of Button)(rename, "CmdOK").PerformClick()
+                                           End Sub, Sub() ClickToolbar(main, 12))
+            ' Toolbar 2 saves.
+            Assert.Contains(Msg("InfoSaveSuccess"), Answering(DialogResult.OK, Sub() ClickToolbar(main, 2)))
+            Assert.NotEqual("", CampaignID(main))
+            Assert.Equal("3", Part(Of Label)(main, "LblTotRecipient").Text)
+        Finally
+            ExitProgram(main)
+        End Try
+
+        Dim fresh As MainForm = OpenMainWindow()
+        Try
+            WithDialog("CampaignSearchListForm", Sub(list)
+                                                     Part(Of TextBox)(list, "TxtCampaignName").Text = name
+                                                     Part(Of Button)(list, "CmdSearch").PerformClick()
+                                                     Part(Of Button)(list, "CmdSelect").PerformClick()
+                                                 End Sub, Sub() Part(Of MenuItem)(fresh, "MenuLoadCampaign").PerformClick())
+            Assert.Equal("ann@example.com,bob@example.com,cy@example.com", Emails(fresh))
+            Assert.Equal("ref-bob", fresh.dtEmail.Rows(1)(CampaignDtlImportRO.FN_CUSTOM_1))
+            Assert.Equal("Reference", Part(Of Object)(fresh, "dgEmail").TableStyles(0).GridColumnStyles(5).HeaderText)
+            Assert.Equal(attachment, Part(Of ListView)(fresh, "LVAttachment").Items(0).Tag)
+            Assert.Equal("Spring offers", Part(Of TextBox)(fresh, "TxtSubject").Text)
+            Assert.Equal("3", Part(Of Label)(fresh, "LblTotRecipient").Text)
+            ' Campaign, Properties shows the loaded header.
+            Dim shownName As String = Nothing
+            WithDialog("CampaignHeaderForm", Sub(header)
+                                                 shownName = Part(Of TextBox)(header, "TxtCampaignName").Text
+                                                 Part(Of Button)(header, "CmdClose").PerformClick()
+                                             End Sub, Sub() Part(Of MenuItem)(fresh, "MenuProperty").PerformClick())
+            Assert.Equal(name, shownName)
+        Finally
+            ExitProgram(fresh)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SaveAsMakesASecondCampaignAndRemoveDropsItsTable()
+        Dim main As MainForm = OpenMainWindow()
+        Try
+            NewCampaign(main, "Summer")
+            AddRecipient(main, "dee@example.com")
+            Answering(DialogResult.OK, Sub() Part(Of MenuItem)(main, "MenuSaveCampaign").PerformClick())
+            Dim firstID As String = CampaignID(main)
+            Assert.Contains(Msg("InfoSaveSuccess"), Answering(DialogResult.OK, Sub() Part(Of MenuItem)(main, "MenuSaveAs").PerformClick()))
+            Dim secondID As String = CampaignID(main)
+            Assert.NotEqual(firstID, secondID)
+
+            Dim handler As New CampaignHandler(main.MELRANIXSession)
+            Try
+                Assert.True(handler.MailListTableExist("mail_list_" & secondID))
+                Assert.Contains(Msg("112"), Answering(DialogResult.Yes, Sub() Part(Of MenuItem)(main, "MenuRemoveCampaign").PerformClick()))
+                Assert.False(handler.MailListTableExist("mail_list_" & secondID))
+                Assert.Null(handler.FindByPK(New CampaignRO With {.FLD_CAMPAIGN_ID = secondID}))
+                Assert.NotNull(handler.FindByPK(New CampaignRO With {.FLD_CAMPAIGN_ID = firstID}))
+                Assert.True(handler.MailListTableExist("mail_list_" & firstID))
+            Finally
+                handler.Remove()
+            End Try
+            ' The page is left empty.
+            Assert.Equal("", CampaignID(main))
+            Assert.Equal(0, main.dtEmail.Rows.Count)
+            Assert.Equal("0", Part(Of Label)(main, "LblTotRecipient").Text)
+            Assert.False(Part(Of MenuItem)(main, "MenuSaveAs").Enabled)
+        Finally
+            ExitProgram(main)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SaveRefusesADuplicateOrMalformedEmail()
+        Dim main As MainForm = OpenMainWindow()
+        Try
+            NewCampaign(main, "Autumn")
+            AddRecipient(main, "eve@example.com")
+            AddRecipient(main, "EVE@example.com")
+            Dim shown As String = Answering(DialogResult.OK, Sub() Part(Of MenuItem)(main, "MenuSaveCampaign").PerformClick())
+            Assert.Contains(String.Format(Msg("68"), "eve@example.com"), shown)
+            Assert.Equal("", CampaignID(main))
+
+            main.dtEmail.Rows(1)(CampaignDtlImportRO.FN_EMAIL) = "fred.example.com"
+            shown = Answering(DialogResult.OK, Sub() Part(Of MenuItem)(main, "MenuSaveCampaign").PerformClick())
+            Assert.DoesNotContain(Msg("InfoSaveSuccess"), shown)
+            Assert.Equal("", CampaignID(main))
+        Finally
+            ExitProgram(main)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LeavingAChangedEmailCellRefusesADuplicate()
+        Dim main As MainForm = OpenMainWindow()
+        Try
+            NewCampaign(main, "Winter")
+            AddRecipient(main, "gil@example.com")
+            AddRecipient(main, "hal@example.com")
+            Dim grid As DataGrid = Part(Of DataGrid)(main, "dgEmail")
+            grid.CurrentCell = New DataGridCell(1, 3)
+            main.dtEmail.Rows(1)(CampaignDtlImportRO.FN_EMAIL) = "gil@example.com"
+            Dim shown As String = Answering(DialogResult.OK, Sub() grid.CurrentCell = New DataGridCell(1, 4))
+            Assert.Contains(String.Format(Msg("68"), "gil@example.com"), shown)
+            WaitFor(Function() grid.CurrentCell.ColumnNumber = 3)
+            Assert.Equal(3, grid.CurrentCell.ColumnNumber)
+
+            main.dtEmail.Rows(1)(CampaignDtlImportRO.FN_EMAIL) = "ivy@example.com"
+            Assert.Equal("", Answering(DialogResult.OK, Sub() grid.CurrentCell = New DataGridCell(1, 4)))
+            Assert.Equal(4, grid.CurrentCell.ColumnNumber)
+        Finally
+            ExitProgram(main)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ResetMenusSetTheChosenStatusesToNotSent()
+        Dim main As MainForm = OpenMainWindow()
+        Try
+            NewCampaign(main, "Reset")
+            AddRecipient(main, "a@example.com", "0")
+            AddRecipient(main, "b@example.com", "2")
+            AddRecipient(main, "c@example.com", "3")
+            Dim statuses As Func(Of String) = Function() String.Join(",", main.dtEmail.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(CampaignDtlRO.FN_STATUS))))
+            Answering(DialogResult.Yes, Sub() Part(Of MenuItem)(main, "MenuResetErrorToNotSent").PerformClick())
+            Assert.Equal("0,1,3", statuses())
+            Answering(DialogResult.No, Sub() Part(Of MenuItem)(main, "MenuResetAllToNotSent").PerformClick())
+            Assert.Equal("0,1,3", statuses())
+            Answering(DialogResult.Yes, Sub() Part(Of MenuItem)(main, "MenuResetAllToNotSent").PerformClick())
+            Assert.Equal("1,1,1", statuses())
+        Finally
+            ExitProgram(main)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DeleteRowRemovesTheCurrentRecipientAndTheTotalsFollow()
+        Dim main As MainForm = OpenMainWindow()
+        Try
+            NewCampaign(main, "Delete")
+            AddRecipient(main, "j@example.com")
+            AddRecipient(main, "k@example.com")
+            AddRecipient(main, "l@example.com")
+            main.dtEmail.Rows(2)(CampaignDtlRO.FN_DEAD_EMAIL) = "1"
+            main.CalTotalCount()
+            Assert.Equal("1", Part(Of Label)(main, "LblTotalHardBounce").Text)
+            Part(Of DataGrid)(main, "dgEmail").CurrentCell = New DataGridCell(2, 4)
+            Part(Of Button)(main, "CmdDeleteRow").PerformClick()
+            Assert.Equal("j@example.com,k@example.com", Emails(main))
+            Assert.Equal("2", Part(Of Label)(main, "LblTotRecipient").Text)
+            Assert.Equal("2", Part(Of Label)(main, "LblTotalSubscribed").Text)
+            Assert.Equal("0", Part(Of Label)(main, "LblTotalHardBounce").Text)
+        Finally
+            ExitProgram(main)
+        End Try
+    End Sub
+End Class
