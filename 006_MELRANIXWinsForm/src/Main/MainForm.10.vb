@@ -255,6 +255,9 @@ Namespace Main
             If Not okToValidate Then Exit Sub
             okToValidate = False
             Try
+                ' The grid changes its current cell while it gets its first table, before
+                ' InitDataGrid keeps the table's manager.
+                If bindingManager Is Nothing Then Exit Sub
                 Dim currencyMgr As CurrencyManager = CType(bindingManager, CurrencyManager)
                 If newCurrentRow >= 0 AndAlso newCurrentRow < currencyMgr.Count AndAlso IsEmailColumn(newCurrentCol) Then
                     Dim cellValue As String = Formatter.ReplaceNullString(CType(currencyMgr.List(newCurrentRow), DataRowView)(CampaignDtlImportRO.FN_EMAIL))
