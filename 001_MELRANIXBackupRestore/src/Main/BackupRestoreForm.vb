@@ -32,7 +32,7 @@ Public Class BackupRestoreForm
     ''' </summary>
     <STAThread()> _
     Public Shared Sub Main()
-        Application.Run(New BackupRestoreForm)
+        System.Windows.Forms.Application.Run(New BackupRestoreForm)
     End Sub
 
 #Region " Event Handler "
@@ -337,15 +337,16 @@ Public Class BackupRestoreForm
     End Sub
 
     ''' <summary>
-    ''' Any process named "Pop Right" blocks all three operations. Errors while listing processes
-    ''' count as not running.
+    ''' Any process named "Pop Right", or a Mono process running the main program's
+    ''' MELRANIX.WinsForm.exe, blocks all three operations. Errors while listing processes count
+    ''' as not running.
     ''' </summary>
     Private Function PrevInstance(ByRef msgList As MessageList) As Boolean
         Try
             Dim proc As System.Diagnostics.Process
             Dim processes() As System.Diagnostics.Process = System.Diagnostics.Process.GetProcesses
             For Each proc In processes
-                If proc.ProcessName = "Pop Right" Then
+                If proc.ProcessName = "Pop Right" OrElse RunsModule(proc, "MELRANIX.WinsForm.exe") Then
                     msgList.AddMessage(MessageHelper.GetMessageText(103))
                     Return True
                 End If
@@ -354,6 +355,21 @@ Public Class BackupRestoreForm
         Catch ex As Exception
             Return False
         End Try
+    End Function
+
+    ''' <summary>
+    ''' Under Mono every managed program's process is named after Mono itself; the program's
+    ''' assembly is one of the process's modules. A process whose modules cannot be read does not
+    ''' run it.
+    ''' </summary>
+    Private Function RunsModule(ByVal proc As System.Diagnostics.Process, ByVal moduleName As String) As Boolean
+        Try
+            For Each m As System.Diagnostics.ProcessModule In proc.Modules
+                If m.ModuleName = moduleName Then Return True
+            Next
+        Catch ex As Exception
+        End Try
+        Return False
     End Function
 
     ''' <summary>
@@ -386,8 +402,17 @@ Public Class BackupRestoreForm
         End Try
     End Function
 
+    ''' <summary>
+    ''' Mono's ServiceController has no service list (NotImplementedException): there no service
+    ''' counts as installed.
+    ''' </summary>
     Private Function IsServiceExisted() As Boolean
-        Dim sc() As ServiceProcess.ServiceController = ServiceProcess.ServiceController.GetServices()
+        Dim sc() As ServiceProcess.ServiceController
+        Try
+            sc = ServiceProcess.ServiceController.GetServices()
+        Catch ex As NotImplementedException
+            Return False
+        End Try
         For Each ctrl As ServiceProcess.ServiceController In sc
             If ctrl.ServiceName = "PR-MMM Service" Then Return True
         Next
