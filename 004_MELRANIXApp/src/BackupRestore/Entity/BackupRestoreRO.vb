@@ -12,7 +12,7 @@ Namespace BackupRestore.Entity
     Public Shared ReadOnly FN_BACKUP_NAME As String = "backup_name"
 
     Public Sub New()
-        m_TableName = "backup_restore"
+        m_TableName = "backup_list"
         SetPrimaryKey(FN_BACKUP_NAME)
     End Sub
 
