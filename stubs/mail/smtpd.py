@@ -1,16 +1,21 @@
 # Stands in for the SMTP server of the program's sending: Debian's python3-aiosmtpd on 127.0.0.1, storing
-# every message it receives in the Maildir that dovecot serves over POP3 (mail.sh starts it).
-import mailbox, sys, time
+# every message it receives in the Maildir of each recipient's mailbox (the local part: optout@..., bounce@...;
+# any other goes to melranix), which dovecot serves over POP3 (mail.sh starts it).
+import mailbox, os, sys, time
 from aiosmtpd.controller import Controller
 from aiosmtpd.smtp import AuthResult
 
 
 class MaildirHandler:
     def __init__(self, path):
-        self.box = mailbox.Maildir(path, create=True)
+        self.path = path
 
     async def handle_DATA(self, server, session, envelope):
-        self.box.add(envelope.original_content)
+        for rcpt in envelope.rcpt_tos:
+            user = rcpt.split('@')[0].lower()
+            if not os.path.isdir(os.path.join(self.path, user)):
+                user = 'melranix'
+            mailbox.Maildir(os.path.join(self.path, user)).add(envelope.original_content)
         return '250 OK'
 
 
