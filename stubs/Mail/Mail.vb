@@ -114,8 +114,10 @@ Namespace Lesnikowski.Mail
                 Return If(part Is Nothing, Nothing, New MimeData(part))
             End Get
         End Property
+        ''' <summary>The HTML body; a message without one gives its text body converted to HTML.</summary>
         Public ReadOnly Property HtmlDataString() As String Implements ISimpleMailMessage.HtmlDataString
             Get
+                If MimeMessage.HtmlBody Is Nothing AndAlso MimeMessage.TextBody IsNot Nothing Then Return New MimeKit.Text.TextToHtml().Convert(MimeMessage.TextBody)
                 Return MimeMessage.HtmlBody
             End Get
         End Property
