@@ -27,8 +27,8 @@ Public Class MailServers
         End Using
     End Sub
 
-    Public Function Count(ByVal mailbox As String) As Integer
-        Return Directory.GetFiles(Path.Combine(Folder, "mail", mailbox, "new")).Length + Directory.GetFiles(Path.Combine(Folder, "mail", mailbox, "cur")).Length
+    Public Function Messages(ByVal mailbox As String) As String()
+        Return Directory.GetFiles(Path.Combine(Folder, "mail", mailbox, "new")).Concat(Directory.GetFiles(Path.Combine(Folder, "mail", mailbox, "cur"))).ToArray()
     End Function
 
     Private Sub Run(ByVal action As String)
@@ -55,6 +55,9 @@ Public Class WinSerOptOutTests
 
     Public Sub New(ByVal mail As MailServers)
         m_Mail = mail
+        For Each message As String In mail.Messages("optout").Concat(mail.Messages("bounce"))
+            File.Delete(message)
+        Next
         File.Delete(Path.Combine(TestHost.Root, "PR-MMM.dbm"))
         For Each folder As String In New String() {"OptOut", "OptOut_Undetermine", "Bounce_Undetermine"}
             If Directory.Exists(Path.Combine(TestHost.Root, folder)) Then Directory.Delete(Path.Combine(TestHost.Root, folder), True)
@@ -122,7 +125,7 @@ Public Class WinSerOptOutTests
         Dim undetermined As DataTable = Rows(New OptOutUndetermineListRO, "")
         Assert.Equal("Hello", undetermined.Rows.Cast(Of DataRow).Single()("email_subject"))
         Assert.True(File.Exists(Path.Combine(TestHost.Root, "OptOut_Undetermine", undetermined.Rows(0)("email_id") & ".eml")))
-        Assert.Equal(0, m_Mail.Count("optout"))
+        Assert.Empty(m_Mail.Messages("optout"))
     End Sub
 
     <Theory>
@@ -141,6 +144,6 @@ Public Class WinSerOptOutTests
         Assert.Equal(3, CInt(Rows(New BounceListRO, " WHERE email = ?", "dead@example.com").Rows(0)("count_hard_bounce")))
         Assert.Equal(2, Rows(New BounceUndetermineListRO, "").Rows.Count)
         Assert.Equal(2, Directory.GetFiles(Path.Combine(TestHost.Root, "Bounce_Undetermine"), "*.eml").Length)
-        Assert.Equal(0, m_Mail.Count("bounce"))
+        Assert.Empty(m_Mail.Messages("bounce"))
     End Sub
 End Class
