@@ -15,7 +15,6 @@ Namespace Common.Mail
         Protected m_User As String
         Protected m_Pass As String
         Protected m_WaitBeforeReceive As Boolean
-        Protected Const ProductInformation As String = "QMailClient.POP3Client Library 0.9.3"
 
         Private m_Client As TcpClient
         Private m_Reader As StreamReader
