@@ -216,6 +216,7 @@ Partial Public Class ImportFileForm
                 End If
 
                 LoadColumnNameToDropdownList(headerRO)
+                BuildPreviewGridStyle(m_objForm.m_CampaignDtlHeaderRO)
                 dgPreview.DataSource = iTO.ToDataTable()
                 InvisibleColumns(dgPreview.DataSource)
             End If

@@ -15,6 +15,12 @@ Public Class OptOutHandler
     Public Function FindByPrimaryKey(ByVal criteria As Entity.OptOutRO) As Entity.OptOutRO
         Return Me.m_Dao.FindByPrimaryKey(criteria)
     End Function
+    ''' <summary>Every opted-out address, in address order.</summary>
+    Public Function FindAll() As Entity.OptOutTO
+        Dim result As New Entity.OptOutTO
+        m_Dao.SelectData(result, "", Entity.OptOutRO.FN_EMAIL)
+        Return result
+    End Function
     Public Function Save(ByVal record As Entity.OptOutUndetermineListRO) As Boolean
         m_Dao.Save(record)
         Return True
