@@ -141,7 +141,7 @@ Public Class ImportExportTests
             Assert.Equal("", Press(import, "CmdPreview"))
             Assert.Equal(4, CType(Part(Of DataGrid)(import, "dgPreview").DataSource, DataTable).Rows.Count)
             MapColumns(import, "Email", "Name")
-            Assert.Contains(Counts(2, 1, 0), Press(import, "CmdImportFileOK"))
+            Assert.Equal(Counts(2, 1, 0), Press(import, "CmdImportFileOK").Trim())
             WaitFor(Function() main.Enabled)
             Assert.True(import.IsDisposed, "import window left open")
             Assert.Equal("ann@example.com,cy@example.com", Emails(main))
@@ -160,7 +160,7 @@ Public Class ImportExportTests
             Part(Of RadioButton)(import, "RadAppendIgnoreDup").PerformClick()
             Assert.Equal("", Press(import, "CmdPreview"))
             MapColumns(import, "Email", "Name")
-            Assert.Contains(Counts(1, 1, 1), Press(import, "CmdImportFileOK"))
+            Assert.Equal(Counts(1, 1, 1), Press(import, "CmdImportFileOK").Trim())
             WaitFor(Function() main.Enabled)
             Assert.Equal("ann@example.com,cy@example.com,dee@example.com", Emails(main))
             Assert.Equal("Dyes", main.dtEmail.Rows(2)(CampaignDtlImportRO.FN_CUSTOM_1))
@@ -169,6 +169,149 @@ Public Class ImportExportTests
             Dim log As String = String.Concat(Directory.GetFiles(Path.Combine(TestHost.Root, "Log"), "ImportError*.csv").Select(Function(f) File.ReadAllText(f)))
             Assert.Contains("'ANN@example.com', Duplicate Email Address", log)
             Assert.Contains("'eve@', Invalid Email Format", log)
+        Finally
+            ExitProgram(main)
+        End Try
+    End Sub
+    ''' <summary>A campaign with its mail list, every address subscribed.</summary>
+    Private Shared Sub AddCampaign(ByVal id As String, ByVal ParamArray emails() As String)
+        Dim root As String = TestHost.Root
+        Dim handler As New CampaignHandler(NewSession())
+        Try
+            handler.Save(New CampaignRO With {.FLD_CAMPAIGN_ID = id, .FLD_CAMPAIGN_NAME = id, .FLD_CREATE_DTTM = Date.Now})
+            handler.CreateMailListTable(handler.GetMialListTableName(id))
+            For Each email As String In emails
+                handler.Save(New CampaignDtlRO With {.TableName = handler.GetMialListTableName(id), .FLD_EMAIL = email, .FLD_LIST_TYPE = "1", .FLD_SUBSCRIBE = "1", .FLD_STATUS = "1", .FLD_DEAD_EMAIL = "0"})
+            Next
+        Finally
+            handler.Remove()
+        End Try
+    End Sub
+
+    ''' <summary>The subscribe flag of the address in the campaign's mail list.</summary>
+    Private Shared Function Subscribed(ByVal id As String, ByVal email As String) As String
+        Dim handler As New CampaignHandler(NewSession())
+        ' The detail read takes the connection of a transaction.
+        Dim tran As Infrastructure.Application.AppTransaction = handler.Transaction
+        tran.BeginTrans()
+        handler.Transaction = tran
+        Try
+            Return handler.FindDtlByField(New CampaignDtlRO With {.TableName = handler.GetMialListTableName(id), .FLD_EMAIL = email})(0).FLD_SUBSCRIBE
+        Finally
+            tran.CommitTrans()
+            handler.Remove()
+        End Try
+    End Function
+
+    <Fact>
+    Public Sub OptOutImportUnsubscribesTheAddressInEveryCampaign()
+        Dim first As String = "O" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim second As String = "O" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        AddCampaign(first, "zed@example.com", "amy@example.com")
+        AddCampaign(second, "zed@example.com")
+        Dim csv As String = Path.Combine(TestHost.Root, "unsubscribe.csv")
+        File.WriteAllText(csv, "Email" & vbCrLf & "zed@example.com" & vbCrLf & "no-at-sign" & vbCrLf & "ZED@example.com" & vbCrLf)
+        Dim main As MainForm = OpenMainWindow()
+        Try
+            Dim import As Form = OpenFrom(main, "MenuImportOptOut")
+            Assert.True(Part(Of CheckBox)(import, "ChkSynAllMailList").Checked)
+            Part(Of RadioButton)(import, "RadCSV").PerformClick()
+            Part(Of TextBox)(import, "TxtFilePath").Text = csv
+            Assert.Equal(Counts(1, 1, 1), Press(import, "CmdOptOut").Trim())
+            WaitFor(Function() main.Enabled)
+            Dim handler As New OptOutHandler(NewSession())
+            Try
+                Assert.True(handler.KeyExist(New OptOutRO With {.FLD_EMAIL = "zed@example.com"}))
+                Assert.False(handler.KeyExist(New OptOutRO With {.FLD_EMAIL = "no-at-sign"}))
+            Finally
+                handler.Remove()
+            End Try
+            Assert.Equal("0", Subscribed(first, "zed@example.com"))
+            Assert.Equal("0", Subscribed(second, "zed@example.com"))
+            Assert.Equal("1", Subscribed(first, "amy@example.com"))
+        Finally
+            ExitProgram(main)
+        End Try
+    End Sub
+
+    ''' <summary>Opens the export window from the menu, chooses the format and the file and presses Export.</summary>
+    Private Shared Function Export(ByVal main As MainForm, ByVal menu As String, ByVal format As String, ByVal file As String, Optional ByVal delimiter As String = "") As String
+        Dim window As Form = OpenFrom(main, menu)
+        Part(Of RadioButton)(window, format).PerformClick()
+        Part(Of TextBox)(window, "TxtDelimiter").Text = delimiter
+        Part(Of TextBox)(window, "TxtFilePath").Text = file
+        Dim shown As String = Press(window, "CmdExportFileOK")
+        WaitFor(Function() main.Enabled)
+        Assert.True(window.IsDisposed, "export window left open")
+        Return shown
+    End Function
+
+    <Fact>
+    Public Sub ExportsWriteTheListTheTemplateAndTheOptOutList()
+        Dim root As String = TestHost.Root
+        Dim opted As String = "olga" & Guid.NewGuid().ToString("N").Substring(0, 6) & "@example.com"
+        Dim handler As New OptOutHandler(NewSession())
+        Try
+            Dim optOut As New OptOutTO
+            optOut.AddRecord(New OptOutRO With {.FLD_EMAIL = opted, .FLD_OPT_OUT_TYPE = "1", .FLD_LAST_MODIFY_DTTM = Date.Now})
+            handler.SaveDetail(optOut)
+        Finally
+            handler.Remove()
+        End Try
+        Dim done As String = MessageText.GetString("47", CultureInfo.GetCultureInfo("en-US"))
+        Dim folder As String = Path.Combine(TestHost.Root, "exports")
+        Directory.CreateDirectory(folder)
+        Dim main As MainForm = OpenMainWindow()
+        Try
+            For Each email As String In {"pat@example.com", "quin@example.com"}
+                Dim row As DataRow = main.dtEmail.NewRow()
+                row(CampaignDtlImportRO.FN_EMAIL) = email
+                row(CampaignDtlImportRO.FN_USER_NAME) = email.Split("@"c)(0)
+                main.dtEmail.Rows.Add(row)
+            Next
+
+            Assert.Equal(done, Export(main, "MenuExportMail", "RadCSV", Path.Combine(folder, "list.csv")).Trim())
+            Dim lines() As String = File.ReadAllLines(Path.Combine(folder, "list.csv"))
+            Assert.Equal(3, lines.Length)
+            Assert.Contains("""pat@example.com""", lines(1))
+            Assert.StartsWith("""Y""", lines(1))
+
+            Assert.Equal(done, Export(main, "MenuExportMail", "RadExcel", Path.Combine(folder, "list.xls")).Trim())
+            Dim sheet() As String = ReadXls(Path.Combine(folder, "list.xls"), "_")
+            Assert.Equal(3, sheet.Length)
+            Assert.Contains("quin@example.com,quin", sheet(2))
+
+            Assert.Equal(done, Export(main, "MenuExportMailTemp", "RadTAB", Path.Combine(folder, "template.txt")).Trim())
+            lines = File.ReadAllLines(Path.Combine(folder, "template.txt"))
+            Assert.Equal(1, lines.Length)
+            Assert.Contains(vbTab, lines(0))
+
+            Assert.Equal(done, Export(main, "MenuExportOptOut", "RadDelim", Path.Combine(folder, "optout.txt"), ";").Trim())
+            Assert.Contains(opted, File.ReadAllLines(Path.Combine(folder, "optout.txt")))
+
+            Assert.Equal(done, Export(main, "MenuExportOptOutTemp", "RadExcel", Path.Combine(folder, "optout-template.xls")).Trim())
+            Assert.Equal(1, ReadXls(Path.Combine(folder, "optout-template.xls"), "_").Length)
+        Finally
+            ExitProgram(main)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TrialCopyOffersNoExport()
+        Dim session As MELRANIXSession = NewSession()
+        session.IsValidated = True
+        session.IsTrailVersion = True
+        Dim main As MainForm = OpenMainWindow(session)
+        Try
+            For Each menu As String In {"MenuExportMail", "MenuExportMailTemp", "MenuExportOptOut", "MenuExportOptOutTemp"}
+                Assert.False(Part(Of MenuItem)(main, menu).Enabled, menu)
+            Next
+            Dim toolbar As ToolBar = Part(Of ToolBar)(main, "ToolBar1")
+            For Each index As Integer In {10, 11}
+                GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(toolbar, New Object() {New ToolBarButtonClickEventArgs(toolbar.Buttons(index))})
+                Assert.Null(OpenForm("ExportFileForm"))
+            Next
+            Assert.True(main.Enabled)
         Finally
             ExitProgram(main)
         End Try
