@@ -81,7 +81,9 @@ Public Class ADOConnectionDao
                     If String.Compare(reader.Name, sheet, True) = 0 Then
                         While reader.Read()
                             Dim values(reader.FieldCount - 1) As Object
-                            reader.GetValues(values)
+                            For i As Integer = 0 To values.Length - 1
+                                values(i) = reader.GetValue(i)
+                            Next
                             rows.Add(values)
                         End While
                         Exit Do
