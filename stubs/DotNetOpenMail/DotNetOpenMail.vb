@@ -100,13 +100,13 @@ Namespace DotNetOpenMail
             Dim part As New MimePart(MimeKit.ContentType.Parse(ContentType))
             part.Content = New MimeContent(New System.IO.MemoryStream(System.IO.File.ReadAllBytes(m_File.FullName)))
             part.ContentTransferEncoding = ContentEncoding.Base64
-            part.FileName = m_File.Name
             If m_ContentId Is Nothing Then
                 part.ContentDisposition = New ContentDisposition(ContentDisposition.Attachment)
             Else
                 part.ContentDisposition = New ContentDisposition(ContentDisposition.Inline)
                 part.ContentId = m_ContentId
             End If
+            part.FileName = m_File.Name
             Return part
         End Function
     End Class
@@ -124,6 +124,7 @@ Namespace DotNetOpenMail
     Public Class EmailMessage
         Public FromAddress As EmailAddress
         Public HeaderCharSet As System.Text.Encoding = System.Text.Encoding.UTF8
+        ' MimeKit chooses how each header is encoded; the setting is kept for the callers.
         Public HeaderEncoding As EncodingType = EncodingType.QuotedPrintable
         Public Subject As String
         Public ReadOnly ToAddresses As New EmailAddressCollection
