@@ -10,11 +10,8 @@ Public Class MailServerConfigHandlerTests
         Dim handler As New MailServerConfigHandler(session)
         Dim row As New MailServerConfigRO
         row.FLD_SERVER_TYPE = "SMTP"
-        Dim stored As MailServerConfigRO = handler.FindByPK(row)
-        If stored IsNot Nothing Then
-            row = stored
-            row.Modify()
-        End If
+        row = handler.FindByPK(row)
+        row.Modify()
         row.FLD_SETTING_1 = "127.0.0.1" : row.FLD_SETTING_10 = ""
         row.FLD_SETTING_2 = "smtpuser" : row.FLD_SETTING_3 = "smtppwd" : row.FLD_SETTING_33 = "0"
         row.FLD_SETTING_4 = "127.0.0.1" : row.FLD_SETTING_5 = "bounce" : row.FLD_SETTING_6 = "bpwd" : row.FLD_SETTING_11 = "1110"
