@@ -27,10 +27,13 @@ Public Class CampaignHandlerTests
         handler.Remove()
     End Sub
 
+    ''' <summary>The contact rows as 006's MainForm loads them: the campaign by its key, then its mail list.</summary>
     Private Shared Function MailList(ByVal session As Infrastructure.Application.AppSession, ByVal id As String) As CampaignDtlTO
         Dim handler As New CampaignHandler(session)
+        Dim key As New CampaignRO
+        key.FLD_CAMPAIGN_ID = id
         Dim criteria As New CampaignDtlRO
-        criteria.TableName = handler.GetTableName(id)
+        criteria.TableName = handler.GetTableName(handler.FindByPK(key).FLD_CAMPAIGN_ID)
         criteria.FLD_LIST_TYPE = "1"
         Dim result As CampaignDtlTO = handler.FindDtlByField(criteria)
         handler.Remove()
