@@ -145,7 +145,7 @@ Namespace DotNetOpenMail
         End Sub
 
         ''' <summary>The message in MIME form: mixed(alternative-or-related body, attachments).</summary>
-        Public Function ToMimeMessage() As MimeMessage
+        Friend Function ToMimeMessage() As MimeMessage
             Dim message As New MimeMessage()
             message.From.Add(FromAddress.Mailbox)
             For Each a As EmailAddress In ToAddresses

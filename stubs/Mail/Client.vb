@@ -96,7 +96,6 @@ Namespace Lesnikowski.Client
         Public User As String
         Public Password As String
         Private m_Host As String
-        Private m_Port As Integer = 25
         Private m_StartTls As Boolean
 
         Public Sub New()
@@ -105,10 +104,6 @@ Namespace Lesnikowski.Client
 
         Public Sub Connect(ByVal host As String)
             m_Host = host
-        End Sub
-        Public Sub Connect(ByVal host As String, ByVal port As Integer)
-            m_Host = host
-            m_Port = port
         End Sub
         Public Sub Ehlo(ByVal type As HeloType, ByVal name As String)
             m_Client.LocalDomain = name
@@ -129,7 +124,7 @@ Namespace Lesnikowski.Client
         End Sub
         Private Sub Open()
             If m_Client.IsConnected Then Return
-            Run(Sub() m_Client.Connect(m_Host, m_Port, If(m_StartTls, SecureSocketOptions.StartTls, SecureSocketOptions.None)))
+            Run(Sub() m_Client.Connect(m_Host, 25, If(m_StartTls, SecureSocketOptions.StartTls, SecureSocketOptions.None)))
         End Sub
     End Class
 

@@ -180,9 +180,6 @@ Namespace Lesnikowski.Mail
                 Throw New MailException(ex.Message, ex)
             End Try
         End Function
-        Public Function CreateFromEml(ByVal eml As String) As ISimpleMailMessage
-            Return CreateFromEml(System.Text.Encoding.UTF8.GetBytes(eml))
-        End Function
     End Class
 
 End Namespace

@@ -15,7 +15,6 @@ Namespace mshtml
 
     Public Interface IHTMLElementCollection
         Inherits IEnumerable
-        ReadOnly Property length() As Integer
         Function item(Optional ByVal name As Object = Nothing, Optional ByVal index As Object = Nothing) As Object
     End Interface
 
@@ -75,11 +74,6 @@ Namespace mshtml
                 m_Items.Add(New HTMLElement(n))
             Next
         End Sub
-        Public ReadOnly Property length() As Integer Implements IHTMLElementCollection.length
-            Get
-                Return m_Items.Count
-            End Get
-        End Property
         ''' <summary>By position when name is a number.</summary>
         Public Function item(Optional ByVal name As Object = Nothing, Optional ByVal index As Object = Nothing) As Object Implements IHTMLElementCollection.item
             Dim i As Integer = CInt(If(name, 0))

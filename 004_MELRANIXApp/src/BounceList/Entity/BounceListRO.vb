@@ -25,11 +25,5 @@ Namespace BounceList.Entity
         m_TableName = "bounce_list"
         SetPrimaryKey(FN_EMAIL)
     End Sub
-    Public Shadows ReadOnly Property Clone() As BounceListRO
-        Get
-            Return CType(MyBase.Clone, BounceListRO)
-        End Get
-    End Property
-
 End Class
 End Namespace

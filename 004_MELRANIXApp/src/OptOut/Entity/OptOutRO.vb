@@ -10,7 +10,6 @@ Namespace OptOut.Entity
     Public FLD_OPT_OUT_TYPE As String
 
     Public Shared ReadOnly FN_EMAIL As String = "email"
-    Public Shared ReadOnly FN_OPT_OUT_TYPE As String = "opt_out_type"
 
     Public Sub New()
         m_TableName = "opt_out_list"
