@@ -28,10 +28,14 @@ Namespace Lesnikowski.Client
                 Throw New ServerException(ex.Message, ex)
             End Try
         End Sub
-        ''' <summary>The mail servers here are this machine's own, with a self-signed certificate.</summary>
-        Friend Function AcceptLocal(ByVal sender As Object, ByVal cert As Security.Cryptography.X509Certificates.X509Certificate, _
-                ByVal chain As Security.Cryptography.X509Certificates.X509Chain, ByVal errors As Net.Security.SslPolicyErrors) As Boolean
-            Return True
+        ''' <summary>
+        ''' A valid certificate, or any certificate of a server on this machine (loopback), whose certificate
+        ''' is self-signed.
+        ''' </summary>
+        Friend Function Trust(ByVal host As String, ByVal errors As Net.Security.SslPolicyErrors) As Boolean
+            Dim ip As Net.IPAddress = Nothing
+            Return errors = Net.Security.SslPolicyErrors.None OrElse String.Compare(host, "localhost", True) = 0 _
+                OrElse (Net.IPAddress.TryParse(host, ip) AndAlso Net.IPAddress.IsLoopback(ip))
         End Function
     End Module
 
@@ -42,11 +46,8 @@ Namespace Lesnikowski.Client
         Public Password As String
         Private m_Count As Integer
 
-        Public Sub New()
-            m_Client.ServerCertificateValidationCallback = AddressOf AcceptLocal
-        End Sub
-
         Public Sub ConnectSSL(ByVal host As String)
+            m_Client.ServerCertificateValidationCallback = Function(sender, cert, chain, errors) Trust(host, errors)
             Run(Sub() m_Client.Connect(host, 995, SecureSocketOptions.SslOnConnect))
         End Sub
         Public Sub Login()
@@ -98,12 +99,9 @@ Namespace Lesnikowski.Client
         Private m_Host As String
         Private m_StartTls As Boolean
 
-        Public Sub New()
-            m_Client.ServerCertificateValidationCallback = AddressOf AcceptLocal
-        End Sub
-
         Public Sub Connect(ByVal host As String)
             m_Host = host
+            m_Client.ServerCertificateValidationCallback = Function(sender, cert, chain, errors) Trust(host, errors)
         End Sub
         Public Sub Ehlo(ByVal type As HeloType, ByVal name As String)
             m_Client.LocalDomain = name
