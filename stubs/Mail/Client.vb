@@ -47,8 +47,15 @@ Namespace Lesnikowski.Client
         Private m_Count As Integer
 
         Public Sub ConnectSSL(ByVal host As String)
+            ConnectSSL(host, 995)
+        End Sub
+        Public Sub ConnectSSL(ByVal host As String, ByVal port As Integer)
             m_Client.ServerCertificateValidationCallback = Function(sender, cert, chain, errors) Trust(host, errors)
-            Run(Sub() m_Client.Connect(host, 995, SecureSocketOptions.SslOnConnect))
+            Run(Sub() m_Client.Connect(host, port, SecureSocketOptions.SslOnConnect))
+        End Sub
+        ''' <summary>Plain POP3 (no TLS) to host:port.</summary>
+        Public Sub Connect(ByVal host As String, ByVal port As Integer)
+            Run(Sub() m_Client.Connect(host, port, SecureSocketOptions.None))
         End Sub
         Public Sub Login()
             Run(Sub() m_Client.Authenticate(User, Password))
@@ -97,11 +104,16 @@ Namespace Lesnikowski.Client
         Public User As String
         Public Password As String
         Private m_Host As String
+        Private m_Port As Integer = 25
         Private m_StartTls As Boolean
 
         Public Sub Connect(ByVal host As String)
             m_Host = host
             m_Client.ServerCertificateValidationCallback = Function(sender, cert, chain, errors) Trust(host, errors)
+        End Sub
+        Public Sub Connect(ByVal host As String, ByVal port As Integer)
+            Connect(host)
+            m_Port = port
         End Sub
         Public Sub Ehlo(ByVal type As HeloType, ByVal name As String)
             m_Client.LocalDomain = name
@@ -122,7 +134,7 @@ Namespace Lesnikowski.Client
         End Sub
         Private Sub Open()
             If m_Client.IsConnected Then Return
-            Run(Sub() m_Client.Connect(m_Host, 25, If(m_StartTls, SecureSocketOptions.StartTls, SecureSocketOptions.None)))
+            Run(Sub() m_Client.Connect(m_Host, m_Port, If(m_StartTls, SecureSocketOptions.StartTls, SecureSocketOptions.None)))
         End Sub
     End Class
 

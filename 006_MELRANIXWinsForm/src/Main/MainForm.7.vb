@@ -9,6 +9,8 @@ Imports MELRANIX.App.Campaign.Entity
 Imports MELRANIX.WinsForm.Common.Message
 Imports Infrastructure.GUI
 Imports Infrastructure.Web.UI
+Imports MenuItem = System.Windows.Forms.MenuItem
+Imports UIUtility = Infrastructure.GUI.UIUtility
 Imports MELRANIX.WinsForm.Base
 Imports Infrastructure.Application
 Imports MELRANIX.WinsForm.Common.IO
@@ -356,10 +358,23 @@ Namespace Main
             Dim frmMailServerConfig As New MailServerConfig(MELRANIXSession)
             frmMailServerConfig.TabMailServerConfig.SelectedIndex = intPageIndex
             frmMailServerConfig.ShowDialog()
+            ' The mailbox service reads the bounce and opt-out mailboxes: a change to them restarts it.
+            If frmMailServerConfig.m_ServiceSettingChanged Then
+                Dim msgList As New MessageList
+                Try
+                    If Not (StopService(msgList) AndAlso StartService(msgList)) Then MessageHelper.ShowMsg(ScreenMessage.ScreenMessageType.Error, msgList)
+                Catch ex As Exception
+                    MessageHelper.ShowExceptionWithLog(ex, Me.Name, ex.Message)
+                End Try
+            End If
         End Sub
 
         Private Sub MenuPOP3Management_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuPOP3Management.Click
             OpenMailConfigTabPage(1)
+        End Sub
+
+        Private Sub MenuSMTPConfigure_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuSMTPConfigure.Click
+            OpenMailConfigTabPage(0)
         End Sub
 
         Private Sub MenuResetSentToNotSend_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuResetAllToNotSent.Click
@@ -406,7 +421,7 @@ Namespace Main
         ''' <summary>
         ''' Closing is cancelled unless m_DirectExit is set or ExitApplication returns True.
         ''' </summary>
-        Private Sub MainForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+        Private Sub MainForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
             If Not m_DirectExit Then
                 e.Cancel = True
                 If ExitApplication() Then
@@ -548,7 +563,7 @@ Namespace Main
             End If
         End Sub
 
-        Private Sub MainForm_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        Private Sub MainForm_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.SizeChanged
             If Me.WindowState = FormWindowState.Minimized Then
                 HideToTray()
             End If
@@ -623,7 +638,7 @@ Namespace Main
             End If
         End Sub
 
-        Private Sub MainForm_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+        Private Sub MainForm_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyUp
             ShowKeyStatus()
         End Sub
 

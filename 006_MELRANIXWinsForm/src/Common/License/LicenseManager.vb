@@ -494,19 +494,32 @@ Namespace Common.License
 
         Private Shared Function GetOnlineValidationAdapter() As OnlineValidationWS.OnlineValidationWS
             Dim validationService As OnlineValidationWS.OnlineValidationWS = New OnlineValidationWS.OnlineValidationWS
+
+            validationService.Url = "http://" + GetOnlineServerAddress() + "/OnlineValidation/OnlineValidationWS.asmx"
+
+
+            Return validationService
+        End Function
+
+        ''' <summary>
+        ''' Read once, before the first web-service call: under Mono that call swaps the
+        ''' configuration system, and the program's appSettings are no longer seen after it.
+        ''' </summary>
+        Private Shared ReadOnly m_OnlineServerSetting As String = Formatter.ReplaceNullString(ConfigManager.GetConfig("ONLINE_VALIDATION_SERVER"))
+
+        ''' <summary>
+        ''' The licence server's host (and port) comes from the setting ONLINE_VALIDATION_SERVER;
+        ''' none given means localhost.
+        ''' </summary>
+        Public Shared Function GetOnlineServerAddress() As String
             Dim onlineServerAddress As String
 
-            onlineServerAddress = "support.vendor.example"
+            onlineServerAddress = m_OnlineServerSetting
 
             If String.Compare(onlineServerAddress, "") = 0 Then
                 onlineServerAddress = "localhost"
             End If
-
-
-            validationService.Url = "http://" + onlineServerAddress + "/OnlineValidation/OnlineValidationWS.asmx"
-
-
-            Return validationService
+            Return onlineServerAddress
         End Function
 
 
