@@ -25,26 +25,20 @@ Public Class BounceListDao
     End Function
 
     Public Function FindDtlByField(ByVal criteria As Entity.BounceListRO, ByVal orderBy As String) As Entity.BounceListTO
-        Dim dtObj As Entity.BounceListTO = New Entity.BounceListTO()
-        If Me.SelectData(dtObj, criteria, orderBy) Then
-            Return dtObj
-        Else
-            Return Nothing
-        End If
+        Return Fill(New Entity.BounceListTO(), criteria, orderBy)
     End Function
 
     Public Function FindBounceExcludeDtlByField(ByVal criteria As Entity.BounceExcludeListRO) As Entity.BounceExcludeListTO
-        Dim dtObj As Entity.BounceExcludeListTO = New Entity.BounceExcludeListTO()
-        If Me.SelectData(dtObj, criteria, Entity.BounceExcludeListRO.FN_EMAIL) Then
-            Return dtObj
-        Else
-            Return Nothing
-        End If
+        Return Fill(New Entity.BounceExcludeListTO(), criteria, Entity.BounceExcludeListRO.FN_EMAIL)
     End Function
 
     Public Function FindBounceUndetermineDtlByField(ByVal criteria As Entity.BounceUndetermineListRO) As Entity.BounceUndetermineListTO
-        Dim dtObj As Entity.BounceUndetermineListTO = New Entity.BounceUndetermineListTO()
-        If Me.SelectData(dtObj, criteria, Entity.BounceUndetermineListRO.FN_EMAIL_ID) Then
+        Return Fill(New Entity.BounceUndetermineListTO(), criteria, Entity.BounceUndetermineListRO.FN_EMAIL_ID)
+    End Function
+
+    ''' <summary>The rows whose fields equal the criteria's set fields, into the given table object.</summary>
+    Private Function Fill(ByVal dtObj As Infrastructure.Data.TableObject, ByVal criteria As Infrastructure.Data.RecordObject, ByVal orderBy As String) As Infrastructure.Data.TableObject
+        If Me.SelectData(dtObj, criteria, orderBy) Then
             Return dtObj
         Else
             Return Nothing
