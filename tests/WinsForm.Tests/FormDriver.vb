@@ -32,9 +32,10 @@ Public Module FormDriver
 
     ''' <summary>
     ''' Runs the action; every message box it opens is answered with the given button. Returns the
-    ''' texts of those boxes, one a line (another dialog gives its type name in brackets).
+    ''' texts of those boxes, one a line (another dialog gives its type name in brackets). A dialog
+    ''' of the type keepOpen is the one under test: it is left to the test.
     ''' </summary>
-    Public Function Answering(ByVal answer As DialogResult, ByVal action As Action) As String
+    Public Function Answering(ByVal answer As DialogResult, ByVal action As Action, Optional ByVal keepOpen As Type = Nothing) As String
         Dim texts As New Text.StringBuilder
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick, Sub()
@@ -43,7 +44,7 @@ Public Module FormDriver
                                            Dim text As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
                                            texts.AppendLine(CStr(text.GetValue(f)))
                                            f.DialogResult = answer
-                                       ElseIf f.Modal AndAlso f.Visible Then
+                                       ElseIf f.Modal AndAlso f.Visible AndAlso f.GetType() IsNot keepOpen Then
                                            ' Any other dialog is unexpected: it is named and closed
                                            ' rather than left to block the test.
                                            texts.AppendLine("[" & f.GetType().Name & "]")

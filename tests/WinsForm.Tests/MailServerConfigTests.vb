@@ -52,7 +52,7 @@ Public Class MailServerConfigTests
         timer.Start()
         Dim shown As String
         Try
-            shown = Answering(DialogResult.OK, open)
+            shown = Answering(DialogResult.OK, open, GetType(MailServerConfig))
         Finally
             timer.Dispose()
         End Try
