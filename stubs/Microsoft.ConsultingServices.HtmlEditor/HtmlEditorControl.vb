@@ -1,7 +1,7 @@
 ' Stand-in for Microsoft.ConsultingServices.HtmlEditor.HtmlEditorControl (an MSHTML-based HTML editor control):
 ' a plain editor over the HTML source, a multiline TextBox inside a UserControl, with the members 006 calls.
 ' BodyHtml is the source text; SelectedHtml / SelectedText insert at the caret, replacing the selection
-' (SelectedText as text, that is with &, < and > escaped); InnerText is the text without tags.
+' (SelectedText as text, that is with &, < and > escaped); InnerText is the text without tags (a line per break or paragraph).
 Imports System.Text.RegularExpressions
 Imports System.Windows.Forms
 
@@ -168,7 +168,9 @@ Namespace Microsoft.ConsultingServices.HtmlEditor
         End Function
 
         Private Shared Function ToText(ByVal html As String) As String
-            Return System.Net.WebUtility.HtmlDecode(Regex.Replace(html, "<[^>]*>", ""))
+            ' A line break and the end of a paragraph, division, list item or table row become a new line.
+            Dim lines As String = Regex.Replace(html, "<br\s*/?>|</(p|div|li|tr|h[1-6])\s*>", vbCrLf, RegexOptions.IgnoreCase)
+            Return System.Net.WebUtility.HtmlDecode(Regex.Replace(lines, "<[^>]*>", ""))
         End Function
 
     End Class

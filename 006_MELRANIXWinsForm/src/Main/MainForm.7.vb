@@ -636,14 +636,6 @@ Namespace Main
             ShowRenameForm()
         End Sub
 
-        Private Sub ListView1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles LVAttachment.KeyDown
-            If e.KeyCode = Keys.Delete Then
-                ' Walks backwards because each Remove shrinks SelectedItems.
-                For i As Integer = LVAttachment.SelectedItems.Count - 1 To 0 Step -1
-                    LVAttachment.SelectedItems.Item(i).Remove()
-                Next
-            End If
-        End Sub
         Private Sub AddAttachment(ByVal filePath As String)
             Dim lviListViewItem As New ListViewItem
             Dim fileUtility As New FileSystemUtility

@@ -279,17 +279,6 @@ Namespace Main
             MELRANIXEmailHandler.AttachmentIgnore = 0
         End Sub
 
-        Private Sub LVAttachment_DoubleClick1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LVAttachment.DoubleClick
-            Dim fs As New FileSystemUtility
-            Try
-                Me.Cursor = Cursors.WaitCursor
-                fs.DisplayFile(Me.LVAttachment.SelectedItems(0).Tag)
-                Me.Cursor = Cursors.Default
-            Catch ex As Exception
-                Me.Cursor = Cursors.Default
-            End Try
-        End Sub
-
         Private Sub LVAttachment_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles LVAttachment.KeyDown
             If e.KeyCode = Keys.Delete Then
 

@@ -58,7 +58,7 @@ Partial Class OpenHtmlForm
         '
         Me.CbxCharSet.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.CbxCharSet.Font = New System.Drawing.Font("Times New Roman", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.CbxCharSet.Items.AddRange(New Object() {"Default", "ASCII", "BIG5", "Unicode", "UTF-7", "UTF-8", "GB2312"})
+        Me.CbxCharSet.Items.AddRange(New Object() {"Default", "ASCII", "BIG5", "GB2312", "Unicode", "UTF-7", "UTF-8"})
         Me.CbxCharSet.Location = New System.Drawing.Point(344, 9)
         Me.CbxCharSet.Name = "CbxCharSet"
         Me.CbxCharSet.Size = New System.Drawing.Size(200, 23)
