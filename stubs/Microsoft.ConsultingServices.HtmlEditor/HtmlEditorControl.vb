@@ -168,8 +168,10 @@ Namespace Microsoft.ConsultingServices.HtmlEditor
         End Function
 
         Private Shared Function ToText(ByVal html As String) As String
-            ' A line break and the end of a paragraph, division, list item or table row become a new line.
-            Dim lines As String = Regex.Replace(html, "<br\s*/?>|</(p|div|li|tr|h[1-6])\s*>", vbCrLf, RegexOptions.IgnoreCase)
+            ' The body's text (of a whole page, its body's): a line break and the end of a paragraph, division,
+            ' list item or table row become one new line.
+            Dim body As Match = Regex.Match(html, "<body[^>]*>(.*)</body>", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+            Dim lines As String = Regex.Replace(If(body.Success, body.Groups(1).Value, html), "(<br\s*/?>|</(p|div|li|tr|h[1-6])\s*>)\r?\n?", vbCrLf, RegexOptions.IgnoreCase)
             Return System.Net.WebUtility.HtmlDecode(Regex.Replace(lines, "<[^>]*>", ""))
         End Function
 

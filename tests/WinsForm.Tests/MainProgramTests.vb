@@ -16,12 +16,12 @@ Public Class MainProgramTests
     Private Shared ReadOnly MenuLabel As New ResourceManager("MELRANIX.WinsForm.MenuLabel", GetType(MainForm).Assembly)
     Private Shared ReadOnly MessageText As New ResourceManager("MELRANIX.WinsForm.Message", GetType(MainForm).Assembly)
 
-    Private Shared Function NewSession() As MELRANIXSession
+    Friend Shared Function NewSession() As MELRANIXSession
         Return New MELRANIXSession("en-US", "", "", "", Nothing, Nothing, Date.Now, True, 0, "", False, False, Nothing, Nothing)
     End Function
 
     ''' <summary>The main window as the dispatcher opens it; no message box may come up.</summary>
-    Private Shared Function OpenMainWindow() As MainForm
+    Friend Shared Function OpenMainWindow() As MainForm
         Dim root As String = TestHost.Root
         Dim main As New MainForm(New DispatcherForm, NewSession())
         Assert.Equal("", Answering(DialogResult.OK, Sub() main.Show()))
@@ -29,7 +29,7 @@ Public Class MainProgramTests
     End Function
 
     ''' <summary>Leaves through File, Exit, answering Yes.</summary>
-    Private Shared Sub ExitProgram(ByVal main As MainForm)
+    Friend Shared Sub ExitProgram(ByVal main As MainForm)
         Answering(DialogResult.Yes, Sub() Part(Of MenuItem)(main, "MenuExit").PerformClick())
         WaitFor(Function() main.IsDisposed)
     End Sub
