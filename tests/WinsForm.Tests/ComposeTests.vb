@@ -25,13 +25,21 @@ Public Class ComposeTests
 
     ''' <summary>
     ''' Runs the action while a timer takes the steps in turn: each step is tried on every tick
-    ''' until it reports that it has done its part (answered a dialog, pressed a button).
+    ''' until it reports that it has done its part (answered a dialog, pressed a button). After
+    ''' 20 s every dialog still open is closed, so that the test fails instead of hanging.
     ''' </summary>
     Private Shared Sub Driving(ByVal action As Action, ByVal ParamArray steps() As Func(Of Boolean))
         Dim done As Integer = 0
+        Dim till As Date = Date.Now.AddSeconds(20)
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick, Sub()
-                                   If done < steps.Length AndAlso steps(done)() Then done += 1
+                                   If Date.Now > till Then
+                                       For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                           If f.Modal AndAlso f.Visible Then f.Close()
+                                       Next
+                                   ElseIf done < steps.Length AndAlso steps(done)() Then
+                                       done += 1
+                                   End If
                                End Sub
         timer.Start()
         Try
