@@ -78,14 +78,14 @@ Public Class ComposeTests
                End Function
     End Function
 
-    ''' <summary>Sets whether opt-out is enabled in the 'SMTP' row of the mail server settings; returns the old value.</summary>
-    Private Shared Function SetOptOut(ByVal enabled As String) As String
+    ''' <summary>Sets the opt-out switch and address in the 'SMTP' row of the mail server settings; returns the old ones.</summary>
+    Private Shared Function SetOptOut(ByVal enabled As String, ByVal address As String) As String()
         Dim handler As New MailServerConfigHandler(MainProgramTests.NewSession())
         Dim row As MailServerConfigRO = Nothing
         Assert.True(handler.GetSMTPServerConfig("SMTP", row))
-        Dim old As String = row.FLD_SETTING_21
+        Dim old() As String = {row.FLD_SETTING_21, row.FLD_SETTING_13}
         row.FLD_SETTING_21 = enabled
-        row.FLD_SETTING_13 = "optout@example.com"
+        row.FLD_SETTING_13 = address
         row.Modify()
         handler.Save(row)
         handler.Remove()
@@ -118,9 +118,8 @@ Public Class ComposeTests
 
     <Fact>
     Public Sub OptOutLinkGoesIntoTheBodyOnlyWhenOptOutIsEnabled()
-        Dim root As String = TestHost.Root
         Dim main As MainForm = MainProgramTests.OpenMainWindow()
-        Dim old As String = SetOptOut("0")
+        Dim old() As String = SetOptOut("0", "optout@example.com")
         Try
             Dim menu As ContextMenu = Part(Of ContextMenu)(main, "MailMergeContextMenu")
             Dim editor As HtmlEditorControl = Part(Of HtmlEditorControl)(main, "HtmlEditorControl")
@@ -129,12 +128,12 @@ Public Class ComposeTests
             Assert.Contains(MessageText.GetString("72", CultureInfo.GetCultureInfo("en-US")), shown)
             Assert.Equal("", editor.BodyHtml)
 
-            SetOptOut("1")
+            SetOptOut("1", "optout@example.com")
             RightClick(menu, editor.Controls(0))
             Assert.Equal("", Answering(DialogResult.OK, Sub() menu.MenuItems(1).PerformClick()))
             Assert.Contains("<a href=""mailto:optout@example.com?subject=*** Please do not change this line *** Unsubscribe From Mailing List"">Unsubscribe</a>", editor.BodyHtml)
         Finally
-            SetOptOut(old)
+            SetOptOut(old(0), old(1))
             MainProgramTests.ExitProgram(main)
         End Try
     End Sub
