@@ -25,10 +25,7 @@ Public Class ImportExportTests
         Return MainLabel.GetString(key, CultureInfo.GetCultureInfo("en-US"))
     End Function
 
-    Private Shared Function NewSession() As MELRANIXSession
-        Return New MELRANIXSession("en-US", "", "", "", Nothing, Nothing, Date.Now, True, 0, "", False, False, Nothing, Nothing)
-    End Function
-
+    ''' <summary>The main window (as MainProgramTests opens it) with the session given.</summary>
     Private Shared Function OpenMainWindow(Optional ByVal session As MELRANIXSession = Nothing) As MainForm
         Dim root As String = TestHost.Root
         ' The log of rejected rows is opened with the system's viewer for .csv files: here one
@@ -36,15 +33,10 @@ Public Class ImportExportTests
         Dim mailcap As String = Path.Combine(root, "mailcap")
         File.WriteAllText(mailcap, "text/csv; touch %s.opened" & vbLf)
         Environment.SetEnvironmentVariable("MAILCAPS", mailcap)
-        Dim main As New MainForm(New DispatcherForm, If(session, NewSession()))
+        Dim main As New MainForm(New DispatcherForm, If(session, MainProgramTests.NewSession()))
         Assert.Equal("", Answering(DialogResult.OK, Sub() main.Show()))
         Return main
     End Function
-
-    Private Shared Sub ExitProgram(ByVal main As MainForm)
-        Answering(DialogResult.Yes, Sub() Part(Of MenuItem)(main, "MenuExit").PerformClick())
-        WaitFor(Function() main.IsDisposed)
-    End Sub
 
     ''' <summary>Clicks the menu item; returns the import or export window it opened.</summary>
     Private Shared Function OpenFrom(ByVal main As MainForm, ByVal menu As String) As Form
@@ -170,13 +162,13 @@ Public Class ImportExportTests
             Assert.Contains("'ANN@example.com', Duplicate Email Address", log)
             Assert.Contains("'eve@', Invalid Email Format", log)
         Finally
-            ExitProgram(main)
+            MainProgramTests.ExitProgram(main)
         End Try
     End Sub
     ''' <summary>A campaign with its mail list, every address subscribed.</summary>
     Private Shared Sub AddCampaign(ByVal id As String, ByVal ParamArray emails() As String)
         Dim root As String = TestHost.Root
-        Dim handler As New CampaignHandler(NewSession())
+        Dim handler As New CampaignHandler(MainProgramTests.NewSession())
         Try
             handler.Save(New CampaignRO With {.FLD_CAMPAIGN_ID = id, .FLD_CAMPAIGN_NAME = id, .FLD_CREATE_DTTM = Date.Now})
             handler.CreateMailListTable(handler.GetMialListTableName(id))
@@ -190,7 +182,7 @@ Public Class ImportExportTests
 
     ''' <summary>The subscribe flag of the address in the campaign's mail list.</summary>
     Private Shared Function Subscribed(ByVal id As String, ByVal email As String) As String
-        Dim handler As New CampaignHandler(NewSession())
+        Dim handler As New CampaignHandler(MainProgramTests.NewSession())
         ' The detail read takes the connection of a transaction.
         Dim tran As Infrastructure.Application.AppTransaction = handler.Transaction
         tran.BeginTrans()
@@ -219,7 +211,7 @@ Public Class ImportExportTests
             Part(Of TextBox)(import, "TxtFilePath").Text = csv
             Assert.Equal(Counts(1, 1, 1), Press(import, "CmdOptOut").Trim())
             WaitFor(Function() main.Enabled)
-            Dim handler As New OptOutHandler(NewSession())
+            Dim handler As New OptOutHandler(MainProgramTests.NewSession())
             Try
                 Assert.True(handler.KeyExist(New OptOutRO With {.FLD_EMAIL = "zed@example.com"}))
                 Assert.False(handler.KeyExist(New OptOutRO With {.FLD_EMAIL = "no-at-sign"}))
@@ -230,7 +222,7 @@ Public Class ImportExportTests
             Assert.Equal("0", Subscribed(second, "zed@example.com"))
             Assert.Equal("1", Subscribed(first, "amy@example.com"))
         Finally
-            ExitProgram(main)
+            MainProgramTests.ExitProgram(main)
         End Try
     End Sub
 
@@ -250,7 +242,7 @@ Public Class ImportExportTests
     Public Sub ExportsWriteTheListTheTemplateAndTheOptOutList()
         Dim root As String = TestHost.Root
         Dim opted As String = "olga" & Guid.NewGuid().ToString("N").Substring(0, 6) & "@example.com"
-        Dim handler As New OptOutHandler(NewSession())
+        Dim handler As New OptOutHandler(MainProgramTests.NewSession())
         Try
             Dim optOut As New OptOutTO
             optOut.AddRecord(New OptOutRO With {.FLD_EMAIL = opted, .FLD_OPT_OUT_TYPE = "1", .FLD_LAST_MODIFY_DTTM = Date.Now})
@@ -292,13 +284,13 @@ Public Class ImportExportTests
             Assert.Equal(done, Export(main, "MenuExportOptOutTemp", "RadExcel", Path.Combine(folder, "optout-template.xls")).Trim())
             Assert.Equal(1, ReadXls(Path.Combine(folder, "optout-template.xls"), "_").Length)
         Finally
-            ExitProgram(main)
+            MainProgramTests.ExitProgram(main)
         End Try
     End Sub
 
     <Fact>
     Public Sub TrialCopyOffersNoExport()
-        Dim session As MELRANIXSession = NewSession()
+        Dim session As MELRANIXSession = MainProgramTests.NewSession()
         session.IsValidated = True
         session.IsTrailVersion = True
         Dim main As MainForm = OpenMainWindow(session)
@@ -313,7 +305,7 @@ Public Class ImportExportTests
             Next
             Assert.True(main.Enabled)
         Finally
-            ExitProgram(main)
+            MainProgramTests.ExitProgram(main)
         End Try
     End Sub
 End Class
