@@ -289,7 +289,7 @@ Public Class ImportExportTests
     End Sub
 
     <Fact>
-    Public Sub TrialCopyOffersNoExport()
+    Public Sub TrialCopyOffersImportButNoExport()
         Dim session As MELRANIXSession = MainProgramTests.NewSession()
         session.IsValidated = True
         session.IsTrailVersion = True
@@ -303,6 +303,13 @@ Public Class ImportExportTests
                 GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(toolbar, New Object() {New ToolBarButtonClickEventArgs(toolbar.Buttons(index))})
                 Assert.Null(OpenForm("ExportFileForm"))
             Next
+            Assert.True(main.Enabled)
+            ' Import stays: toolbar 9 opens it, Cancel gives the main window back.
+            GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(toolbar, New Object() {New ToolBarButtonClickEventArgs(toolbar.Buttons(9))})
+            Dim import As Form = OpenForm("ImportFileForm")
+            Assert.False(main.Enabled)
+            Part(Of Button)(import, "CmdCancel").PerformClick()
+            WaitFor(Function() main.Enabled)
             Assert.True(main.Enabled)
         Finally
             MainProgramTests.ExitProgram(main)
