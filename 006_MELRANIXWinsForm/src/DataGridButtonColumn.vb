@@ -127,9 +127,51 @@ Public Class DataGridButtonColumn
         End Sub
 
         ''' <summary>
-        ''' Pressed look of the button cell: left to the bounced e-mail issue.
+        ''' A press on a cell of this column paints that cell pressed until tmrRedraw repaints it.
         ''' </summary>
-        Private Sub dg_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        Private Sub dg_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles dg.MouseDown
+            Dim DG_HTI As DataGrid.HitTestInfo
+            ' The point is taken to the grid's coordinates, whichever control raised the event.
+            DG_HTI = dg.HitTest(dg.PointToClient(CType(sender, Control).PointToScreen(New Point(e.X, e.Y))))
+
+            If DG_HTI.Column = c And DG_HTI.Type = DataGrid.HitTestType.Cell Then
+                ptRedraw = New Point(DG_HTI.Row, c)
+                rectPaint = dg.GetCellBounds(DG_HTI.Row, c)
+                tmrRedraw.Enabled = True
+                dg.Invalidate(rectPaint)
+            End If
+        End Sub
+
+        ''' <summary>
+        ''' Joins the grid whose mouse events the column follows, and keeps the column's position in
+        ''' its table style as c.
+        ''' </summary>
+        Protected Overrides Sub SetDataGridInColumn(ByVal value As DataGrid)
+            MyBase.SetDataGridInColumn(value)
+            dg = value
+            If Not Me.DataGridTableStyle Is Nothing Then
+                c = Me.DataGridTableStyle.GridColumnStyles.IndexOf(Me)
+            End If
+        End Sub
+
+        ''' <summary>
+        ''' Draws the cell as a button with its text (NullText where the row holds none), pushed
+        ''' while the pressed cell waits for its redraw.
+        ''' </summary>
+        Protected Overloads Overrides Sub Paint(ByVal g As Graphics, ByVal bounds As Rectangle, ByVal source As CurrencyManager, _
+                                                ByVal rowNum As Integer, ByVal backBrush As Brush, ByVal foreBrush As Brush, _
+                                                ByVal alignToRight As Boolean)
+            Dim text As String = Infrastructure.Formatter.ReplaceNullString(GetColumnValueAtRow(source, rowNum))
+            If text = "" Then text = Me.NullText
+            Dim style As Border3DStyle = Border3DStyle.Raised
+            If tmrRedraw.Enabled And ptRedraw.X = rowNum Then style = Border3DStyle.Sunken
+
+            g.FillRectangle(New SolidBrush(mcBack), bounds)
+            ControlPaint.DrawBorder3D(g, bounds, style)
+            Dim format As New StringFormat
+            format.Alignment = StringAlignment.Center
+            format.LineAlignment = StringAlignment.Center
+            g.DrawString(text, fnt, New SolidBrush(mcFore), RectangleF.op_Implicit(bounds), format)
         End Sub
 
 

@@ -36,6 +36,8 @@ Public Module FormDriver
     ''' </summary>
     Public Function Answering(ByVal answer As DialogResult, ByVal action As Action) As String
         Dim texts As New Text.StringBuilder
+        ' A dialog that was open before the action (the one the action runs in) is left open.
+        Dim before As List(Of Form) = Application.OpenForms.Cast(Of Form).ToList()
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick, Sub()
                                    For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
@@ -43,7 +45,7 @@ Public Module FormDriver
                                            Dim text As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
                                            texts.AppendLine(CStr(text.GetValue(f)))
                                            f.DialogResult = answer
-                                       ElseIf f.Modal AndAlso f.Visible Then
+                                       ElseIf f.Modal AndAlso f.Visible AndAlso Not before.Contains(f) Then
                                            ' Any other dialog is unexpected: it is named and closed
                                            ' rather than left to block the test.
                                            texts.AppendLine("[" & f.GetType().Name & "]")

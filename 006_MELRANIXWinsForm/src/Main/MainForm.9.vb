@@ -232,19 +232,10 @@ Namespace Main
         Private Sub PopConnectionStartThread()
         End Sub
 
-        Private Sub SynMailListSubscriptionStatus()
-        End Sub
-
         Private Sub ShowImportExportFrm(ByVal frm As Base.BaseForm)
         End Sub
 
         Public Sub SetPathLocation(ByVal path As String)
-        End Sub
-
-        Private Sub BounceManagement()
-        End Sub
-
-        Private Sub OptOutEmailList()
         End Sub
 
         Private Function GetOptOutList() As OptOutTO
