@@ -201,6 +201,7 @@ Public Class BounceOptOutTests
             Assert.Equal("1", main.dtEmail.Rows(0)(CampaignDtlRO.FN_DEAD_EMAIL))
             Assert.Equal("3", main.dtEmail.Rows(0)(CampaignDtlRO.FN_STATUS))
             Assert.Equal("0", main.dtEmail.Rows(1)(CampaignDtlRO.FN_DEAD_EMAIL))
+            Assert.Equal("1", Part(Of Label)(main, "LblTotalHardBounce").Text)
         Finally
             ExitProgram(main)
         End Try
@@ -292,6 +293,7 @@ Public Class BounceOptOutTests
             Assert.Equal("", Answering(DialogResult.OK, Sub() ClickToolbar(main, 6)))
             Assert.Equal("0", main.dtEmail.Rows(0)(CampaignDtlRO.FN_SUBSCRIBE))
             Assert.Equal("1", main.dtEmail.Rows(1)(CampaignDtlRO.FN_SUBSCRIBE))
+            Assert.Equal("1", Part(Of Label)(main, "LblTotalSubscribed").Text)
         Finally
             ExitProgram(main)
         End Try

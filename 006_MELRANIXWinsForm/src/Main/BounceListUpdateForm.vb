@@ -369,9 +369,15 @@ Public Class BounceListUpdateForm
         dgBounceList.DataSource.Clear()
         dgUndetermine.DataSource.Clear()
 
-        dgBounceList.DataSource = LoadBounceListOnGrid()
+        ' The tables are filled while bound; binding them afresh makes the grids count the rows
+        ' anew (Mono's DataGrid miscounts rows added to a bound table).
+        Dim dtBounce As DataTable = LoadBounceListOnGrid()
+        Dim dtUndetermine As DataTable = LoadBounceUndetermineListOnGrid()
+        dgBounceList.DataSource = Nothing
+        dgBounceList.DataSource = dtBounce
         dgBounceList.Refresh()
-        dgUndetermine.DataSource = LoadBounceUndetermineListOnGrid()
+        dgUndetermine.DataSource = Nothing
+        dgUndetermine.DataSource = dtUndetermine
         dgUndetermine.Refresh()
     End Sub
 

@@ -105,7 +105,7 @@ Public Class BounceListHandler
                             If IsSelectedReocrd(dataSource, dtObj(nCounter).FLD_EMAIL) Then
                                 dtObj(nCounter).Delete(True)
                             End If
-                        ElseIf String.Compare(strMode, "3") = 0 Then   'Delete all soft bounce
+                        ElseIf String.Compare(strMode, "3") = 0 Then   'Delete all dead (hard) bounce
                             If String.Compare(dtObj(nCounter).FLD_BOUNCE_TYPE, 0) = 0 Then
                                 dtObj(nCounter).Delete(True)
                             End If
