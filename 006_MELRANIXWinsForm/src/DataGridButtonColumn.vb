@@ -166,12 +166,13 @@ Public Class DataGridButtonColumn
             Dim style As Border3DStyle = Border3DStyle.Raised
             If tmrRedraw.Enabled And ptRedraw.X = rowNum Then style = Border3DStyle.Sunken
 
-            g.FillRectangle(New SolidBrush(mcBack), bounds)
-            ControlPaint.DrawBorder3D(g, bounds, style)
-            Dim format As New StringFormat
-            format.Alignment = StringAlignment.Center
-            format.LineAlignment = StringAlignment.Center
-            g.DrawString(text, fnt, New SolidBrush(mcFore), RectangleF.op_Implicit(bounds), format)
+            Using back As New SolidBrush(mcBack), fore As New SolidBrush(mcFore), format As New StringFormat
+                g.FillRectangle(back, bounds)
+                ControlPaint.DrawBorder3D(g, bounds, style)
+                format.Alignment = StringAlignment.Center
+                format.LineAlignment = StringAlignment.Center
+                g.DrawString(text, fnt, fore, RectangleF.op_Implicit(bounds), format)
+            End Using
         End Sub
 
 
