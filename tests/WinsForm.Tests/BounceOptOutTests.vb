@@ -192,7 +192,7 @@ Public Class BounceOptOutTests
                                              row("Action") = IIf(CStr(row(BounceListRO.FN_EMAIL)) = dead, "1", "0")
                                          Next
                                          Part(Of ComboBox)(form, "CbxAction").SelectedIndex = 0
-                                         texts = Answering(DialogResult.Yes, Sub() Part(Of Button)(form, "CmdConfirm").PerformClick())
+                                         texts = Answering(DialogResult.Yes, Sub() Part(Of Button)(form, "CmdConfirm").PerformClick(), GetType(BounceListUpdateForm))
                                      End Sub)
             Assert.Contains(Msg(58), texts)
             Assert.Equal("1/3", MailStatus(first, dead))
@@ -224,14 +224,14 @@ Public Class BounceOptOutTests
                                              row("Action") = IIf(CStr(row(BounceListRO.FN_EMAIL)) = gone, "1", "0")
                                          Next
                                          Part(Of ComboBox)(form, "CbxAction").SelectedIndex = 2
-                                         cleared = Answering(DialogResult.Yes, Sub() Part(Of Button)(form, "CmdConfirm").PerformClick())
+                                         cleared = Answering(DialogResult.Yes, Sub() Part(Of Button)(form, "CmdConfirm").PerformClick(), GetType(BounceListUpdateForm))
                                          Assert.Equal(-1, RowOf(grid, BounceListRO.FN_EMAIL, gone))
 
                                          Dim undetermined As DataGrid = Part(Of DataGrid)(form, "dgUndetermine")
                                          undetermined.CurrentRowIndex = RowOf(undetermined, BounceUndetermineListRO.FN_EMAIL_ID, id)
                                          Part(Of Button)(form, "CmdDelete").PerformClick()
                                          Assert.Equal(-1, RowOf(undetermined, BounceUndetermineListRO.FN_EMAIL_ID, id))
-                                         saved = Answering(DialogResult.Yes, Sub() Part(Of Button)(form, "CmdSave").PerformClick())
+                                         saved = Answering(DialogResult.Yes, Sub() Part(Of Button)(form, "CmdSave").PerformClick(), GetType(BounceListUpdateForm))
                                      End Sub)
             Assert.Contains(Msg(84), cleared)
             Assert.Contains(Msg(4), saved)

@@ -234,7 +234,12 @@ Namespace Main
             Dim services() As ServiceController
             Dim service As ServiceController
 
-            services = ServiceController.GetServices()
+            Try
+                services = ServiceController.GetServices()
+            Catch ex As NotImplementedException
+                ' Mono has no service manager to ask (its mono-service hosts are not listed).
+                Return False
+            End Try
 
             For Each service In services
 
@@ -277,17 +282,6 @@ Namespace Main
 
         Private Sub RadDontSend_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RadDontSend.CheckedChanged
             MELRANIXEmailHandler.AttachmentIgnore = 0
-        End Sub
-
-        Private Sub LVAttachment_DoubleClick1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LVAttachment.DoubleClick
-            Dim fs As New FileSystemUtility
-            Try
-                Me.Cursor = Cursors.WaitCursor
-                fs.DisplayFile(Me.LVAttachment.SelectedItems(0).Tag)
-                Me.Cursor = Cursors.Default
-            Catch ex As Exception
-                Me.Cursor = Cursors.Default
-            End Try
         End Sub
 
         Private Sub LVAttachment_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles LVAttachment.KeyDown
