@@ -223,15 +223,6 @@ Namespace Main
         Private Sub PopConnectionStartThread()
         End Sub
 
-        Private Sub ShowImportExportFrm(ByVal frm As Base.BaseForm)
-        End Sub
-
-        Public Sub SetPathLocation(ByVal path As String)
-        End Sub
-
-        Private Function GetOptOutList() As OptOutTO
-            Return Nothing
-        End Function
 #End Region
 
     End Class
