@@ -272,6 +272,19 @@ Public Class BounceOptOutTests
     End Sub
 
     <Fact>
+    Public Sub OptOutListOpensTheOptOutImport()
+        Dim main As MainForm = OpenMainWindow()
+        Try
+            ClickToolbar(main, 17)
+            Dim import As Form = OpenForm("ImportFileForm")
+            Assert.True(Part(Of Boolean)(import, "m_isOptOut"))
+            import.Close()
+        Finally
+            ExitProgram(main)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub SyncUnsubscribesTheOptedOutRecipientsOfTheGrid()
         Dim optedOut As String = Unique("out") & "@example.com"
         Dim stays As String = Unique("stay") & "@example.com"

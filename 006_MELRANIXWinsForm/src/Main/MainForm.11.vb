@@ -21,9 +21,7 @@ Namespace Main
         ''' every campaign's mail list); no other opt-out list screen exists.
         ''' </summary>
         Private Sub OptOutEmailList()
-            Dim frmImport As New ImportFileForm(MELRANIXSession)
-            frmImport.m_isOptOut = True
-            ShowImportExportFrm(frmImport)
+            MenuImportOptOut.PerformClick()
         End Sub
 
         ''' <summary>
