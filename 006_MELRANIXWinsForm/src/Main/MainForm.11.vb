@@ -31,7 +31,6 @@ Namespace Main
         Private Sub SynMailListSubscriptionStatus()
             Dim msgList As New MessageList
             m_mainOptOutTO = GetOptOutList()
-            If m_mainOptOutTO Is Nothing Then Return
             For Each row As DataRow In dtEmail.Rows
                 If CheckEmailMatch(m_mainOptOutTO, msgList, Formatter.ReplaceNullString(row(CampaignDtlImportRO.FN_EMAIL)).Trim, OptOutRO.FN_EMAIL) Then
                     row(CampaignDtlRO.FN_SUBSCRIBE) = "0"
