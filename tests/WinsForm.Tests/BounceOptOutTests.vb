@@ -135,10 +135,7 @@ Public Class BounceOptOutTests
         handler.Remove()
     End Function
 
-    ''' <summary>
-    ''' An undetermined bounce and its mail in Bounce_Undetermine\; the mail is a script that
-    ''' leaves a mark when it is opened.
-    ''' </summary>
+    ''' <summary>An undetermined bounce and its mail in Bounce_Undetermine\.</summary>
     Private Shared Function AddUndetermined(ByVal id As String) As String
         Dim handler As New BounceListHandler(NewSession())
         Dim ro As New BounceUndetermineListRO
@@ -151,8 +148,7 @@ Public Class BounceOptOutTests
         Dim folder As String = Path.Combine(TestHost.Root, "Bounce_Undetermine")
         Directory.CreateDirectory(folder)
         Dim mail As String = Path.Combine(folder, id & ".eml")
-        File.WriteAllText(mail, "#!/bin/sh" & vbLf & "touch '" & mail & ".opened'" & vbLf)
-        Process.Start("chmod", "+x " & mail).WaitForExit()
+        File.WriteAllText(mail, "Subject: Returned mail" & vbLf)
         Return mail
     End Function
 
@@ -250,11 +246,18 @@ Public Class BounceOptOutTests
 
     <Fact>
     Public Sub ClickOnTheReadColumnOpensThatRowsMail()
+        ' The desktop's opener is one that writes down what it was given.
+        Dim opener As String = Path.Combine(TestHost.Root, "opener")
+        Directory.CreateDirectory(opener)
+        File.WriteAllText(Path.Combine(opener, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" > '" & opener & "/opened'" & vbLf)
+        Process.Start("chmod", "+x " & Path.Combine(opener, "xdg-open")).WaitForExit()
+        Dim searchPath As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", opener & ":" & searchPath)
         Dim id As String = Unique("U")
         Dim main As MainForm = OpenMainWindow()
         Try
-            Dim other As String = AddUndetermined(Unique("U"))
-            Dim mail As String = AddUndetermined(id)
+            AddUndetermined(Unique("U"))
+            AddUndetermined(id)
             InBounceManagement(main, Sub(form)
                                          Dim grid As DataGrid = Part(Of DataGrid)(form, "dgUndetermine")
                                          Dim cell As Drawing.Rectangle = grid.GetCellBounds(RowOf(grid, BounceUndetermineListRO.FN_EMAIL_ID, id), 5)
@@ -262,11 +265,11 @@ Public Class BounceOptOutTests
                                          For Each name As String In New String() {"OnMouseDown", "OnMouseUp"}
                                              GetType(DataGrid).GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(grid, New Object() {press})
                                          Next
-                                         WaitFor(Function() File.Exists(mail & ".opened"))
+                                         WaitFor(Function() File.Exists(Path.Combine(opener, "opened")))
                                      End Sub)
-            Assert.True(File.Exists(mail & ".opened"))
-            Assert.False(File.Exists(other & ".opened"))
+            Assert.EndsWith("/bin/../Bounce_Undetermine/" & id & ".eml", File.ReadAllText(Path.Combine(opener, "opened")).Trim())
         Finally
+            Environment.SetEnvironmentVariable("PATH", searchPath)
             ExitProgram(main)
         End Try
     End Sub

@@ -236,9 +236,15 @@ Public Class BounceListUpdateForm
     Private Sub ReadEmail(ByVal sender As Object, ByVal e As DataGridButtonColumn.DataGridColumnClickArgs)
         Try
             ' Column 4 is the zero-width Path column. Process.Start hands the .eml path to the
-            ' shell, so it opens in whatever program the file type is associated with. Reordering
-            ' the column styles breaks this index.
-            System.Diagnostics.Process.Start(dgUndetermine.Item(CInt(e.Row.ToString), 4).ToString)
+            ' shell, so it opens in whatever program the file type is associated with; elsewhere
+            ' than Windows the desktop's opener (xdg-open) does, given the path in the system's own
+            ' separators. Reordering the column styles breaks this index.
+            Dim strPath As String = dgUndetermine.Item(CInt(e.Row.ToString), 4).ToString
+            If Environment.OSVersion.Platform = PlatformID.Unix Then
+                System.Diagnostics.Process.Start("xdg-open", """" & strPath.Replace("\"c, "/"c) & """")
+            Else
+                System.Diagnostics.Process.Start(strPath)
+            End If
 
         Catch ex As Exception
             Message.MessageHelper.ShowExceptionWithLog(ex, Me.Name, ex.Message)
