@@ -24,25 +24,9 @@ Public Class BounceOptOutTests
         Return MessageText.GetString(id.ToString, CultureInfo.GetCultureInfo("en-US"))
     End Function
 
-    Private Shared Function NewSession() As MELRANIXSession
-        Return New MELRANIXSession("en-US", "", "", "", Nothing, Nothing, Date.Now, True, 0, "", False, False, Nothing, Nothing)
-    End Function
-
     Private Shared Function Unique(ByVal name As String) As String
         Return name & Guid.NewGuid().ToString("N").Substring(0, 8)
     End Function
-
-    Private Shared Function OpenMainWindow() As MainForm
-        Dim root As String = TestHost.Root
-        Dim main As New MainForm(New DispatcherForm, NewSession())
-        Assert.Equal("", Answering(DialogResult.OK, Sub() main.Show()))
-        Return main
-    End Function
-
-    Private Shared Sub ExitProgram(ByVal main As MainForm)
-        Answering(DialogResult.Yes, Sub() Part(Of MenuItem)(main, "MenuExit").PerformClick())
-        WaitFor(Function() main.IsDisposed)
-    End Sub
 
     Private Shared Sub ClickToolbar(ByVal main As MainForm, ByVal index As Integer)
         Dim toolbar As ToolBar = Part(Of ToolBar)(main, "ToolBar1")
@@ -78,7 +62,7 @@ Public Class BounceOptOutTests
     End Sub
 
     Private Shared Sub AddCampaign(ByVal id As String, ByVal ParamArray emails() As String)
-        Dim handler As New CampaignHandler(NewSession())
+        Dim handler As New CampaignHandler(MainProgramTests.NewSession())
         Dim campaign As New CampaignRO
         campaign.FLD_CAMPAIGN_ID = id
         campaign.FLD_CAMPAIGN_NAME = id
@@ -100,7 +84,7 @@ Public Class BounceOptOutTests
 
     ''' <summary>Dead flag and status of the address in the campaign's mail list.</summary>
     Private Shared Function MailStatus(ByVal id As String, ByVal email As String) As String
-        Dim handler As New CampaignHandler(NewSession())
+        Dim handler As New CampaignHandler(MainProgramTests.NewSession())
         ' The detail read takes the connection of a transaction.
         Dim tran As Infrastructure.Application.AppTransaction = handler.Transaction
         tran.BeginTrans()
@@ -115,7 +99,7 @@ Public Class BounceOptOutTests
     End Function
 
     Private Shared Sub AddBounce(ByVal email As String, ByVal bounceType As String)
-        Dim handler As New BounceListHandler(NewSession())
+        Dim handler As New BounceListHandler(MainProgramTests.NewSession())
         Dim ro As New BounceListRO
         ro.FLD_EMAIL = email
         ro.FLD_BOUNCE_TYPE = bounceType
@@ -128,7 +112,7 @@ Public Class BounceOptOutTests
     End Sub
 
     Private Shared Function BounceExists(ByVal email As String) As Boolean
-        Dim handler As New BounceListHandler(NewSession())
+        Dim handler As New BounceListHandler(MainProgramTests.NewSession())
         Dim ro As New BounceListRO
         ro.FLD_EMAIL = email
         BounceExists = handler.KeyExist(ro)
@@ -137,7 +121,7 @@ Public Class BounceOptOutTests
 
     ''' <summary>An undetermined bounce and its mail in Bounce_Undetermine\.</summary>
     Private Shared Function AddUndetermined(ByVal id As String) As String
-        Dim handler As New BounceListHandler(NewSession())
+        Dim handler As New BounceListHandler(MainProgramTests.NewSession())
         Dim ro As New BounceUndetermineListRO
         ro.FLD_EMAIL_ID = id
         ro.FLD_EMAIL_SENT_FROM = "mailer-daemon@example.com"
@@ -173,7 +157,7 @@ Public Class BounceOptOutTests
         Dim dead As String = Unique("dead") & "@example.com"
         Dim soft As String = Unique("soft") & "@example.com"
         Dim first As String = Unique("C"), second As String = Unique("C")
-        Dim main As MainForm = OpenMainWindow()
+        Dim main As MainForm = MainProgramTests.OpenMainWindow()
         Try
             AddCampaign(first, dead, soft)
             AddCampaign(second, dead)
@@ -199,7 +183,7 @@ Public Class BounceOptOutTests
             Assert.Equal("0", main.dtEmail.Rows(1)(CampaignDtlRO.FN_DEAD_EMAIL))
             Assert.Equal("1", Part(Of Label)(main, "LblTotalHardBounce").Text)
         Finally
-            ExitProgram(main)
+            MainProgramTests.ExitProgram(main)
         End Try
     End Sub
 
@@ -208,7 +192,7 @@ Public Class BounceOptOutTests
         Dim gone As String = Unique("gone") & "@example.com"
         Dim kept As String = Unique("kept") & "@example.com"
         Dim id As String = Unique("U")
-        Dim main As MainForm = OpenMainWindow()
+        Dim main As MainForm = MainProgramTests.OpenMainWindow()
         Try
             AddBounce(gone, "0")
             AddBounce(kept, "0")
@@ -233,14 +217,14 @@ Public Class BounceOptOutTests
             Assert.Contains(Msg(4), saved)
             Assert.False(BounceExists(gone))
             Assert.True(BounceExists(kept))
-            Dim handler As New BounceListHandler(NewSession())
+            Dim handler As New BounceListHandler(MainProgramTests.NewSession())
             Dim key As New BounceUndetermineListRO
             key.FLD_EMAIL_ID = id
             Assert.False(handler.UndetermineKeyExist(key))
             handler.Remove()
             Assert.False(File.Exists(mail))
         Finally
-            ExitProgram(main)
+            MainProgramTests.ExitProgram(main)
         End Try
     End Sub
 
@@ -254,7 +238,7 @@ Public Class BounceOptOutTests
         Dim searchPath As String = Environment.GetEnvironmentVariable("PATH")
         Environment.SetEnvironmentVariable("PATH", opener & ":" & searchPath)
         Dim id As String = Unique("U")
-        Dim main As MainForm = OpenMainWindow()
+        Dim main As MainForm = MainProgramTests.OpenMainWindow()
         Try
             AddUndetermined(Unique("U"))
             AddUndetermined(id)
@@ -270,20 +254,20 @@ Public Class BounceOptOutTests
             Assert.EndsWith("/bin/../Bounce_Undetermine/" & id & ".eml", File.ReadAllText(Path.Combine(opener, "opened")).Trim())
         Finally
             Environment.SetEnvironmentVariable("PATH", searchPath)
-            ExitProgram(main)
+            MainProgramTests.ExitProgram(main)
         End Try
     End Sub
 
     <Fact>
     Public Sub OptOutListOpensTheOptOutImport()
-        Dim main As MainForm = OpenMainWindow()
+        Dim main As MainForm = MainProgramTests.OpenMainWindow()
         Try
             ClickToolbar(main, 17)
             Dim import As Form = OpenForm("ImportFileForm")
             Assert.True(Part(Of Boolean)(import, "m_isOptOut"))
             import.Close()
         Finally
-            ExitProgram(main)
+            MainProgramTests.ExitProgram(main)
         End Try
     End Sub
 
@@ -291,12 +275,12 @@ Public Class BounceOptOutTests
     Public Sub SyncUnsubscribesTheOptedOutRecipientsOfTheGrid()
         Dim optedOut As String = Unique("out") & "@example.com"
         Dim stays As String = Unique("stay") & "@example.com"
-        Dim main As MainForm = OpenMainWindow()
+        Dim main As MainForm = MainProgramTests.OpenMainWindow()
         Try
             AddRecipient(main, optedOut)
             AddRecipient(main, stays)
             ' The service records the opt-out while the window is open.
-            Dim handler As New OptOutHandler(NewSession())
+            Dim handler As New OptOutHandler(MainProgramTests.NewSession())
             Dim ro As New OptOutRO
             ro.FLD_EMAIL = optedOut
             ro.FLD_OPT_OUT_TYPE = "0"
@@ -311,7 +295,7 @@ Public Class BounceOptOutTests
             Assert.Equal("1", main.dtEmail.Rows(1)(CampaignDtlRO.FN_SUBSCRIBE))
             Assert.Equal("1", Part(Of Label)(main, "LblTotalSubscribed").Text)
         Finally
-            ExitProgram(main)
+            MainProgramTests.ExitProgram(main)
         End Try
     End Sub
 End Class
