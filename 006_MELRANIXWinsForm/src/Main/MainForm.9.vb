@@ -223,14 +223,6 @@ Namespace Main
         Private Sub PopConnectionStartThread()
         End Sub
 
-        Private Sub SynMailListSubscriptionStatus()
-        End Sub
-
-        Private Sub BounceManagement()
-        End Sub
-
-        Private Sub OptOutEmailList()
-        End Sub
 #End Region
 
     End Class
