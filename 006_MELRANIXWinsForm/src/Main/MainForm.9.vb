@@ -214,15 +214,6 @@ Namespace Main
 #End Region
 
 #Region "Jobs of the other issues (empty until those issues fill them)"
-        Public Sub SendEmail()
-        End Sub
-
-        Public Sub StopTimer()
-        End Sub
-
-        Private Sub PopConnectionStartThread()
-        End Sub
-
         Private Sub SynMailListSubscriptionStatus()
         End Sub
 

@@ -424,7 +424,7 @@ Public Class MELRANIXEmailHandler
                             client.Password = Trim(Password)
 
                             Try
-                                client.Connect(Trim(HostName))
+                                client.Connect(Trim(HostName), CInt(PortNo))
 
                                 client.Ehlo(Lesnikowski.Client.HeloType.Ehlo, "solritia")
                                 ' Login comes after StartTLS so the user name and password go over
