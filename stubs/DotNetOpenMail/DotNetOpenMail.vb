@@ -100,13 +100,14 @@ Namespace DotNetOpenMail
             Dim part As New MimePart(MimeKit.ContentType.Parse(ContentType))
             part.Content = New MimeContent(New System.IO.MemoryStream(System.IO.File.ReadAllBytes(m_File.FullName)))
             part.ContentTransferEncoding = ContentEncoding.Base64
-            part.FileName = m_File.Name
             If m_ContentId Is Nothing Then
                 part.ContentDisposition = New ContentDisposition(ContentDisposition.Attachment)
             Else
                 part.ContentDisposition = New ContentDisposition(ContentDisposition.Inline)
                 part.ContentId = m_ContentId
             End If
+            ' After the disposition, which would otherwise drop its file name.
+            part.FileName = m_File.Name
             Return part
         End Function
     End Class

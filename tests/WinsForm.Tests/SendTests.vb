@@ -1,0 +1,281 @@
+Imports System.Diagnostics
+Imports System.IO
+Imports System.Reflection
+Imports System.Resources
+Imports Infrastructure.Formatter
+Imports MELRANIX.App.Campaign.Entity
+Imports MELRANIX.App.Campaign.Handler
+Imports MELRANIX.App.MailServerConfig.Entity
+Imports MELRANIX.App.MailServerConfig.Handler
+Imports MELRANIX.WinsForm.Common
+Imports MELRANIX.WinsForm.Main
+Imports Xunit
+
+''' <summary>The stand-in SMTP and POP3 servers (stubs/mail/mail.sh) on ports of these tests, in a temp folder.</summary>
+Public Class StandInMailServers
+    Implements IDisposable
+    Public Const SmtpPort As Integer = 10125
+    Public Const Pop3Port As Integer = 11210
+    Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "melranix-send-" & Guid.NewGuid().ToString("N"))
+
+    Public Sub New()
+        MailScript("start")
+    End Sub
+
+    ''' <summary>The texts of the messages the SMTP server has stored (any recipient lands in melranix).</summary>
+    Public Function Received() As String()
+        Return Directory.GetFiles(Path.Combine(Folder, "mail", "melranix", "new")).Select(Function(f) File.ReadAllText(f)).ToArray()
+    End Function
+
+    Public Sub Clear()
+        For Each f As String In Directory.GetFiles(Path.Combine(Folder, "mail", "melranix", "new"))
+            File.Delete(f)
+        Next
+    End Sub
+
+    Private Sub MailScript(ByVal action As String)
+        Dim script As String = Path.Combine(Path.GetDirectoryName(GetType(StandInMailServers).Assembly.Location), "..", "..", "stubs", "mail", "mail.sh")
+        Dim info As New ProcessStartInfo("bash", String.Format("""{0}"" {1} ""{2}""", script, action, Folder)) With {.UseShellExecute = False}
+        info.EnvironmentVariables("SMTP_PORT") = SmtpPort.ToString()
+        info.EnvironmentVariables("POP3_PORT") = Pop3Port.ToString()
+        info.EnvironmentVariables("POP3S_PORT") = "10995"
+        Using p As Process = Process.Start(info)
+            p.WaitForExit()
+            Assert.True(p.ExitCode = 0, "mail.sh " & action)
+        End Using
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        MailScript("stop")
+        Directory.Delete(Folder, True)
+    End Sub
+End Class
+
+''' <summary>
+''' Sending a campaign from the main window and a test e-mail, through the SMTP server that the
+''' 'SMTP' mail server settings name (the stand-in here).
+''' </summary>
+Public Class SendTests
+    Implements IClassFixture(Of StandInMailServers)
+    Private Shared ReadOnly MainLabel As New ResourceManager("MELRANIX.WinsForm.MainLabel", GetType(MainForm).Assembly)
+    Private ReadOnly m_Mail As StandInMailServers
+    Private ReadOnly m_Attachment As String
+
+    Public Sub New(ByVal mail As StandInMailServers)
+        m_Mail = mail
+        mail.Clear()
+        m_Attachment = Path.Combine(TestHost.Root, "price-list.txt")
+        File.WriteAllText(m_Attachment, "prices")
+    End Sub
+
+    ''' <summary>The 'SMTP' row: server 127.0.0.1 at the port, sending speed (8 = no waits), POP before send.</summary>
+    Private Shared Sub SetMailServer(ByVal port As Integer, Optional ByVal speed As String = "8", Optional ByVal popBeforeSend As Boolean = False)
+        Dim handler As New MailServerConfigHandler(NewSession())
+        Try
+            Dim config As New MailServerConfigRO
+            config.FLD_SERVER_TYPE = "SMTP"
+            config = handler.FindByPK(config)
+            config.Modify()
+            config.FLD_SETTING_1 = "127.0.0.1" : config.FLD_SETTING_10 = port.ToString() : config.FLD_SETTING_14 = speed
+            config.FLD_SETTING_26 = IIf(popBeforeSend, "1", "0") : config.FLD_SETTING_27 = "127.0.0.1"
+            config.FLD_SETTING_28 = "melranix" : config.FLD_SETTING_29 = "melranix" : config.FLD_SETTING_30 = StandInMailServers.Pop3Port.ToString()
+            config.FLD_SETTING_31 = "0"
+            handler.Save(config)
+        Finally
+            handler.Remove()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The main window with a new campaign: mail merge on, subject and body with [@Name], one
+    ''' attachment, and a recipient for each address (subscribed unless named in unsubscribed).
+    ''' </summary>
+    Private Function OpenCampaign(ByVal session As MELRANIXSession, ByVal emails() As String, Optional ByVal unsubscribed As String = "") As MainForm
+        Dim root As String = TestHost.Root
+        Dim main As New MainForm(New DispatcherForm, session)
+        Answering(DialogResult.OK, Sub() main.Show())
+        Dim header As CampaignHeaderForm = Part(Of CampaignHeaderForm)(main, "m_frmCampaignHeaderForm")
+        Part(Of TextBox)(header, "TxtCampaignName").Text = "Send " & Guid.NewGuid().ToString("N")
+        Part(Of TextBox)(header, "TxtSendFromName").Text = "Sales"
+        Part(Of TextBox)(header, "TxtSendFrom").Text = "sales@example.com"
+        Part(Of CheckBox)(main, "ChkEnableMailMerge").Checked = True
+        Part(Of TextBox)(main, "TxtSubject").Text = "Offer for [@Name]"
+        Part(Of Object)(main, "HtmlEditorControl").BodyHtml = "<p>Dear [@Name],</p><p>our prices.</p>"
+        Part(Of ListView)(main, "LVAttachment").Items.Add(New ListViewItem("price-list.txt") With {.Tag = m_Attachment})
+        For Each email As String In emails
+            Dim row As DataRow = main.dtEmail.NewRow()
+            row(CampaignDtlImportRO.FN_EMAIL) = email
+            row(CampaignDtlImportRO.FN_USER_NAME) = email.Split("@"c)(0)
+            If email = unsubscribed Then row(CampaignDtlRO.FN_SUBSCRIBE) = "0"
+            main.dtEmail.Rows.Add(row)
+        Next
+        Return main
+    End Function
+
+    Private Shared Function NewSession() As MELRANIXSession
+        Return New MELRANIXSession("en-US", "", "", "", Nothing, Nothing, Date.Now, True, 0, "", False, False, Nothing, Nothing)
+    End Function
+
+    ''' <summary>Send (toolbar 5), answering the save message, and waits for the run to end.</summary>
+    Private Shared Sub Send(ByVal main As MainForm)
+        Dim toolbar As ToolBar = Part(Of ToolBar)(main, "ToolBar1")
+        Answering(DialogResult.OK, Sub() GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(toolbar, New Object() {New ToolBarButtonClickEventArgs(toolbar.Buttons(5))}))
+        WaitFor(Function() Not main.m_timerChecker)
+    End Sub
+
+    ''' <summary>OK on the progress window, then File, Exit.</summary>
+    Private Shared Sub CloseAll(ByVal main As MainForm)
+        If main.m_progress IsNot Nothing Then Part(Of Button)(main.m_progress, "CmdOK").PerformClick()
+        Answering(DialogResult.Yes, Sub() Part(Of MenuItem)(main, "MenuExit").PerformClick())
+        WaitFor(Function() main.IsDisposed)
+    End Sub
+
+    Private Shared Function Statuses(ByVal main As MainForm) As String
+        Return String.Join(",", main.dtEmail.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(CampaignDtlRO.FN_STATUS))))
+    End Function
+
+    ''' <summary>The saved statuses of the campaign's mail list and its success and fail counts.</summary>
+    Private Shared Function Saved(ByVal main As MainForm) As String
+        Dim handler As New CampaignHandler(main.MELRANIXSession)
+        Try
+            Dim id As String = Part(Of TextBox)(main, "TxtCampaignID").Text
+            Dim campaign As New CampaignRO
+            campaign.FLD_CAMPAIGN_ID = id
+            campaign = handler.FindByPK(campaign)
+            Dim criteria As New CampaignDtlRO
+            criteria.TableName = CStr(handler.GetTableName(id))
+            criteria.FLD_LIST_TYPE = "1"
+            Dim list As CampaignDtlTO = handler.FindDtlByField(criteria)
+            Return String.Join(",", Enumerable.Range(0, list.ActiveRecordCount).Select(Function(i) list.ActiveRecord(i).FLD_STATUS)) & _
+                " " & ToDecimal(campaign.FLD_SUCCESS_COUNT) & "/" & ToDecimal(campaign.FLD_FAIL_COUNT)
+        Finally
+            handler.Remove()
+        End Try
+    End Function
+
+    <Fact>
+    Public Sub CampaignSentFromTheMainWindowArrivesMergedWithItsAttachment()
+        Dim main As MainForm = OpenCampaign(NewSession(), New String() {"ann@example.com", "bob@example.com", "cy@example.com"}, "bob@example.com")
+        Try
+            SetMailServer(StandInMailServers.SmtpPort)
+            Send(main)
+            Dim received() As String = m_Mail.Received()
+            Assert.Equal(2, received.Length)
+            Assert.Single(received.Where(Function(m) m.Contains("Subject: Offer for ann") AndAlso m.Contains("To: ann <ann@example.com>")))
+            Assert.Single(received.Where(Function(m) m.Contains("Subject: Offer for cy")))
+            Assert.All(received, Sub(m) Assert.Contains("filename=price-list.txt", m))
+            Assert.Equal("0,1,0", Statuses(main))
+            Assert.Equal("0,1,0 2/0", Saved(main))
+            Assert.Equal(String.Format(MainLabel.GetString("SuccessFailStatus"), 2, 0), Part(Of StatusBarPanel)(main, "StatusPanel2").Text)
+            Assert.True(main.Enabled)
+        Finally
+            CloseAll(main)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub StoppedSendLeavesTheRestNotSent()
+        ' Speed 0 waits 10 seconds between mails: Stop comes after the first.
+        SetMailServer(StandInMailServers.SmtpPort, "0")
+        Dim main As MainForm = OpenCampaign(NewSession(), New String() {"ann@example.com", "bob@example.com", "cy@example.com"})
+        Try
+            Answering(DialogResult.OK, Sub() Part(Of MenuItem)(main, "MenuSend").PerformClick())
+            WaitFor(Function() Statuses(main) <> "1,1,1")
+            Part(Of Button)(main.m_progress, "CmdStop").PerformClick()
+            Assert.False(main.m_timerChecker)
+            Assert.Null(main.m_progress)
+            Assert.Equal("0,1,1", Statuses(main))
+            Assert.Equal("0,1,1 1/0", Saved(main))
+            Assert.Single(m_Mail.Received())
+        Finally
+            CloseAll(main)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub UnreachableServerMarksError()
+        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        listener.Start()
+        Dim closedPort As Integer = CType(listener.LocalEndpoint, Net.IPEndPoint).Port
+        listener.Stop()
+        SetMailServer(closedPort)
+        Dim main As MainForm = OpenCampaign(NewSession(), New String() {"ann@example.com", "bob@example.com"})
+        Try
+            Send(main)
+            Assert.Equal("2,2", Statuses(main))
+            Assert.Equal("2,2 0/2", Saved(main))
+        Finally
+            CloseAll(main)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TrialSessionStopsAtTheSendLimit()
+        SetMailServer(StandInMailServers.SmtpPort)
+        Dim session As MELRANIXSession = NewSession()
+        session.IsValidated = True
+        session.IsTrailVersion = True
+        Dim main As MainForm = OpenCampaign(session, New String() {"ann@example.com", "bob@example.com"})
+        Try
+            ' This session has sent to all but one of the recipients it may reach.
+            GetType(MainForm).GetField("m_TrialSendCount", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(main, Infrastructure.InfConstant.MELRANIX_TRAIL_SEND_LIMIT - 1)
+            Send(main)
+            Assert.Equal("0,1", Statuses(main))
+            Assert.Single(m_Mail.Received())
+            Assert.Equal(String.Format(MainLabel.GetString("TrialSendLimit"), Infrastructure.InfConstant.MELRANIX_TRAIL_SEND_LIMIT), Part(Of Label)(main.m_progress, "LblProgress").Text)
+        Finally
+            CloseAll(main)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PopBeforeSendLogsInBeforeSending()
+        SetMailServer(StandInMailServers.SmtpPort, popBeforeSend:=True)
+        Dim main As MainForm = OpenCampaign(NewSession(), New String() {"ann@example.com"})
+        Try
+            Send(main)
+            Assert.Equal("0", Statuses(main))
+            Assert.Contains("Login: user=<melranix>", File.ReadAllText(Path.Combine(m_Mail.Folder, "dovecot.log")))
+        Finally
+            CloseAll(main)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TestEmailGoesToTheGivenAddressMergedForIt()
+        SetMailServer(StandInMailServers.SmtpPort)
+        Dim main As MainForm = OpenCampaign(NewSession(), New String() {"ann@example.com"})
+        Dim messages As New List(Of String)
+        Dim timer As New Timer With {.Interval = 100}
+        Dim typed As Boolean = False
+        AddHandler timer.Tick, Sub()
+                                   For Each f As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form).ToList()
+                                       If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible Then
+                                           messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)))
+                                           f.DialogResult = DialogResult.OK
+                                       ElseIf TypeOf f Is SendTestEmailForm AndAlso f.Visible AndAlso Not typed Then
+                                           typed = True
+                                           Part(Of TextBox)(f, "TxtEmailAddress").Text = "ann@example.com"
+                                           ' Out of this tick, so that the next tick answers the message box.
+                                           f.BeginInvoke(New MethodInvoker(Sub()
+                                                                               Part(Of Button)(f, "CmdSend").PerformClick()
+                                                                               Part(Of Button)(f, "CmdClose").PerformClick()
+                                                                           End Sub))
+                                       End If
+                                   Next
+                               End Sub
+        Try
+            timer.Start()
+            Part(Of Button)(main, "CmdSendTest").PerformClick()
+            timer.Stop()
+            Assert.Equal(New String() {"The test email has been sent."}, messages.ToArray())
+            Assert.Contains("Subject: Offer for ann", m_Mail.Received().Single())
+            ' A test e-mail saves nothing.
+            Assert.Equal("", Part(Of TextBox)(main, "TxtCampaignID").Text)
+            Assert.Equal("1", Statuses(main))
+        Finally
+            timer.Dispose()
+            CloseAll(main)
+        End Try
+    End Sub
+End Class
