@@ -106,7 +106,6 @@ Namespace DotNetOpenMail
                 part.ContentDisposition = New ContentDisposition(ContentDisposition.Inline)
                 part.ContentId = m_ContentId
             End If
-            ' After the disposition, which would otherwise drop its file name.
             part.FileName = m_File.Name
             Return part
         End Function
@@ -125,6 +124,7 @@ Namespace DotNetOpenMail
     Public Class EmailMessage
         Public FromAddress As EmailAddress
         Public HeaderCharSet As System.Text.Encoding = System.Text.Encoding.UTF8
+        ' MimeKit chooses how each header is encoded; the setting is kept for the callers.
         Public HeaderEncoding As EncodingType = EncodingType.QuotedPrintable
         Public Subject As String
         Public ReadOnly ToAddresses As New EmailAddressCollection
@@ -145,7 +145,7 @@ Namespace DotNetOpenMail
         End Sub
 
         ''' <summary>The message in MIME form: mixed(alternative-or-related body, attachments).</summary>
-        Public Function ToMimeMessage() As MimeMessage
+        Friend Function ToMimeMessage() As MimeMessage
             Dim message As New MimeMessage()
             message.From.Add(FromAddress.Mailbox)
             For Each a As EmailAddress In ToAddresses

@@ -358,10 +358,23 @@ Namespace Main
             Dim frmMailServerConfig As New MailServerConfig(MELRANIXSession)
             frmMailServerConfig.TabMailServerConfig.SelectedIndex = intPageIndex
             frmMailServerConfig.ShowDialog()
+            ' The mailbox service reads the bounce and opt-out mailboxes: a change to them restarts it.
+            If frmMailServerConfig.m_ServiceSettingChanged Then
+                Dim msgList As New MessageList
+                Try
+                    If Not (StopService(msgList) AndAlso StartService(msgList)) Then MessageHelper.ShowMsg(ScreenMessage.ScreenMessageType.Error, msgList)
+                Catch ex As Exception
+                    MessageHelper.ShowExceptionWithLog(ex, Me.Name, ex.Message)
+                End Try
+            End If
         End Sub
 
         Private Sub MenuPOP3Management_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuPOP3Management.Click
             OpenMailConfigTabPage(1)
+        End Sub
+
+        Private Sub MenuSMTPConfigure_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuSMTPConfigure.Click
+            OpenMailConfigTabPage(0)
         End Sub
 
         Private Sub MenuResetSentToNotSend_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuResetAllToNotSent.Click
@@ -636,14 +649,6 @@ Namespace Main
             ShowRenameForm()
         End Sub
 
-        Private Sub ListView1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles LVAttachment.KeyDown
-            If e.KeyCode = Keys.Delete Then
-                ' Walks backwards because each Remove shrinks SelectedItems.
-                For i As Integer = LVAttachment.SelectedItems.Count - 1 To 0 Step -1
-                    LVAttachment.SelectedItems.Item(i).Remove()
-                Next
-            End If
-        End Sub
         Private Sub AddAttachment(ByVal filePath As String)
             Dim lviListViewItem As New ListViewItem
             Dim fileUtility As New FileSystemUtility
