@@ -268,7 +268,7 @@ Public Class SendTests
             timer.Start()
             Part(Of Button)(main, "CmdSendTest").PerformClick()
             timer.Stop()
-            Assert.Equal(New String() {"The test email has been sent."}, messages.ToArray())
+            Assert.Equal(New String() {"A test email has been sent to ann@example.com."}, messages.ToArray())
             Assert.Contains("Subject: Offer for ann", m_Mail.Received().Single())
             ' A test e-mail saves nothing.
             Assert.Equal("", Part(Of TextBox)(main, "TxtCampaignID").Text)

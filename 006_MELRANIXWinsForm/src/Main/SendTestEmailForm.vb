@@ -53,7 +53,7 @@ Namespace Main
             Dim sent As Boolean = m_objform.SendTestEmail(TxtEmailAddress.Text.Trim)
             Me.Cursor = Cursors.Default
             If sent Then
-                MessageHelper.ShowMsg(Infrastructure.Web.UI.ScreenMessage.ScreenMessageType.Info, MessageHelper.GetMessageText(MSG_TEST_EMAIL_SENT))
+                MessageHelper.ShowMsg(Infrastructure.Web.UI.ScreenMessage.ScreenMessageType.Info, String.Format(MessageHelper.GetMessageText(MSG_TEST_EMAIL_SENT), TxtEmailAddress.Text.Trim))
             Else
                 MessageHelper.ShowMsg(Infrastructure.Web.UI.ScreenMessage.ScreenMessageType.Warning, MessageHelper.GetMessageText(MSG_TEST_EMAIL_NOT_SENT))
             End If
