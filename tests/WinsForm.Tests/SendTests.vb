@@ -167,20 +167,31 @@ Public Class SendTests
             Assert.Equal("0,1,0", Statuses(main))
             Assert.Equal("0,1,0 2/0", Saved(main))
             Assert.Equal(String.Format(MainLabel.GetString("SuccessFailStatus"), 2, 0), Part(Of StatusBarPanel)(main, "StatusPanel2").Text)
+            ' OK on the progress window gives the main window back.
+            Assert.False(main.Enabled)
+            Part(Of Button)(main.m_progress, "CmdOK").PerformClick()
             Assert.True(main.Enabled)
+            Assert.Null(main.m_progress)
         Finally
             CloseAll(main)
         End Try
     End Sub
 
     <Fact>
-    Public Sub StoppedSendLeavesTheRestNotSent()
+    Public Sub PausedResumedAndStoppedSendLeavesTheRestNotSent()
         ' Speed 0 waits 10 seconds between mails: Stop comes after the first.
         SetMailServer(StandInMailServers.SmtpPort, "0")
         Dim main As MainForm = OpenCampaign(NewSession(), New String() {"ann@example.com", "bob@example.com", "cy@example.com"})
         Try
             Answering(DialogResult.OK, Sub() Part(Of MenuItem)(main, "MenuSend").PerformClick())
             WaitFor(Function() Statuses(main) <> "1,1,1")
+            ' Pause holds the run; Resume goes on with it (without POP before send).
+            Part(Of Button)(main.m_progress, "CmdParse").PerformClick()
+            Assert.False(Part(Of Timer)(main, "Timer1").Enabled)
+            Assert.True(main.m_timerChecker)
+            Part(Of Button)(main.m_progress, "CmdResume").PerformClick()
+            Assert.True(Part(Of Timer)(main, "Timer1").Enabled)
+            Assert.False(Part(Of Timer)(main, "PopConnectionTimer").Enabled)
             Part(Of Button)(main.m_progress, "CmdStop").PerformClick()
             Assert.False(main.m_timerChecker)
             Assert.Null(main.m_progress)

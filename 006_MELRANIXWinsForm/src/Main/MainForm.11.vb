@@ -25,6 +25,8 @@ Namespace Main
         Private m_SendBlockSize As Long
         Private m_SendInterval As Long
         Private m_SendWaitInterval As Long
+        ''' <summary>POP before send is on for this run: PopConnectionTimer logs in again every POP interval.</summary>
+        Private m_PopBeforeSend As Boolean
         ''' <summary>Recipients sent to in this session, counted against the trial version's limit.</summary>
         Private m_TrialSendCount As Integer
 #End Region
@@ -43,6 +45,8 @@ Namespace Main
         ''' </summary>
         Public Sub SendEmail()
             If m_timerChecker AndAlso m_SendRows IsNot Nothing Then
+                ' The progress window's Resume restarts PopConnectionTimer whatever the setting.
+                If Not m_PopBeforeSend Then PopConnectionTimer.Stop()
                 Timer1.Start()
                 Exit Sub
             End If
@@ -65,13 +69,15 @@ Namespace Main
                 Me.Enabled = False
 
                 Timer1.Interval = 1
+                m_PopBeforeSend = False
                 Dim mailConfigHldr As New MailServerConfigHandler(MELRANIXSession)
                 Try
                     Dim hostName As String = "", userName As String = "", password As String = ""
                     Dim portNo As Short
                     Dim waitInterval, popInterval As Long
                     If mailConfigHldr.GetPopB4SendConfig("SMTP", hostName, portNo, userName, password, waitInterval, popInterval) Then
-                        ' The first mail waits for the login delay after the POP3 login.
+                        ' The first mail waits for the POP wait interval after the POP3 login.
+                        m_PopBeforeSend = True
                         PopConnectionStartThread()
                         PopConnectionTimer.Interval = CInt(Math.Max(1, popInterval))
                         PopConnectionTimer.Start()
@@ -88,20 +94,20 @@ Namespace Main
         End Sub
 
         ''' <summary>
-        ''' Ends the sending run (the progress window's Stop or OK): the recipients not reached keep
-        ''' Not sent.
+        ''' Ends the sending run (the progress window's Stop or OK, which then closes it): the
+        ''' recipients not reached keep Not sent, and the main window is usable again.
         ''' </summary>
         Public Sub StopTimer()
             EndSendRun()
             m_timerChecker = False
             m_progress = Nothing
+            Me.Enabled = True
         End Sub
 
         Private Sub EndSendRun()
             Timer1.Stop()
             PopConnectionTimer.Stop()
             m_SendRows = Nothing
-            Me.Enabled = True
             CalTotalCount()
         End Sub
 
@@ -181,7 +187,7 @@ Namespace Main
             End Try
         End Sub
 
-        ''' <summary>The run is over: the progress window keeps only its OK button.</summary>
+        ''' <summary>The run is over: the progress window keeps its OK button, which gives the main window back.</summary>
         Private Sub EndSending(ByVal text As String)
             EndSendRun()
             m_timerChecker = False
