@@ -88,6 +88,10 @@ Namespace Main
                 End Try
                 Timer1.Start()
             Catch ex As Exception
+                If m_progress IsNot Nothing Then
+                    m_progress.stopButtonClicked = True
+                    m_progress.Close()
+                End If
                 StopTimer()
                 MessageHelper.ShowExceptionWithLog(ex, Me.Name, ex.Message)
             End Try
