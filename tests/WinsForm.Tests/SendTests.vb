@@ -80,6 +80,8 @@ Public Class SendTests
             config.FLD_SETTING_26 = IIf(popBeforeSend, "1", "0") : config.FLD_SETTING_27 = "127.0.0.1"
             config.FLD_SETTING_28 = "melranix" : config.FLD_SETTING_29 = "melranix" : config.FLD_SETTING_30 = StandInMailServers.Pop3Port.ToString()
             config.FLD_SETTING_31 = "0"
+            ' Plain SMTP without login, whatever other tests left.
+            config.FLD_CONNECTSSL = "0" : config.FLD_SETTING_33 = "0"
             handler.Save(config)
         Finally
             handler.Remove()
@@ -155,13 +157,13 @@ Public Class SendTests
 
     <Fact>
     Public Sub CampaignSentFromTheMainWindowArrivesMergedWithItsAttachment()
-        Dim main As MainForm = OpenCampaign(NewSession(), New String() {"ann@example.com", "bob@example.com", "cy@example.com"}, "bob@example.com")
+        SetMailServer(StandInMailServers.SmtpPort)
+        Dim main As MainForm = OpenCampaign(NewSession(), New String() {"ann@send.test", "bob@send.test", "cy@send.test"}, "bob@send.test")
         Try
-            SetMailServer(StandInMailServers.SmtpPort)
             Send(main)
             Dim received() As String = m_Mail.Received()
             Assert.Equal(2, received.Length)
-            Assert.Single(received.Where(Function(m) m.Contains("Subject: Offer for ann") AndAlso m.Contains("To: ann <ann@example.com>")))
+            Assert.Single(received.Where(Function(m) m.Contains("Subject: Offer for ann") AndAlso m.Contains("To: ann <ann@send.test>")))
             Assert.Single(received.Where(Function(m) m.Contains("Subject: Offer for cy")))
             Assert.All(received, Sub(m) Assert.Contains("filename=price-list.txt", m))
             Assert.Equal("0,1,0", Statuses(main))
@@ -181,7 +183,7 @@ Public Class SendTests
     Public Sub PausedResumedAndStoppedSendLeavesTheRestNotSent()
         ' Speed 0 waits 10 seconds between mails: Stop comes after the first.
         SetMailServer(StandInMailServers.SmtpPort, "0")
-        Dim main As MainForm = OpenCampaign(NewSession(), New String() {"ann@example.com", "bob@example.com", "cy@example.com"})
+        Dim main As MainForm = OpenCampaign(NewSession(), New String() {"ann@send.test", "bob@send.test", "cy@send.test"})
         Try
             Answering(DialogResult.OK, Sub() Part(Of MenuItem)(main, "MenuSend").PerformClick())
             WaitFor(Function() Statuses(main) <> "1,1,1")
@@ -210,7 +212,7 @@ Public Class SendTests
         Dim closedPort As Integer = CType(listener.LocalEndpoint, Net.IPEndPoint).Port
         listener.Stop()
         SetMailServer(closedPort)
-        Dim main As MainForm = OpenCampaign(NewSession(), New String() {"ann@example.com", "bob@example.com"})
+        Dim main As MainForm = OpenCampaign(NewSession(), New String() {"ann@send.test", "bob@send.test"})
         Try
             Send(main)
             Assert.Equal("2,2", Statuses(main))
@@ -226,7 +228,7 @@ Public Class SendTests
         Dim session As MELRANIXSession = NewSession()
         session.IsValidated = True
         session.IsTrailVersion = True
-        Dim main As MainForm = OpenCampaign(session, New String() {"ann@example.com", "bob@example.com"})
+        Dim main As MainForm = OpenCampaign(session, New String() {"ann@send.test", "bob@send.test"})
         Try
             ' This session has sent to all but one of the recipients it may reach.
             GetType(MainForm).GetField("m_TrialSendCount", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(main, Infrastructure.InfConstant.MELRANIX_TRAIL_SEND_LIMIT - 1)
@@ -242,7 +244,7 @@ Public Class SendTests
     <Fact>
     Public Sub PopBeforeSendLogsInBeforeSending()
         SetMailServer(StandInMailServers.SmtpPort, popBeforeSend:=True)
-        Dim main As MainForm = OpenCampaign(NewSession(), New String() {"ann@example.com"})
+        Dim main As MainForm = OpenCampaign(NewSession(), New String() {"ann@send.test"})
         Try
             Send(main)
             Assert.Equal("0", Statuses(main))
@@ -255,7 +257,7 @@ Public Class SendTests
     <Fact>
     Public Sub TestEmailGoesToTheGivenAddressMergedForIt()
         SetMailServer(StandInMailServers.SmtpPort)
-        Dim main As MainForm = OpenCampaign(NewSession(), New String() {"ann@example.com"})
+        Dim main As MainForm = OpenCampaign(NewSession(), New String() {"ann@send.test"})
         Dim messages As New List(Of String)
         Dim timer As New Timer With {.Interval = 100}
         Dim typed As Boolean = False
@@ -266,7 +268,7 @@ Public Class SendTests
                                            f.DialogResult = DialogResult.OK
                                        ElseIf TypeOf f Is SendTestEmailForm AndAlso f.Visible AndAlso Not typed Then
                                            typed = True
-                                           Part(Of TextBox)(f, "TxtEmailAddress").Text = "ann@example.com"
+                                           Part(Of TextBox)(f, "TxtEmailAddress").Text = "ann@send.test"
                                            ' Out of this tick, so that the next tick answers the message box.
                                            f.BeginInvoke(New MethodInvoker(Sub()
                                                                                Part(Of Button)(f, "CmdSend").PerformClick()
@@ -279,7 +281,7 @@ Public Class SendTests
             timer.Start()
             Part(Of Button)(main, "CmdSendTest").PerformClick()
             timer.Stop()
-            Assert.Equal(New String() {"A test email has been sent to ann@example.com."}, messages.ToArray())
+            Assert.Equal(New String() {"A test email has been sent to ann@send.test."}, messages.ToArray())
             Assert.Contains("Subject: Offer for ann", m_Mail.Received().Single())
             ' A test e-mail saves nothing.
             Assert.Equal("", Part(Of TextBox)(main, "TxtCampaignID").Text)
