@@ -213,17 +213,5 @@ Namespace Main
         End Function
 #End Region
 
-#Region "Jobs of the other issues (empty until those issues fill them)"
-        Public Sub SendEmail()
-        End Sub
-
-        Public Sub StopTimer()
-        End Sub
-
-        Private Sub PopConnectionStartThread()
-        End Sub
-
-#End Region
-
     End Class
 End Namespace
