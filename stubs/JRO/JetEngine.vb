@@ -25,13 +25,9 @@ Namespace JRO
 
         ' The file named by "Data Source=" in a Jet connection string, with '\' turned into '/'.
         Private Shared Function DataSource(ByVal connection As String) As String
-            For Each part As String In connection.Split(";"c)
-                Dim pair() As String = part.Split(New Char() {"="c}, 2)
-                If pair.Length = 2 AndAlso pair(0).Trim().Equals("Data Source", StringComparison.OrdinalIgnoreCase) Then
-                    Return pair(1).Trim().Replace("\"c, "/"c)
-                End If
-            Next
-            Throw New ArgumentException("No Data Source in the connection string.")
+            Dim settings As New Data.Common.DbConnectionStringBuilder()
+            settings.ConnectionString = connection
+            Return CStr(settings("Data Source")).Replace("\"c, "/"c)
         End Function
 
     End Class
