@@ -110,7 +110,7 @@ Namespace Lesnikowski.Mail
         End Property
         Public ReadOnly Property HtmlData() As MimeData Implements ISimpleMailMessage.HtmlData
             Get
-                Dim part As TextPart = FindText(True)
+                Dim part As TextPart = FindHtml()
                 Return If(part Is Nothing, Nothing, New MimeData(part))
             End Get
         End Property
@@ -139,10 +139,10 @@ Namespace Lesnikowski.Mail
             Return MimeMessage.ToString()
         End Function
 
-        Private Function FindText(ByVal html As Boolean) As TextPart
+        Private Function FindHtml() As TextPart
             For Each part As MimeEntity In MimeMessage.BodyParts
                 Dim text As TextPart = TryCast(part, TextPart)
-                If text IsNot Nothing AndAlso Not text.IsAttachment AndAlso text.IsHtml = html Then Return text
+                If text IsNot Nothing AndAlso Not text.IsAttachment AndAlso text.IsHtml Then Return text
             Next
             Return Nothing
         End Function
