@@ -220,7 +220,14 @@ Public Class FileSystemUtility
 
     Public Sub DisplayFile(ByVal fileFullPath As String)
         If File.Exists(fileFullPath) Then
-            Process.Start(fileFullPath)
+            ' Starting a file path opens it in the program Windows associates with its type;
+            ' elsewhere the desktop's opener (xdg-open) does, given the path in the system's own
+            ' separators.
+            If Environment.OSVersion.Platform = PlatformID.Unix Then
+                Process.Start("xdg-open", """" & fileFullPath.Replace("\"c, "/"c) & """")
+            Else
+                Process.Start(fileFullPath)
+            End If
         End If
     End Sub
 

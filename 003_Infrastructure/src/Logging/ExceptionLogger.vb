@@ -152,16 +152,7 @@ Namespace Logging
             ' created it.
             If Not logDirPath Is Nothing And logDirPath <> "" Then
                 logDirPath = logDirPath + System.IO.Path.DirectorySeparatorChar + STR_EXCEL_ERROR_FILENAME
-                If IO.File.Exists(logDirPath) Then
-                    ' Starting a file path opens it in the program Windows associates with .csv;
-                    ' elsewhere the desktop's opener (xdg-open) does, given the path in the
-                    ' system's own separators.
-                    If Environment.OSVersion.Platform = PlatformID.Unix Then
-                        Process.Start("xdg-open", """" & logDirPath.Replace("\"c, "/"c) & """")
-                    Else
-                        Process.Start(logDirPath)
-                    End If
-                End If
+                util.DisplayFile(logDirPath)
             End If
 
         End Sub
