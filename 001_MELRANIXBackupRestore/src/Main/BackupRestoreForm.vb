@@ -359,11 +359,10 @@ Public Class BackupRestoreForm
 
     ''' <summary>
     ''' Under Mono every managed program's process is named after Mono itself; the program's
-    ''' assembly is one of the process's modules. Neither this tool's own process nor a process
-    ''' whose modules cannot be read runs it.
+    ''' assembly is one of the process's modules. A process whose modules cannot be read does not
+    ''' run it.
     ''' </summary>
     Private Function RunsModule(ByVal proc As System.Diagnostics.Process, ByVal moduleName As String) As Boolean
-        If proc.Id = System.Diagnostics.Process.GetCurrentProcess().Id Then Return False
         Try
             For Each m As System.Diagnostics.ProcessModule In proc.Modules
                 If m.ModuleName = moduleName Then Return True
