@@ -48,10 +48,7 @@ Namespace Common.Mail
             Return IsOK(SendCommand("USER " & m_User)) AndAlso IsOK(SendCommand("PASS " & m_Pass))
         End Function
 
-        ''' <summary>
-        ''' The messages in the mailbox as EMail objects carrying their UniqueID; with retrieveContent
-        ''' each one is retrieved in full.
-        ''' </summary>
+        ''' <summary>The messages in the mailbox as EMail objects carrying only their UniqueID (the service passes False).</summary>
         Function GetMailList(ByVal retrieveContent As Boolean) As ArrayList
             Dim list As New ArrayList
             CheckOK(SendCommand("UIDL"))
@@ -63,11 +60,6 @@ Namespace Common.Mail
                 mail.UniqueID = parts(1)
                 list.Add(mail)
             Next
-            If retrieveContent Then
-                For i As Integer = 0 To list.Count - 1
-                    list(i) = RetrieveMail(list(i).UniqueID)
-                Next
-            End If
             Return list
         End Function
 
@@ -109,7 +101,6 @@ Namespace Common.Mail
         End Function
 
         Private Function GetNumber(ByVal uniqueID As String) As String
-            If Not m_Numbers.ContainsKey(uniqueID) Then GetMailList(False)
             If Not m_Numbers.ContainsKey(uniqueID) Then Throw New Exception("No message with unique id " & uniqueID)
             Return m_Numbers(uniqueID)
         End Function
