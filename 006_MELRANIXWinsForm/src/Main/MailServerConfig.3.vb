@@ -41,7 +41,7 @@ Namespace Main
             End Try
         End Sub
 
-        Private Shared Sub ConnectPOP3(ByVal host As String, ByVal port As Integer, ByVal user As String, ByVal password As String, ByVal ssl As Boolean)
+        Friend Shared Sub ConnectPOP3(ByVal host As String, ByVal port As Integer, ByVal user As String, ByVal password As String, ByVal ssl As Boolean)
             Dim client As New Lesnikowski.Client.Pop3()
             client.User = user.Trim
             client.Password = password

@@ -127,18 +127,7 @@ Namespace Main
                 Dim portNo As Short
                 Dim waitInterval, popInterval As Long
                 If Not mailConfigHldr.GetPopB4SendConfig("SMTP", hostName, portNo, userName, password, waitInterval, popInterval) Then Exit Sub
-                Using client As New Net.Sockets.TcpClient(hostName, portNo)
-                    Dim reader As New IO.StreamReader(client.GetStream(), System.Text.Encoding.ASCII)
-                    Dim writer As New IO.StreamWriter(client.GetStream(), System.Text.Encoding.ASCII)
-                    writer.NewLine = ControlChars.CrLf
-                    writer.AutoFlush = True
-                    Dim reply As String = reader.ReadLine()
-                    For Each command As String In New String() {"USER " & userName, "PASS " & password, "QUIT"}
-                        If Not reply.StartsWith("+OK") Then Throw New Exception("POP3: " & reply)
-                        writer.WriteLine(command)
-                        reply = reader.ReadLine()
-                    Next
-                End Using
+                MailServerConfig.ConnectPOP3(hostName, portNo, userName, password, False)
             Catch ex As Exception
                 Infrastructure.Logging.ExceptionLogger.WinAppLogError("POP before send", ex)
             Finally
