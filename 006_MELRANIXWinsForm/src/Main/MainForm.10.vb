@@ -116,18 +116,14 @@ Namespace Main
                 v_campaignHandler.DeleteAll(New String() {tableName}, New String() {}, New Object() {})
 
                 Dim v_headerRO As New CampaignDtlRO
-                For Each fieldName As String In v_headerRO.DataFieldNames
-                    v_headerRO(fieldName) = m_CampaignDtlHeaderRO(fieldName)
-                Next
+                v_headerRO.CopyFieldValues(m_CampaignDtlHeaderRO)
                 v_headerRO.TableName = tableName
                 v_headerRO.FLD_LIST_TYPE = "0"
                 v_campaignHandler.Save(v_headerRO)
 
                 For Each row As DataRow In dtEmail.Rows
                     Dim v_campaignDtlRO As New CampaignDtlRO
-                    For Each col As DataColumn In dtEmail.Columns
-                        If Not IsDBNull(row(col)) Then v_campaignDtlRO(col.ColumnName) = CStr(row(col))
-                    Next
+                    v_campaignDtlRO.LoadData(row)
                     v_campaignDtlRO.FLD_EMAIL = Formatter.ReplaceNullString(v_campaignDtlRO.FLD_EMAIL)
                     v_campaignDtlRO.TableName = tableName
                     v_campaignDtlRO.FLD_LIST_TYPE = "1"

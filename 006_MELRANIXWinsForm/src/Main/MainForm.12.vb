@@ -236,9 +236,7 @@ Namespace Main
         ''' <summary>One recipient, as the e-mail handler takes it: the grid row's fields.</summary>
         Private Function RecipientTO(ByVal row As DataRow) As CampaignDtlTO
             Dim v_campaignDtlRO As New CampaignDtlRO
-            For Each col As DataColumn In row.Table.Columns
-                If Not IsDBNull(row(col)) Then v_campaignDtlRO(col.ColumnName) = CStr(row(col))
-            Next
+            v_campaignDtlRO.LoadData(row)
             Dim v_campaignDtlTO As New CampaignDtlTO
             v_campaignDtlTO.AddRecord(v_campaignDtlRO)
             Return v_campaignDtlTO
