@@ -1,4 +1,3 @@
-Imports System.Diagnostics
 Imports System.IO
 Imports System.Reflection
 Imports Infrastructure.Data
@@ -11,40 +10,6 @@ Imports MELRANIX.App.OptOut.Entity
 Imports MELRANIX.WinService
 Imports Xunit
 
-''' <summary>The stand-in mail servers (stubs/mail/mail.sh) in a temp folder, stopped after the tests.</summary>
-Public Class MailServers
-    Implements IDisposable
-    Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "melranix-mail-" & Guid.NewGuid().ToString("N"))
-
-    Public Sub New()
-        Run("start")
-    End Sub
-
-    ''' <summary>Puts a message into a mailbox (optout, bounce) through the SMTP stand-in.</summary>
-    Public Sub Deliver(ByVal mailbox As String, ByVal from As String, ByVal subject As String, ByVal body As String)
-        Using client As New System.Net.Mail.SmtpClient("127.0.0.1", 10025)
-            client.Send(from, mailbox & "@localhost", subject, body)
-        End Using
-    End Sub
-
-    Public Function Messages(ByVal mailbox As String) As String()
-        Return Directory.GetFiles(Path.Combine(Folder, "mail", mailbox, "new")).Concat(Directory.GetFiles(Path.Combine(Folder, "mail", mailbox, "cur"))).ToArray()
-    End Function
-
-    Private Sub Run(ByVal action As String)
-        Dim script As String = Path.Combine(Path.GetDirectoryName(GetType(MailServers).Assembly.Location), "..", "..", "stubs", "mail", "mail.sh")
-        Using p As Process = Process.Start(New ProcessStartInfo("bash", String.Format("""{0}"" {1} ""{2}""", script, action, Folder)) With {.UseShellExecute = False})
-            p.WaitForExit()
-            If p.ExitCode <> 0 Then Throw New Exception("mail.sh " & action & " failed")
-        End Using
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Run("stop")
-        Directory.Delete(Folder, True)
-    End Sub
-End Class
-
 ''' <summary>
 ''' The service's timer tick (both jobs, as the service runs them) against the stand-in POP3 server, with
 ''' the mailboxes set in the 'SMTP' row of mail_server_config_list: plain POP3Client, or SSL through Pop3.
@@ -55,9 +20,7 @@ Public Class WinSerOptOutTests
 
     Public Sub New(ByVal mail As MailServers)
         m_Mail = mail
-        For Each message As String In mail.Messages("optout").Concat(mail.Messages("bounce"))
-            File.Delete(message)
-        Next
+        mail.Clear("optout", "bounce")
         File.Delete(Path.Combine(TestHost.Root, "PR-MMM.dbm"))
         For Each folder As String In New String() {"OptOut", "OptOut_Undetermine", "Bounce_Undetermine"}
             If Directory.Exists(Path.Combine(TestHost.Root, folder)) Then Directory.Delete(Path.Combine(TestHost.Root, folder), True)
@@ -73,8 +36,8 @@ Public Class WinSerOptOutTests
         Dim config As New MailServerConfigRO
         config.FLD_SERVER_TYPE = "SMTP"
         config = handler.FindByPK(config)
-        config.FLD_SETTING_4 = "127.0.0.1" : config.FLD_SETTING_5 = "bounce" : config.FLD_SETTING_6 = "bounce" : config.FLD_SETTING_11 = "11110"
-        config.FLD_SETTING_7 = "127.0.0.1" : config.FLD_SETTING_8 = "optout" : config.FLD_SETTING_9 = "optout" : config.FLD_SETTING_12 = "11110"
+        config.FLD_SETTING_4 = "127.0.0.1" : config.FLD_SETTING_5 = "bounce" : config.FLD_SETTING_6 = "bounce" : config.FLD_SETTING_11 = m_Mail.Pop3Port.ToString()
+        config.FLD_SETTING_7 = "127.0.0.1" : config.FLD_SETTING_8 = "optout" : config.FLD_SETTING_9 = "optout" : config.FLD_SETTING_12 = m_Mail.Pop3Port.ToString()
         config.FLD_SETTING_18 = "1" : config.FLD_SETTING_21 = "1"
         config.FLD_HARDBOUNCESSL = IIf(ssl, "1", "0") : config.FLD_OUPOUTSSL = IIf(ssl, "1", "0")
         config.Modify()

@@ -1,4 +1,3 @@
-Imports System.Diagnostics
 Imports System.IO
 Imports System.Reflection
 Imports System.Resources
@@ -11,43 +10,11 @@ Imports MELRANIX.WinsForm.Common
 Imports MELRANIX.WinsForm.Main
 Imports Xunit
 
-''' <summary>The stand-in SMTP and POP3 servers (stubs/mail/mail.sh) on ports of these tests, in a temp folder.</summary>
-Public Class StandInMailServers
-    Implements IDisposable
-    Public Const SmtpPort As Integer = 10125
-    Public Const Pop3Port As Integer = 11210
-    Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "melranix-send-" & Guid.NewGuid().ToString("N"))
-
+''' <summary>The stand-in mail servers on ports of these tests.</summary>
+Public Class SendMailServers
+    Inherits MailServers
     Public Sub New()
-        MailScript("start")
-    End Sub
-
-    ''' <summary>The texts of the messages the SMTP server has stored (any recipient lands in melranix).</summary>
-    Public Function Received() As String()
-        Return Directory.GetFiles(Path.Combine(Folder, "mail", "melranix", "new")).Select(Function(f) File.ReadAllText(f)).ToArray()
-    End Function
-
-    Public Sub Clear()
-        For Each f As String In Directory.GetFiles(Path.Combine(Folder, "mail", "melranix", "new"))
-            File.Delete(f)
-        Next
-    End Sub
-
-    Private Sub MailScript(ByVal action As String)
-        Dim script As String = Path.Combine(Path.GetDirectoryName(GetType(StandInMailServers).Assembly.Location), "..", "..", "stubs", "mail", "mail.sh")
-        Dim info As New ProcessStartInfo("bash", String.Format("""{0}"" {1} ""{2}""", script, action, Folder)) With {.UseShellExecute = False}
-        info.EnvironmentVariables("SMTP_PORT") = SmtpPort.ToString()
-        info.EnvironmentVariables("POP3_PORT") = Pop3Port.ToString()
-        info.EnvironmentVariables("POP3S_PORT") = "10995"
-        Using p As Process = Process.Start(info)
-            p.WaitForExit()
-            Assert.True(p.ExitCode = 0, "mail.sh " & action)
-        End Using
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        MailScript("stop")
-        Directory.Delete(Folder, True)
+        MyBase.New(10125, 11210, 10995)
     End Sub
 End Class
 
@@ -56,20 +23,25 @@ End Class
 ''' 'SMTP' mail server settings name (the stand-in here).
 ''' </summary>
 Public Class SendTests
-    Implements IClassFixture(Of StandInMailServers)
+    Implements IClassFixture(Of SendMailServers)
     Private Shared ReadOnly MainLabel As New ResourceManager("MELRANIX.WinsForm.MainLabel", GetType(MainForm).Assembly)
-    Private ReadOnly m_Mail As StandInMailServers
+    Private ReadOnly m_Mail As SendMailServers
     Private ReadOnly m_Attachment As String
 
-    Public Sub New(ByVal mail As StandInMailServers)
+    Public Sub New(ByVal mail As SendMailServers)
         m_Mail = mail
-        mail.Clear()
+        mail.Clear("melranix")
         m_Attachment = Path.Combine(TestHost.Root, "price-list.txt")
         File.WriteAllText(m_Attachment, "prices")
     End Sub
 
+    ''' <summary>The texts of the messages the SMTP server has stored (any recipient lands in melranix).</summary>
+    Private Function Received() As String()
+        Return m_Mail.Messages("melranix").Select(Function(f) File.ReadAllText(f)).ToArray()
+    End Function
+
     ''' <summary>The 'SMTP' row: server 127.0.0.1 at the port, sending speed (8 = no waits), POP before send.</summary>
-    Private Shared Sub SetMailServer(ByVal port As Integer, Optional ByVal speed As String = "8", Optional ByVal popBeforeSend As Boolean = False)
+    Private Sub SetMailServer(ByVal port As Integer, Optional ByVal speed As String = "8", Optional ByVal popBeforeSend As Boolean = False)
         Dim handler As New MailServerConfigHandler(NewSession())
         Try
             Dim config As New MailServerConfigRO
@@ -78,7 +50,7 @@ Public Class SendTests
             config.Modify()
             config.FLD_SETTING_1 = "127.0.0.1" : config.FLD_SETTING_10 = port.ToString() : config.FLD_SETTING_14 = speed
             config.FLD_SETTING_26 = IIf(popBeforeSend, "1", "0") : config.FLD_SETTING_27 = "127.0.0.1"
-            config.FLD_SETTING_28 = "melranix" : config.FLD_SETTING_29 = "melranix" : config.FLD_SETTING_30 = StandInMailServers.Pop3Port.ToString()
+            config.FLD_SETTING_28 = "melranix" : config.FLD_SETTING_29 = "melranix" : config.FLD_SETTING_30 = m_Mail.Pop3Port.ToString()
             config.FLD_SETTING_31 = "0"
             ' Plain SMTP without login, whatever other tests left.
             config.FLD_CONNECTSSL = "0" : config.FLD_SETTING_33 = "0"
@@ -157,15 +129,15 @@ Public Class SendTests
 
     <Fact>
     Public Sub CampaignSentFromTheMainWindowArrivesMergedWithItsAttachment()
-        SetMailServer(StandInMailServers.SmtpPort)
+        SetMailServer(m_Mail.SmtpPort)
         Dim main As MainForm = OpenCampaign(NewSession(), New String() {"ann@send.test", "bob@send.test", "cy@send.test"}, "bob@send.test")
         Try
             Send(main)
-            Dim received() As String = m_Mail.Received()
-            Assert.Equal(2, received.Length)
-            Assert.Single(received.Where(Function(m) m.Contains("Subject: Offer for ann") AndAlso m.Contains("To: ann <ann@send.test>")))
-            Assert.Single(received.Where(Function(m) m.Contains("Subject: Offer for cy")))
-            Assert.All(received, Sub(m) Assert.Contains("filename=price-list.txt", m))
+            Dim mails() As String = Received()
+            Assert.Equal(2, mails.Length)
+            Assert.Single(mails.Where(Function(m) m.Contains("Subject: Offer for ann") AndAlso m.Contains("To: ann <ann@send.test>")))
+            Assert.Single(mails.Where(Function(m) m.Contains("Subject: Offer for cy")))
+            Assert.All(mails, Sub(m) Assert.Contains("filename=price-list.txt", m))
             Assert.Equal("0,1,0", Statuses(main))
             Assert.Equal("0,1,0 2/0", Saved(main))
             Assert.Equal(String.Format(MainLabel.GetString("SuccessFailStatus"), 2, 0), Part(Of StatusBarPanel)(main, "StatusPanel2").Text)
@@ -182,7 +154,7 @@ Public Class SendTests
     <Fact>
     Public Sub PausedResumedAndStoppedSendLeavesTheRestNotSent()
         ' Speed 0 waits 10 seconds between mails: Stop comes after the first.
-        SetMailServer(StandInMailServers.SmtpPort, "0")
+        SetMailServer(m_Mail.SmtpPort, "0")
         Dim main As MainForm = OpenCampaign(NewSession(), New String() {"ann@send.test", "bob@send.test", "cy@send.test"})
         Try
             Answering(DialogResult.OK, Sub() Part(Of MenuItem)(main, "MenuSend").PerformClick())
@@ -199,7 +171,7 @@ Public Class SendTests
             Assert.Null(main.m_progress)
             Assert.Equal("0,1,1", Statuses(main))
             Assert.Equal("0,1,1 1/0", Saved(main))
-            Assert.Single(m_Mail.Received())
+            Assert.Single(Received())
         Finally
             CloseAll(main)
         End Try
@@ -224,7 +196,7 @@ Public Class SendTests
 
     <Fact>
     Public Sub TrialSessionStopsAtTheSendLimit()
-        SetMailServer(StandInMailServers.SmtpPort)
+        SetMailServer(m_Mail.SmtpPort)
         Dim session As MELRANIXSession = NewSession()
         session.IsValidated = True
         session.IsTrailVersion = True
@@ -234,7 +206,7 @@ Public Class SendTests
             GetType(MainForm).GetField("m_TrialSendCount", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(main, Infrastructure.InfConstant.MELRANIX_TRAIL_SEND_LIMIT - 1)
             Send(main)
             Assert.Equal("0,1", Statuses(main))
-            Assert.Single(m_Mail.Received())
+            Assert.Single(Received())
             Assert.Equal(String.Format(MainLabel.GetString("TrialSendLimit"), Infrastructure.InfConstant.MELRANIX_TRAIL_SEND_LIMIT), Part(Of Label)(main.m_progress, "LblProgress").Text)
         Finally
             CloseAll(main)
@@ -243,7 +215,7 @@ Public Class SendTests
 
     <Fact>
     Public Sub PopBeforeSendLogsInBeforeSending()
-        SetMailServer(StandInMailServers.SmtpPort, popBeforeSend:=True)
+        SetMailServer(m_Mail.SmtpPort, popBeforeSend:=True)
         Dim main As MainForm = OpenCampaign(NewSession(), New String() {"ann@send.test"})
         Try
             Send(main)
@@ -256,7 +228,7 @@ Public Class SendTests
 
     <Fact>
     Public Sub TestEmailGoesToTheGivenAddressMergedForIt()
-        SetMailServer(StandInMailServers.SmtpPort)
+        SetMailServer(m_Mail.SmtpPort)
         Dim main As MainForm = OpenCampaign(NewSession(), New String() {"ann@send.test"})
         Dim messages As New List(Of String)
         Dim timer As New Timer With {.Interval = 100}
@@ -282,7 +254,7 @@ Public Class SendTests
             Part(Of Button)(main, "CmdSendTest").PerformClick()
             timer.Stop()
             Assert.Equal(New String() {"A test email has been sent to ann@send.test."}, messages.ToArray())
-            Assert.Contains("Subject: Offer for ann", m_Mail.Received().Single())
+            Assert.Contains("Subject: Offer for ann", Received().Single())
             ' A test e-mail saves nothing.
             Assert.Equal("", Part(Of TextBox)(main, "TxtCampaignID").Text)
             Assert.Equal("1", Statuses(main))
