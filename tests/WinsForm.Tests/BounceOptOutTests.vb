@@ -28,11 +28,6 @@ Public Class BounceOptOutTests
         Return name & Guid.NewGuid().ToString("N").Substring(0, 8)
     End Function
 
-    Private Shared Sub ClickToolbar(ByVal main As MainForm, ByVal index As Integer)
-        Dim toolbar As ToolBar = Part(Of ToolBar)(main, "ToolBar1")
-        GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(toolbar, New Object() {New ToolBarButtonClickEventArgs(toolbar.Buttons(index))})
-    End Sub
-
     ''' <summary>Toolbar 16 opens the bounce list; onForm works in it and the form is then closed.</summary>
     Private Shared Sub InBounceManagement(ByVal main As MainForm, ByVal onForm As Action(Of Form))
         Dim failure As Exception = Nothing
@@ -53,7 +48,7 @@ Public Class BounceOptOutTests
                                End Sub
         timer.Start()
         Try
-            ClickToolbar(main, 16)
+            MainProgramTests.ClickToolbar(main, 16)
         Finally
             timer.Dispose()
         End Try
@@ -262,7 +257,7 @@ Public Class BounceOptOutTests
     Public Sub OptOutListOpensTheOptOutImport()
         Dim main As MainForm = MainProgramTests.OpenMainWindow()
         Try
-            ClickToolbar(main, 17)
+            MainProgramTests.ClickToolbar(main, 17)
             Dim import As Form = OpenForm("ImportFileForm")
             Assert.True(Part(Of Boolean)(import, "m_isOptOut"))
             import.Close()
@@ -290,7 +285,7 @@ Public Class BounceOptOutTests
             handler.SaveDetail(list)
             handler.Remove()
 
-            Assert.Equal("", Answering(DialogResult.OK, Sub() ClickToolbar(main, 6)))
+            Assert.Equal("", Answering(DialogResult.OK, Sub() MainProgramTests.ClickToolbar(main, 6)))
             Assert.Equal("0", main.dtEmail.Rows(0)(CampaignDtlRO.FN_SUBSCRIBE))
             Assert.Equal("1", main.dtEmail.Rows(1)(CampaignDtlRO.FN_SUBSCRIBE))
             Assert.Equal("1", Part(Of Label)(main, "LblTotalSubscribed").Text)

@@ -19,22 +19,6 @@ Public Class CampaignTests
         Return MessageText.GetString(id, CultureInfo.GetCultureInfo("en-US"))
     End Function
 
-    Private Shared Function NewSession() As MELRANIXSession
-        Return New MELRANIXSession("en-US", "", "", "", Nothing, Nothing, Date.Now, True, 0, "", False, False, Nothing, Nothing)
-    End Function
-
-    Private Shared Function OpenMainWindow() As MainForm
-        Dim root As String = TestHost.Root
-        Dim main As New MainForm(New DispatcherForm, NewSession())
-        Assert.Equal("", Answering(DialogResult.OK, Sub() main.Show()))
-        Return main
-    End Function
-
-    Private Shared Sub ExitProgram(ByVal main As MainForm)
-        Answering(DialogResult.Yes, Sub() Part(Of MenuItem)(main, "MenuExit").PerformClick())
-        WaitFor(Function() main.IsDisposed)
-    End Sub
-
     ''' <summary>Runs the action; the dialog of that type it opens is handled by onDialog.</summary>
     Private Shared Sub WithDialog(ByVal typeName As String, ByVal onDialog As Action(Of Form), ByVal action As Action)
         Dim handled As Boolean = False
@@ -54,11 +38,6 @@ Public Class CampaignTests
             timer.Dispose()
         End Try
         Assert.True(handled, typeName & " did not open")
-    End Sub
-
-    Private Shared Sub ClickToolbar(ByVal main As MainForm, ByVal index As Integer)
-        Dim toolbar As ToolBar = Part(Of ToolBar)(main, "ToolBar1")
-        GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(toolbar, New Object() {New ToolBarButtonClickEventArgs(toolbar.Buttons(index))})
     End Sub
 
     ''' <summary>File, New: the header dialog is filled in and applied.</summary>
@@ -93,7 +72,7 @@ Public Class CampaignTests
         Dim name As String = "Spring " & Guid.NewGuid().ToString("N")
         Dim attachment As String = Path.Combine(TestHost.Root, "price-list.txt")
         File.WriteAllText(attachment, "prices")
-        Dim main As MainForm = OpenMainWindow()
+        Dim main As MainForm = MainProgramTests.OpenMainWindow()
         Try
             NewCampaign(main, name)
             AddRecipient(main, "ann@example.com")
@@ -105,16 +84,16 @@ Public Class CampaignTests
             WithDialog("ColumnRenameForm", Sub(rename)
                                                rename.Controls.Find("TxtCustom1", True)(0).Text = "Reference"
                                                Part(Of Button)(rename, "CmdOK").PerformClick()
-                                           End Sub, Sub() ClickToolbar(main, 12))
+                                           End Sub, Sub() MainProgramTests.ClickToolbar(main, 12))
             ' Toolbar 2 saves.
-            Assert.Contains(Msg("InfoSaveSuccess"), Answering(DialogResult.OK, Sub() ClickToolbar(main, 2)))
+            Assert.Contains(Msg("InfoSaveSuccess"), Answering(DialogResult.OK, Sub() MainProgramTests.ClickToolbar(main, 2)))
             Assert.NotEqual("", CampaignID(main))
             Assert.Equal("3", Part(Of Label)(main, "LblTotRecipient").Text)
         Finally
-            ExitProgram(main)
+            MainProgramTests.ExitProgram(main)
         End Try
 
-        Dim fresh As MainForm = OpenMainWindow()
+        Dim fresh As MainForm = MainProgramTests.OpenMainWindow()
         Try
             WithDialog("CampaignSearchListForm", Sub(list)
                                                      Part(Of TextBox)(list, "TxtCampaignName").Text = name
@@ -135,13 +114,13 @@ Public Class CampaignTests
                                              End Sub, Sub() Part(Of MenuItem)(fresh, "MenuProperty").PerformClick())
             Assert.Equal(name, shownName)
         Finally
-            ExitProgram(fresh)
+            MainProgramTests.ExitProgram(fresh)
         End Try
     End Sub
 
     <Fact>
     Public Sub SaveAsMakesASecondCampaignAndRemoveDropsItsTable()
-        Dim main As MainForm = OpenMainWindow()
+        Dim main As MainForm = MainProgramTests.OpenMainWindow()
         Try
             NewCampaign(main, "Summer")
             AddRecipient(main, "dee@example.com")
@@ -168,13 +147,13 @@ Public Class CampaignTests
             Assert.Equal("0", Part(Of Label)(main, "LblTotRecipient").Text)
             Assert.False(Part(Of MenuItem)(main, "MenuSaveAs").Enabled)
         Finally
-            ExitProgram(main)
+            MainProgramTests.ExitProgram(main)
         End Try
     End Sub
 
     <Fact>
     Public Sub SaveRefusesADuplicateOrMalformedEmail()
-        Dim main As MainForm = OpenMainWindow()
+        Dim main As MainForm = MainProgramTests.OpenMainWindow()
         Try
             NewCampaign(main, "Autumn")
             AddRecipient(main, "eve@example.com")
@@ -188,13 +167,13 @@ Public Class CampaignTests
             Assert.DoesNotContain(Msg("InfoSaveSuccess"), shown)
             Assert.Equal("", CampaignID(main))
         Finally
-            ExitProgram(main)
+            MainProgramTests.ExitProgram(main)
         End Try
     End Sub
 
     <Fact>
     Public Sub LeavingAChangedEmailCellRefusesADuplicate()
-        Dim main As MainForm = OpenMainWindow()
+        Dim main As MainForm = MainProgramTests.OpenMainWindow()
         Try
             NewCampaign(main, "Winter")
             AddRecipient(main, "gil@example.com")
@@ -211,13 +190,13 @@ Public Class CampaignTests
             Assert.Equal("", Answering(DialogResult.OK, Sub() grid.CurrentCell = New DataGridCell(1, 4)))
             Assert.Equal(4, grid.CurrentCell.ColumnNumber)
         Finally
-            ExitProgram(main)
+            MainProgramTests.ExitProgram(main)
         End Try
     End Sub
 
     <Fact>
     Public Sub ResetMenusSetTheChosenStatusesToNotSent()
-        Dim main As MainForm = OpenMainWindow()
+        Dim main As MainForm = MainProgramTests.OpenMainWindow()
         Try
             NewCampaign(main, "Reset")
             AddRecipient(main, "a@example.com", "0")
@@ -231,13 +210,13 @@ Public Class CampaignTests
             Answering(DialogResult.Yes, Sub() Part(Of MenuItem)(main, "MenuResetAllToNotSent").PerformClick())
             Assert.Equal("1,1,1", statuses())
         Finally
-            ExitProgram(main)
+            MainProgramTests.ExitProgram(main)
         End Try
     End Sub
 
     <Fact>
     Public Sub DeleteRowRemovesTheCurrentRecipientAndTheTotalsFollow()
-        Dim main As MainForm = OpenMainWindow()
+        Dim main As MainForm = MainProgramTests.OpenMainWindow()
         Try
             NewCampaign(main, "Delete")
             AddRecipient(main, "j@example.com")
@@ -253,7 +232,7 @@ Public Class CampaignTests
             Assert.Equal("2", Part(Of Label)(main, "LblTotalSubscribed").Text)
             Assert.Equal("0", Part(Of Label)(main, "LblTotalHardBounce").Text)
         Finally
-            ExitProgram(main)
+            MainProgramTests.ExitProgram(main)
         End Try
     End Sub
 End Class

@@ -33,9 +33,7 @@ Public Class ImportExportTests
         Dim mailcap As String = Path.Combine(root, "mailcap")
         File.WriteAllText(mailcap, "text/csv; touch %s.opened" & vbLf)
         Environment.SetEnvironmentVariable("MAILCAPS", mailcap)
-        Dim main As New MainForm(New DispatcherForm, If(session, MainProgramTests.NewSession()))
-        Assert.Equal("", Answering(DialogResult.OK, Sub() main.Show()))
-        Return main
+        Return MainProgramTests.OpenMainWindow(session)
     End Function
 
     ''' <summary>Clicks the menu item; returns the import or export window it opened.</summary>
@@ -298,14 +296,13 @@ Public Class ImportExportTests
             For Each menu As String In {"MenuExportMail", "MenuExportMailTemp", "MenuExportOptOut", "MenuExportOptOutTemp"}
                 Assert.False(Part(Of MenuItem)(main, menu).Enabled, menu)
             Next
-            Dim toolbar As ToolBar = Part(Of ToolBar)(main, "ToolBar1")
             For Each index As Integer In {10, 11}
-                GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(toolbar, New Object() {New ToolBarButtonClickEventArgs(toolbar.Buttons(index))})
+                MainProgramTests.ClickToolbar(main, index)
                 Assert.Null(OpenForm("ExportFileForm"))
             Next
             Assert.True(main.Enabled)
             ' Import stays: toolbar 9 opens it, Cancel gives the main window back.
-            GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(toolbar, New Object() {New ToolBarButtonClickEventArgs(toolbar.Buttons(9))})
+            MainProgramTests.ClickToolbar(main, 9)
             Dim import As Form = OpenForm("ImportFileForm")
             Assert.False(main.Enabled)
             Part(Of Button)(import, "CmdCancel").PerformClick()

@@ -15,16 +15,10 @@ Imports Xunit
 Public Class MailServerConfigTests
     Private Shared ReadOnly MessageText As New ResourceManager("MELRANIX.WinsForm.Message", GetType(MainForm).Assembly)
 
-    Private Shared Function NewSession() As MELRANIXSession
-        Return New MELRANIXSession("en-US", "", "", "", Nothing, Nothing, Date.Now, True, 0, "", False, False, Nothing, Nothing)
-    End Function
-
     ''' <summary>The main window over a fresh database.</summary>
     Private Shared Function OpenMainWindow() As MainForm
         File.Delete(Path.Combine(TestHost.Root, "PR-MMM.dbm"))
-        Dim main As New MainForm(New DispatcherForm, NewSession())
-        main.Show()
-        Return main
+        Return MainProgramTests.OpenMainWindow()
     End Function
 
     ''' <summary>
@@ -112,7 +106,7 @@ Public Class MailServerConfigTests
             main.Dispose()
         End Try
 
-        Dim handler As New MailServerConfigHandler(NewSession())
+        Dim handler As New MailServerConfigHandler(MainProgramTests.NewSession())
         Try
             Dim requested As Boolean, host, user, password, ssl, port As String, portNo As Short
             Assert.True(handler.GetBouncePOP3Config("SMTP", requested, host, user, password, portNo, ssl))
@@ -145,7 +139,7 @@ Public Class MailServerConfigTests
         Finally
             main.Dispose()
         End Try
-        Dim handler As New MailServerConfigHandler(NewSession())
+        Dim handler As New MailServerConfigHandler(MainProgramTests.NewSession())
         Try
             Dim senderName As String = Nothing, sendFrom As String = Nothing
             handler.GetNoBounceEmailConfig("SMTP", senderName, sendFrom)

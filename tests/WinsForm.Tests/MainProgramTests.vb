@@ -20,10 +20,10 @@ Public Class MainProgramTests
         Return New MELRANIXSession("en-US", "", "", "", Nothing, Nothing, Date.Now, True, 0, "", False, False, Nothing, Nothing)
     End Function
 
-    ''' <summary>The main window as the dispatcher opens it; no message box may come up.</summary>
-    Friend Shared Function OpenMainWindow() As MainForm
+    ''' <summary>The main window as the dispatcher opens it (with a new session unless one is given); no message box may come up.</summary>
+    Friend Shared Function OpenMainWindow(Optional ByVal session As MELRANIXSession = Nothing) As MainForm
         Dim root As String = TestHost.Root
-        Dim main As New MainForm(New DispatcherForm, NewSession())
+        Dim main As New MainForm(New DispatcherForm, If(session, NewSession()))
         Assert.Equal("", Answering(DialogResult.OK, Sub() main.Show()))
         Return main
     End Function
@@ -32,6 +32,12 @@ Public Class MainProgramTests
     Friend Shared Sub ExitProgram(ByVal main As MainForm)
         Answering(DialogResult.Yes, Sub() Part(Of MenuItem)(main, "MenuExit").PerformClick())
         WaitFor(Function() main.IsDisposed)
+    End Sub
+
+    ''' <summary>Clicks the main window's toolbar button of that index.</summary>
+    Friend Shared Sub ClickToolbar(ByVal main As MainForm, ByVal index As Integer)
+        Dim toolbar As ToolBar = Part(Of ToolBar)(main, "ToolBar1")
+        GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(toolbar, New Object() {New ToolBarButtonClickEventArgs(toolbar.Buttons(index))})
     End Sub
 
     <Fact>

@@ -42,7 +42,7 @@ Public Class SendTests
 
     ''' <summary>The 'SMTP' row: server 127.0.0.1 at the port, sending speed (8 = no waits), POP before send.</summary>
     Private Sub SetMailServer(ByVal port As Integer, Optional ByVal speed As String = "8", Optional ByVal popBeforeSend As Boolean = False)
-        Dim handler As New MailServerConfigHandler(NewSession())
+        Dim handler As New MailServerConfigHandler(MainProgramTests.NewSession())
         Try
             Dim config As New MailServerConfigRO
             config.FLD_SERVER_TYPE = "SMTP"
@@ -65,9 +65,7 @@ Public Class SendTests
     ''' attachment, and a recipient for each address (subscribed unless named in unsubscribed).
     ''' </summary>
     Private Function OpenCampaign(ByVal session As MELRANIXSession, ByVal emails() As String, Optional ByVal unsubscribed As String = "") As MainForm
-        Dim root As String = TestHost.Root
-        Dim main As New MainForm(New DispatcherForm, session)
-        Answering(DialogResult.OK, Sub() main.Show())
+        Dim main As MainForm = MainProgramTests.OpenMainWindow(session)
         Dim header As CampaignHeaderForm = Part(Of CampaignHeaderForm)(main, "m_frmCampaignHeaderForm")
         Part(Of TextBox)(header, "TxtCampaignName").Text = "Send " & Guid.NewGuid().ToString("N")
         Part(Of TextBox)(header, "TxtSendFromName").Text = "Sales"
@@ -86,22 +84,16 @@ Public Class SendTests
         Return main
     End Function
 
-    Private Shared Function NewSession() As MELRANIXSession
-        Return New MELRANIXSession("en-US", "", "", "", Nothing, Nothing, Date.Now, True, 0, "", False, False, Nothing, Nothing)
-    End Function
-
     ''' <summary>Send (toolbar 5), answering the save message, and waits for the run to end.</summary>
     Private Shared Sub Send(ByVal main As MainForm)
-        Dim toolbar As ToolBar = Part(Of ToolBar)(main, "ToolBar1")
-        Answering(DialogResult.OK, Sub() GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(toolbar, New Object() {New ToolBarButtonClickEventArgs(toolbar.Buttons(5))}))
+        Answering(DialogResult.OK, Sub() MainProgramTests.ClickToolbar(main, 5))
         WaitFor(Function() Not main.m_timerChecker)
     End Sub
 
     ''' <summary>OK on the progress window, then File, Exit.</summary>
     Private Shared Sub CloseAll(ByVal main As MainForm)
         If main.m_progress IsNot Nothing Then Part(Of Button)(main.m_progress, "CmdOK").PerformClick()
-        Answering(DialogResult.Yes, Sub() Part(Of MenuItem)(main, "MenuExit").PerformClick())
-        WaitFor(Function() main.IsDisposed)
+        MainProgramTests.ExitProgram(main)
     End Sub
 
     Private Shared Function Statuses(ByVal main As MainForm) As String
@@ -130,7 +122,7 @@ Public Class SendTests
     <Fact>
     Public Sub CampaignSentFromTheMainWindowArrivesMergedWithItsAttachment()
         SetMailServer(m_Mail.SmtpPort)
-        Dim main As MainForm = OpenCampaign(NewSession(), New String() {"ann@send.test", "bob@send.test", "cy@send.test"}, "bob@send.test")
+        Dim main As MainForm = OpenCampaign(MainProgramTests.NewSession(), New String() {"ann@send.test", "bob@send.test", "cy@send.test"}, "bob@send.test")
         Try
             Send(main)
             Dim mails() As String = Received()
@@ -155,7 +147,7 @@ Public Class SendTests
     Public Sub PausedResumedAndStoppedSendLeavesTheRestNotSent()
         ' Speed 0 waits 10 seconds between mails: Stop comes after the first.
         SetMailServer(m_Mail.SmtpPort, "0")
-        Dim main As MainForm = OpenCampaign(NewSession(), New String() {"ann@send.test", "bob@send.test", "cy@send.test"})
+        Dim main As MainForm = OpenCampaign(MainProgramTests.NewSession(), New String() {"ann@send.test", "bob@send.test", "cy@send.test"})
         Try
             Answering(DialogResult.OK, Sub() Part(Of MenuItem)(main, "MenuSend").PerformClick())
             WaitFor(Function() Statuses(main) <> "1,1,1")
@@ -184,7 +176,7 @@ Public Class SendTests
         Dim closedPort As Integer = CType(listener.LocalEndpoint, Net.IPEndPoint).Port
         listener.Stop()
         SetMailServer(closedPort)
-        Dim main As MainForm = OpenCampaign(NewSession(), New String() {"ann@send.test", "bob@send.test"})
+        Dim main As MainForm = OpenCampaign(MainProgramTests.NewSession(), New String() {"ann@send.test", "bob@send.test"})
         Try
             Send(main)
             Assert.Equal("2,2", Statuses(main))
@@ -197,7 +189,7 @@ Public Class SendTests
     <Fact>
     Public Sub TrialSessionStopsAtTheSendLimit()
         SetMailServer(m_Mail.SmtpPort)
-        Dim session As MELRANIXSession = NewSession()
+        Dim session As MELRANIXSession = MainProgramTests.NewSession()
         session.IsValidated = True
         session.IsTrailVersion = True
         Dim main As MainForm = OpenCampaign(session, New String() {"ann@send.test", "bob@send.test"})
@@ -216,7 +208,7 @@ Public Class SendTests
     <Fact>
     Public Sub PopBeforeSendLogsInBeforeSending()
         SetMailServer(m_Mail.SmtpPort, popBeforeSend:=True)
-        Dim main As MainForm = OpenCampaign(NewSession(), New String() {"ann@send.test"})
+        Dim main As MainForm = OpenCampaign(MainProgramTests.NewSession(), New String() {"ann@send.test"})
         Try
             Send(main)
             Assert.Equal("0", Statuses(main))
@@ -229,7 +221,7 @@ Public Class SendTests
     <Fact>
     Public Sub TestEmailGoesToTheGivenAddressMergedForIt()
         SetMailServer(m_Mail.SmtpPort)
-        Dim main As MainForm = OpenCampaign(NewSession(), New String() {"ann@send.test"})
+        Dim main As MainForm = OpenCampaign(MainProgramTests.NewSession(), New String() {"ann@send.test"})
         Dim messages As New List(Of String)
         Dim timer As New Timer With {.Interval = 100}
         Dim typed As Boolean = False
