@@ -30,30 +30,14 @@ Public Class BounceOptOutTests
 
     ''' <summary>Toolbar 16 opens the bounce list; onForm works in it and the form is then closed.</summary>
     Private Shared Sub InBounceManagement(ByVal main As MainForm, ByVal onForm As Action(Of Form))
-        Dim failure As Exception = Nothing
-        Dim opened As Boolean = False
-        Dim timer As New Timer With {.Interval = 100}
-        AddHandler timer.Tick, Sub()
-                                   Dim form As Form = OpenForm("BounceListUpdateForm")
-                                   If form Is Nothing OrElse Not form.Visible Then Return
-                                   timer.Stop()
-                                   opened = True
-                                   Try
-                                       onForm(form)
-                                   Catch ex As Exception
-                                       failure = ex
-                                   Finally
-                                       Part(Of Button)(form, "CmdClose").PerformClick()
-                                   End Try
-                               End Sub
-        timer.Start()
-        Try
-            MainProgramTests.ClickToolbar(main, 16)
-        Finally
-            timer.Dispose()
-        End Try
-        Assert.True(opened, "BounceListUpdateForm did not open")
-        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
+        Driving(Sub() MainProgramTests.ClickToolbar(main, 16),
+                Dialog("BounceListUpdateForm", Sub(form)
+                    Try
+                        onForm(form)
+                    Finally
+                        Part(Of Button)(form, "CmdClose").PerformClick()
+                    End Try
+                End Sub))
     End Sub
 
     Private Shared Sub AddCampaign(ByVal id As String, ByVal ParamArray emails() As String)

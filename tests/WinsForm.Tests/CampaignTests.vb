@@ -19,35 +19,15 @@ Public Class CampaignTests
         Return MessageText.GetString(id, CultureInfo.GetCultureInfo("en-US"))
     End Function
 
-    ''' <summary>Runs the action; the dialog of that type it opens is handled by onDialog.</summary>
-    Private Shared Sub WithDialog(ByVal typeName As String, ByVal onDialog As Action(Of Form), ByVal action As Action)
-        Dim handled As Boolean = False
-        Dim timer As New Timer With {.Interval = 100}
-        AddHandler timer.Tick, Sub()
-                                   Dim dialog As Form = OpenForm(typeName)
-                                   If Not handled AndAlso dialog IsNot Nothing AndAlso dialog.Visible Then
-                                       handled = True
-                                       onDialog(dialog)
-                                   End If
-                               End Sub
-        timer.Start()
-        Try
-            action()
-        Finally
-            timer.Stop()
-            timer.Dispose()
-        End Try
-        Assert.True(handled, typeName & " did not open")
-    End Sub
-
     ''' <summary>File, New: the header dialog is filled in and applied.</summary>
     Private Shared Sub NewCampaign(ByVal main As MainForm, ByVal name As String)
-        WithDialog("CampaignHeaderForm", Sub(header)
-                                             Part(Of TextBox)(header, "TxtCampaignName").Text = name
-                                             Part(Of TextBox)(header, "TxtSendFromName").Text = "Sales"
-                                             Part(Of TextBox)(header, "TxtSendFrom").Text = "sales@example.com"
-                                             Part(Of Button)(header, "CmdOK").PerformClick()
-                                         End Sub, Sub() Part(Of MenuItem)(main, "MenuNewCampaign").PerformClick())
+        Driving(Sub() Part(Of MenuItem)(main, "MenuNewCampaign").PerformClick(),
+                Dialog("CampaignHeaderForm", Sub(header)
+                    Part(Of TextBox)(header, "TxtCampaignName").Text = name
+                    Part(Of TextBox)(header, "TxtSendFromName").Text = "Sales"
+                    Part(Of TextBox)(header, "TxtSendFrom").Text = "sales@example.com"
+                    Part(Of Button)(header, "CmdOK").PerformClick()
+                End Sub))
     End Sub
 
     Private Shared Sub AddRecipient(ByVal main As MainForm, ByVal email As String, Optional ByVal status As String = "1")
@@ -81,10 +61,11 @@ Public Class CampaignTests
             Part(Of TextBox)(main, "TxtSubject").Text = "Spring offers"
             Part(Of ListView)(main, "LVAttachment").Items.Add(New ListViewItem("price-list.txt(1KB)") With {.Tag = attachment})
             ' Toolbar 12 renames the first custom field.
-            WithDialog("ColumnRenameForm", Sub(rename)
-                                               rename.Controls.Find("TxtCustom1", True)(0).Text = "Reference"
-                                               Part(Of Button)(rename, "CmdOK").PerformClick()
-                                           End Sub, Sub() MainProgramTests.ClickToolbar(main, 12))
+            Driving(Sub() MainProgramTests.ClickToolbar(main, 12),
+                    Dialog("ColumnRenameForm", Sub(rename)
+                        rename.Controls.Find("TxtCustom1", True)(0).Text = "Reference"
+                        Part(Of Button)(rename, "CmdOK").PerformClick()
+                    End Sub))
             ' Toolbar 2 saves.
             Assert.Contains(Msg("InfoSaveSuccess"), Answering(DialogResult.OK, Sub() MainProgramTests.ClickToolbar(main, 2)))
             Assert.NotEqual("", CampaignID(main))
@@ -95,11 +76,12 @@ Public Class CampaignTests
 
         Dim fresh As MainForm = MainProgramTests.OpenMainWindow()
         Try
-            WithDialog("CampaignSearchListForm", Sub(list)
-                                                     Part(Of TextBox)(list, "TxtCampaignName").Text = name
-                                                     Part(Of Button)(list, "CmdSearch").PerformClick()
-                                                     Part(Of Button)(list, "CmdSelect").PerformClick()
-                                                 End Sub, Sub() Part(Of MenuItem)(fresh, "MenuLoadCampaign").PerformClick())
+            Driving(Sub() Part(Of MenuItem)(fresh, "MenuLoadCampaign").PerformClick(),
+                    Dialog("CampaignSearchListForm", Sub(list)
+                        Part(Of TextBox)(list, "TxtCampaignName").Text = name
+                        Part(Of Button)(list, "CmdSearch").PerformClick()
+                        Part(Of Button)(list, "CmdSelect").PerformClick()
+                    End Sub))
             Assert.Equal("ann@example.com,bob@example.com,cy@example.com", Emails(fresh))
             Assert.Equal("ref-bob", fresh.dtEmail.Rows(1)(CampaignDtlImportRO.FN_CUSTOM_1))
             Assert.Equal("Reference", Part(Of Object)(fresh, "dgEmail").TableStyles(0).GridColumnStyles(5).HeaderText)
@@ -108,10 +90,11 @@ Public Class CampaignTests
             Assert.Equal("3", Part(Of Label)(fresh, "LblTotRecipient").Text)
             ' Campaign, Properties shows the loaded header.
             Dim shownName As String = Nothing
-            WithDialog("CampaignHeaderForm", Sub(header)
-                                                 shownName = Part(Of TextBox)(header, "TxtCampaignName").Text
-                                                 Part(Of Button)(header, "CmdClose").PerformClick()
-                                             End Sub, Sub() Part(Of MenuItem)(fresh, "MenuProperty").PerformClick())
+            Driving(Sub() Part(Of MenuItem)(fresh, "MenuProperty").PerformClick(),
+                    Dialog("CampaignHeaderForm", Sub(header)
+                        shownName = Part(Of TextBox)(header, "TxtCampaignName").Text
+                        Part(Of Button)(header, "CmdClose").PerformClick()
+                    End Sub))
             Assert.Equal(name, shownName)
         Finally
             MainProgramTests.ExitProgram(fresh)

@@ -23,59 +23,12 @@ Public Class ComposeTests
         GetType(ContextMenu).GetMethod("OnPopup", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(menu, {EventArgs.Empty})
     End Sub
 
-    ''' <summary>
-    ''' Runs the action while a timer takes the steps in turn: each step is tried on every tick
-    ''' until it reports that it has done its part (answered a dialog, pressed a button). After
-    ''' 20 s every dialog still open is closed, so that the test fails instead of hanging.
-    ''' </summary>
-    Private Shared Sub Driving(ByVal action As Action, ByVal ParamArray steps() As Func(Of Boolean))
-        Dim done As Integer = 0
-        Dim till As Date = Date.Now.AddSeconds(20)
-        Dim timer As New Timer With {.Interval = 100}
-        AddHandler timer.Tick, Sub()
-                                   If Date.Now > till Then
-                                       For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                           If f.Modal AndAlso f.Visible Then f.Close()
-                                       Next
-                                   ElseIf done < steps.Length AndAlso steps(done)() Then
-                                       done += 1
-                                   End If
-                               End Sub
-        timer.Start()
-        Try
-            action()
-        Finally
-            timer.Stop()
-            timer.Dispose()
-        End Try
-        Assert.Equal(steps.Length, done)
-    End Sub
-
-    ''' <summary>A step: types the path into the open file dialog and presses its Open button.</summary>
-    Private Shared Function ChooseFile(ByVal path As String) As Func(Of Boolean)
-        Return Function()
-                   For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                       If f.GetType().Name = "DialogForm" AndAlso f.Visible Then
-                           Dim flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
-                           Dim dialog As Object = f.GetType().GetField("owner", flags).GetValue(f)
-                           CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dialog), ComboBox).Text = path
-                           CType(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dialog), Button).PerformClick()
-                           Return True
-                       End If
-                   Next
-                   Return False
-               End Function
-    End Function
-
     ''' <summary>A step: when the preview of OpenHtmlForm shows, picks the character set (unless Nothing) and presses OK.</summary>
     Private Shared Function AcceptPreview(ByVal charSet As String) As Func(Of Boolean)
-        Return Function()
-                   Dim preview As Form = OpenForm("OpenHtmlForm")
-                   If preview Is Nothing OrElse Not preview.Visible Then Return False
-                   If charSet IsNot Nothing Then Part(Of ComboBox)(preview, "CbxCharSet").SelectedItem = charSet
-                   Part(Of Button)(preview, "CmdOk").PerformClick()
-                   Return True
-               End Function
+        Return Dialog("OpenHtmlForm", Sub(preview)
+                                          If charSet IsNot Nothing Then Part(Of ComboBox)(preview, "CbxCharSet").SelectedItem = charSet
+                                          Part(Of Button)(preview, "CmdOk").PerformClick()
+                                      End Sub)
     End Function
 
     ''' <summary>Sets the opt-out switch and address in the 'SMTP' row of the mail server settings; returns the old ones.</summary>

@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports Xunit
 
 ''' <summary>
 ''' Drives the program's forms the way a user does: finds their controls by name, clicks them, and
@@ -60,5 +61,64 @@ Public Module FormDriver
             timer.Dispose()
         End Try
         Return texts.ToString()
+    End Function
+
+    ''' <summary>
+    ''' Runs the action (which opens dialogs) while a timer takes the steps in turn: each step is tried
+    ''' on every tick until it reports that it has done its part (answered a dialog, pressed a button).
+    ''' A step's failure is thrown here. After 20 s every dialog still open is closed, so that the
+    ''' test fails instead of hanging.
+    ''' </summary>
+    Public Sub Driving(ByVal action As Action, ByVal ParamArray steps() As Func(Of Boolean))
+        Dim done As Integer = 0
+        Dim failure As Exception = Nothing
+        Dim till As Date = Date.Now.AddSeconds(20)
+        Dim timer As New Timer With {.Interval = 100}
+        AddHandler timer.Tick, Sub()
+                                   If Date.Now > till Then
+                                       For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                           If f.Modal AndAlso f.Visible Then f.Close()
+                                       Next
+                                   ElseIf done < steps.Length AndAlso failure Is Nothing Then
+                                       ' No tick while the step works (it may open a message box).
+                                       timer.Stop()
+                                       Try
+                                           If steps(done)() Then done += 1
+                                       Catch ex As Exception
+                                           failure = ex
+                                       End Try
+                                       timer.Start()
+                                   End If
+                               End Sub
+        timer.Start()
+        Try
+            action()
+        Finally
+            timer.Stop()
+            timer.Dispose()
+        End Try
+        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
+        Assert.Equal(steps.Length, done)
+    End Sub
+
+    ''' <summary>A step: once a dialog of that type name shows, onDialog works in it.</summary>
+    Public Function Dialog(ByVal typeName As String, ByVal onDialog As Action(Of Form)) As Func(Of Boolean)
+        Return Function()
+                   ' A dialog closed earlier stays among the open forms, hidden.
+                   Dim shown As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType().Name = typeName AndAlso f.Visible)
+                   If shown Is Nothing Then Return False
+                   onDialog(shown)
+                   Return True
+               End Function
+    End Function
+
+    ''' <summary>A step: types the path into the open file dialog and presses its Open (or Save) button.</summary>
+    Public Function ChooseFile(ByVal path As String) As Func(Of Boolean)
+        Return Dialog("DialogForm", Sub(f)
+                                        Dim flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
+                                        Dim fileDialog As Object = f.GetType().GetField("owner", flags).GetValue(f)
+                                        CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(fileDialog), ComboBox).Text = path
+                                        CType(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(fileDialog), Button).PerformClick()
+                                    End Sub)
     End Function
 End Module

@@ -63,28 +63,6 @@ Public Class ImportExportTests
         cbxUserName.SelectedIndex = cbxUserName.FindStringExact(userName)
     End Sub
 
-    ''' <summary>Clicks the button while a timer types the path into the file dialog it opens.</summary>
-    Private Shared Sub ChooseFile(ByVal button As Button, ByVal path As String)
-        Dim chosen As Boolean = False
-        Dim flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
-        Dim timer As New Timer With {.Interval = 100}
-        AddHandler timer.Tick, Sub()
-                                   Dim dialogForm As Form = OpenForm("DialogForm")
-                                   If chosen OrElse dialogForm Is Nothing OrElse Not dialogForm.Visible Then Return
-                                   chosen = True
-                                   Dim dialog As Object = dialogForm.GetType().GetField("owner", flags).GetValue(dialogForm)
-                                   CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dialog), ComboBox).Text = path
-                                   CType(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dialog), Button).PerformClick()
-                               End Sub
-        timer.Start()
-        Try
-            button.PerformClick()
-        Finally
-            timer.Dispose()
-        End Try
-        Assert.True(chosen, "no file dialog")
-    End Sub
-
     Private Shared Sub WriteXls(ByVal path As String, ByVal sheet As String, ByVal ParamArray rows()() As String)
         Dim book As New HSSFWorkbook()
         Dim ws As NPOI.SS.UserModel.ISheet = book.CreateSheet(sheet)
@@ -142,7 +120,7 @@ Public Class ImportExportTests
 
             ' An .xls appended, duplicates ignored; its work sheet is chosen once the file is.
             import = OpenFrom(main, "MenuImportMail")
-            ChooseFile(Part(Of Button)(import, "CmdOpen"), xls)
+            Driving(Sub() Part(Of Button)(import, "CmdOpen").PerformClick(), ChooseFile(xls))
             Dim sheets As ComboBox = Part(Of ComboBox)(import, "CbxXLSWrokSheet")
             Assert.Equal("Members", CStr(sheets.Items(0)))
             sheets.SelectedIndex = 0

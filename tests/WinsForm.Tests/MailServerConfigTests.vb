@@ -26,33 +26,13 @@ Public Class MailServerConfigTests
     ''' closes it if work left it open. Message boxes are answered OK; their texts are returned.
     ''' </summary>
     Private Shared Function OnScreen(ByVal open As Action, ByVal work As Action(Of Form)) As String
-        Dim failure As Exception = Nothing
-        Dim done As Boolean = False
-        Dim timer As New Timer With {.Interval = 100}
-        AddHandler timer.Tick, Sub()
-                                   ' A screen closed earlier stays among the open forms, hidden.
-                                   Dim screen As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) TypeOf f Is MailServerConfig AndAlso f.Visible)
-                                   If done OrElse screen Is Nothing Then Return
-                                   done = True
-                                   timer.Stop()
-                                   Try
-                                       work(screen)
-                                   Catch ex As Exception
-                                       failure = ex
-                                   Finally
-                                       If Not screen.IsDisposed Then screen.Close()
-                                   End Try
-                               End Sub
-        timer.Start()
-        Dim shown As String
-        Try
-            shown = Answering(DialogResult.OK, open, GetType(MailServerConfig))
-        Finally
-            timer.Dispose()
-        End Try
-        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
-        Assert.True(done)
-        Return shown
+        Return Answering(DialogResult.OK, Sub() Driving(open, Dialog("MailServerConfig", Sub(screen)
+                    Try
+                        work(screen)
+                    Finally
+                        If Not screen.IsDisposed Then screen.Close()
+                    End Try
+                End Sub)), GetType(MailServerConfig))
     End Function
 
     Private Shared Sub Click(ByVal screen As Form, ByVal name As String)

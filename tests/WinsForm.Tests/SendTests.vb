@@ -222,36 +222,19 @@ Public Class SendTests
     Public Sub TestEmailGoesToTheGivenAddressMergedForIt()
         SetMailServer(m_Mail.SmtpPort)
         Dim main As MainForm = OpenCampaign(MainProgramTests.NewSession(), New String() {"ann@send.test"})
-        Dim messages As New List(Of String)
-        Dim timer As New Timer With {.Interval = 100}
-        Dim typed As Boolean = False
-        AddHandler timer.Tick, Sub()
-                                   For Each f As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form).ToList()
-                                       If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible Then
-                                           messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)))
-                                           f.DialogResult = DialogResult.OK
-                                       ElseIf TypeOf f Is SendTestEmailForm AndAlso f.Visible AndAlso Not typed Then
-                                           typed = True
-                                           Part(Of TextBox)(f, "TxtEmailAddress").Text = "ann@send.test"
-                                           ' Out of this tick, so that the next tick answers the message box.
-                                           f.BeginInvoke(New MethodInvoker(Sub()
-                                                                               Part(Of Button)(f, "CmdSend").PerformClick()
-                                                                               Part(Of Button)(f, "CmdClose").PerformClick()
-                                                                           End Sub))
-                                       End If
-                                   Next
-                               End Sub
         Try
-            timer.Start()
-            Part(Of Button)(main, "CmdSendTest").PerformClick()
-            timer.Stop()
-            Assert.Equal(New String() {"A test email has been sent to ann@send.test."}, messages.ToArray())
+            Dim shown As String = Answering(DialogResult.OK, Sub() Driving(Sub() Part(Of Button)(main, "CmdSendTest").PerformClick(),
+                Dialog("SendTestEmailForm", Sub(f)
+                    Part(Of TextBox)(f, "TxtEmailAddress").Text = "ann@send.test"
+                    Part(Of Button)(f, "CmdSend").PerformClick()
+                    Part(Of Button)(f, "CmdClose").PerformClick()
+                End Sub)), GetType(SendTestEmailForm))
+            Assert.Equal("A test email has been sent to ann@send.test." & Environment.NewLine, shown)
             Assert.Contains("Subject: Offer for ann", Received().Single())
             ' A test e-mail saves nothing.
             Assert.Equal("", Part(Of TextBox)(main, "TxtCampaignID").Text)
             Assert.Equal("1", Statuses(main))
         Finally
-            timer.Dispose()
             CloseAll(main)
         End Try
     End Sub
