@@ -28,37 +28,16 @@ Public Class BounceOptOutTests
         Return name & Guid.NewGuid().ToString("N").Substring(0, 8)
     End Function
 
-    Private Shared Sub ClickToolbar(ByVal main As MainForm, ByVal index As Integer)
-        Dim toolbar As ToolBar = Part(Of ToolBar)(main, "ToolBar1")
-        GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(toolbar, New Object() {New ToolBarButtonClickEventArgs(toolbar.Buttons(index))})
-    End Sub
-
     ''' <summary>Toolbar 16 opens the bounce list; onForm works in it and the form is then closed.</summary>
     Private Shared Sub InBounceManagement(ByVal main As MainForm, ByVal onForm As Action(Of Form))
-        Dim failure As Exception = Nothing
-        Dim opened As Boolean = False
-        Dim timer As New Timer With {.Interval = 100}
-        AddHandler timer.Tick, Sub()
-                                   Dim form As Form = OpenForm("BounceListUpdateForm")
-                                   If form Is Nothing OrElse Not form.Visible Then Return
-                                   timer.Stop()
-                                   opened = True
-                                   Try
-                                       onForm(form)
-                                   Catch ex As Exception
-                                       failure = ex
-                                   Finally
-                                       Part(Of Button)(form, "CmdClose").PerformClick()
-                                   End Try
-                               End Sub
-        timer.Start()
-        Try
-            ClickToolbar(main, 16)
-        Finally
-            timer.Dispose()
-        End Try
-        Assert.True(opened, "BounceListUpdateForm did not open")
-        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
+        Driving(Sub() MainProgramTests.ClickToolbar(main, 16),
+                Dialog("BounceListUpdateForm", Sub(form)
+                    Try
+                        onForm(form)
+                    Finally
+                        Part(Of Button)(form, "CmdClose").PerformClick()
+                    End Try
+                End Sub))
     End Sub
 
     Private Shared Sub AddCampaign(ByVal id As String, ByVal ParamArray emails() As String)
@@ -262,7 +241,7 @@ Public Class BounceOptOutTests
     Public Sub OptOutListOpensTheOptOutImport()
         Dim main As MainForm = MainProgramTests.OpenMainWindow()
         Try
-            ClickToolbar(main, 17)
+            MainProgramTests.ClickToolbar(main, 17)
             Dim import As Form = OpenForm("ImportFileForm")
             Assert.True(Part(Of Boolean)(import, "m_isOptOut"))
             import.Close()
@@ -290,7 +269,7 @@ Public Class BounceOptOutTests
             handler.SaveDetail(list)
             handler.Remove()
 
-            Assert.Equal("", Answering(DialogResult.OK, Sub() ClickToolbar(main, 6)))
+            Assert.Equal("", Answering(DialogResult.OK, Sub() MainProgramTests.ClickToolbar(main, 6)))
             Assert.Equal("0", main.dtEmail.Rows(0)(CampaignDtlRO.FN_SUBSCRIBE))
             Assert.Equal("1", main.dtEmail.Rows(1)(CampaignDtlRO.FN_SUBSCRIBE))
             Assert.Equal("1", Part(Of Label)(main, "LblTotalSubscribed").Text)

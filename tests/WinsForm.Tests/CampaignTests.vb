@@ -19,56 +19,15 @@ Public Class CampaignTests
         Return MessageText.GetString(id, CultureInfo.GetCultureInfo("en-US"))
     End Function
 
-    Private Shared Function NewSession() As MELRANIXSession
-        Return New MELRANIXSession("en-US", "", "", "", Nothing, Nothing, Date.Now, True, 0, "", False, False, Nothing, Nothing)
-    End Function
-
-    Private Shared Function OpenMainWindow() As MainForm
-        Dim root As String = TestHost.Root
-        Dim main As New MainForm(New DispatcherForm, NewSession())
-        Assert.Equal("", Answering(DialogResult.OK, Sub() main.Show()))
-        Return main
-    End Function
-
-    Private Shared Sub ExitProgram(ByVal main As MainForm)
-        Answering(DialogResult.Yes, Sub() Part(Of MenuItem)(main, "MenuExit").PerformClick())
-        WaitFor(Function() main.IsDisposed)
-    End Sub
-
-    ''' <summary>Runs the action; the dialog of that type it opens is handled by onDialog.</summary>
-    Private Shared Sub WithDialog(ByVal typeName As String, ByVal onDialog As Action(Of Form), ByVal action As Action)
-        Dim handled As Boolean = False
-        Dim timer As New Timer With {.Interval = 100}
-        AddHandler timer.Tick, Sub()
-                                   Dim dialog As Form = OpenForm(typeName)
-                                   If Not handled AndAlso dialog IsNot Nothing AndAlso dialog.Visible Then
-                                       handled = True
-                                       onDialog(dialog)
-                                   End If
-                               End Sub
-        timer.Start()
-        Try
-            action()
-        Finally
-            timer.Stop()
-            timer.Dispose()
-        End Try
-        Assert.True(handled, typeName & " did not open")
-    End Sub
-
-    Private Shared Sub ClickToolbar(ByVal main As MainForm, ByVal index As Integer)
-        Dim toolbar As ToolBar = Part(Of ToolBar)(main, "ToolBar1")
-        GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(toolbar, New Object() {New ToolBarButtonClickEventArgs(toolbar.Buttons(index))})
-    End Sub
-
     ''' <summary>File, New: the header dialog is filled in and applied.</summary>
     Private Shared Sub NewCampaign(ByVal main As MainForm, ByVal name As String)
-        WithDialog("CampaignHeaderForm", Sub(header)
-                                             Part(Of TextBox)(header, "TxtCampaignName").Text = name
-                                             Part(Of TextBox)(header, "TxtSendFromName").Text = "Sales"
-                                             Part(Of TextBox)(header, "TxtSendFrom").Text = "sales@example.com"
-                                             Part(Of Button)(header, "CmdOK").PerformClick()
-                                         End Sub, Sub() Part(Of MenuItem)(main, "MenuNewCampaign").PerformClick())
+        Driving(Sub() Part(Of MenuItem)(main, "MenuNewCampaign").PerformClick(),
+                Dialog("CampaignHeaderForm", Sub(header)
+                    Part(Of TextBox)(header, "TxtCampaignName").Text = name
+                    Part(Of TextBox)(header, "TxtSendFromName").Text = "Sales"
+                    Part(Of TextBox)(header, "TxtSendFrom").Text = "sales@example.com"
+                    Part(Of Button)(header, "CmdOK").PerformClick()
+                End Sub))
     End Sub
 
     Private Shared Sub AddRecipient(ByVal main As MainForm, ByVal email As String, Optional ByVal status As String = "1")
@@ -93,7 +52,7 @@ Public Class CampaignTests
         Dim name As String = "Spring " & Guid.NewGuid().ToString("N")
         Dim attachment As String = Path.Combine(TestHost.Root, "price-list.txt")
         File.WriteAllText(attachment, "prices")
-        Dim main As MainForm = OpenMainWindow()
+        Dim main As MainForm = MainProgramTests.OpenMainWindow()
         Try
             NewCampaign(main, name)
             AddRecipient(main, "ann@example.com")
@@ -102,25 +61,27 @@ Public Class CampaignTests
             Part(Of TextBox)(main, "TxtSubject").Text = "Spring offers"
             Part(Of ListView)(main, "LVAttachment").Items.Add(New ListViewItem("price-list.txt(1KB)") With {.Tag = attachment})
             ' Toolbar 12 renames the first custom field.
-            WithDialog("ColumnRenameForm", Sub(rename)
-                                               rename.Controls.Find("TxtCustom1", True)(0).Text = "Reference"
-                                               Part(Of Button)(rename, "CmdOK").PerformClick()
-                                           End Sub, Sub() ClickToolbar(main, 12))
+            Driving(Sub() MainProgramTests.ClickToolbar(main, 12),
+                    Dialog("ColumnRenameForm", Sub(rename)
+                        rename.Controls.Find("TxtCustom1", True)(0).Text = "Reference"
+                        Part(Of Button)(rename, "CmdOK").PerformClick()
+                    End Sub))
             ' Toolbar 2 saves.
-            Assert.Contains(Msg("InfoSaveSuccess"), Answering(DialogResult.OK, Sub() ClickToolbar(main, 2)))
+            Assert.Contains(Msg("InfoSaveSuccess"), Answering(DialogResult.OK, Sub() MainProgramTests.ClickToolbar(main, 2)))
             Assert.NotEqual("", CampaignID(main))
             Assert.Equal("3", Part(Of Label)(main, "LblTotRecipient").Text)
         Finally
-            ExitProgram(main)
+            MainProgramTests.ExitProgram(main)
         End Try
 
-        Dim fresh As MainForm = OpenMainWindow()
+        Dim fresh As MainForm = MainProgramTests.OpenMainWindow()
         Try
-            WithDialog("CampaignSearchListForm", Sub(list)
-                                                     Part(Of TextBox)(list, "TxtCampaignName").Text = name
-                                                     Part(Of Button)(list, "CmdSearch").PerformClick()
-                                                     Part(Of Button)(list, "CmdSelect").PerformClick()
-                                                 End Sub, Sub() Part(Of MenuItem)(fresh, "MenuLoadCampaign").PerformClick())
+            Driving(Sub() Part(Of MenuItem)(fresh, "MenuLoadCampaign").PerformClick(),
+                    Dialog("CampaignSearchListForm", Sub(list)
+                        Part(Of TextBox)(list, "TxtCampaignName").Text = name
+                        Part(Of Button)(list, "CmdSearch").PerformClick()
+                        Part(Of Button)(list, "CmdSelect").PerformClick()
+                    End Sub))
             Assert.Equal("ann@example.com,bob@example.com,cy@example.com", Emails(fresh))
             Assert.Equal("ref-bob", fresh.dtEmail.Rows(1)(CampaignDtlImportRO.FN_CUSTOM_1))
             Assert.Equal("Reference", Part(Of Object)(fresh, "dgEmail").TableStyles(0).GridColumnStyles(5).HeaderText)
@@ -129,19 +90,20 @@ Public Class CampaignTests
             Assert.Equal("3", Part(Of Label)(fresh, "LblTotRecipient").Text)
             ' Campaign, Properties shows the loaded header.
             Dim shownName As String = Nothing
-            WithDialog("CampaignHeaderForm", Sub(header)
-                                                 shownName = Part(Of TextBox)(header, "TxtCampaignName").Text
-                                                 Part(Of Button)(header, "CmdClose").PerformClick()
-                                             End Sub, Sub() Part(Of MenuItem)(fresh, "MenuProperty").PerformClick())
+            Driving(Sub() Part(Of MenuItem)(fresh, "MenuProperty").PerformClick(),
+                    Dialog("CampaignHeaderForm", Sub(header)
+                        shownName = Part(Of TextBox)(header, "TxtCampaignName").Text
+                        Part(Of Button)(header, "CmdClose").PerformClick()
+                    End Sub))
             Assert.Equal(name, shownName)
         Finally
-            ExitProgram(fresh)
+            MainProgramTests.ExitProgram(fresh)
         End Try
     End Sub
 
     <Fact>
     Public Sub SaveAsMakesASecondCampaignAndRemoveDropsItsTable()
-        Dim main As MainForm = OpenMainWindow()
+        Dim main As MainForm = MainProgramTests.OpenMainWindow()
         Try
             NewCampaign(main, "Summer")
             AddRecipient(main, "dee@example.com")
@@ -168,13 +130,13 @@ Public Class CampaignTests
             Assert.Equal("0", Part(Of Label)(main, "LblTotRecipient").Text)
             Assert.False(Part(Of MenuItem)(main, "MenuSaveAs").Enabled)
         Finally
-            ExitProgram(main)
+            MainProgramTests.ExitProgram(main)
         End Try
     End Sub
 
     <Fact>
     Public Sub SaveRefusesADuplicateOrMalformedEmail()
-        Dim main As MainForm = OpenMainWindow()
+        Dim main As MainForm = MainProgramTests.OpenMainWindow()
         Try
             NewCampaign(main, "Autumn")
             AddRecipient(main, "eve@example.com")
@@ -188,13 +150,13 @@ Public Class CampaignTests
             Assert.DoesNotContain(Msg("InfoSaveSuccess"), shown)
             Assert.Equal("", CampaignID(main))
         Finally
-            ExitProgram(main)
+            MainProgramTests.ExitProgram(main)
         End Try
     End Sub
 
     <Fact>
     Public Sub LeavingAChangedEmailCellRefusesADuplicate()
-        Dim main As MainForm = OpenMainWindow()
+        Dim main As MainForm = MainProgramTests.OpenMainWindow()
         Try
             NewCampaign(main, "Winter")
             AddRecipient(main, "gil@example.com")
@@ -211,13 +173,13 @@ Public Class CampaignTests
             Assert.Equal("", Answering(DialogResult.OK, Sub() grid.CurrentCell = New DataGridCell(1, 4)))
             Assert.Equal(4, grid.CurrentCell.ColumnNumber)
         Finally
-            ExitProgram(main)
+            MainProgramTests.ExitProgram(main)
         End Try
     End Sub
 
     <Fact>
     Public Sub ResetMenusSetTheChosenStatusesToNotSent()
-        Dim main As MainForm = OpenMainWindow()
+        Dim main As MainForm = MainProgramTests.OpenMainWindow()
         Try
             NewCampaign(main, "Reset")
             AddRecipient(main, "a@example.com", "0")
@@ -231,13 +193,13 @@ Public Class CampaignTests
             Answering(DialogResult.Yes, Sub() Part(Of MenuItem)(main, "MenuResetAllToNotSent").PerformClick())
             Assert.Equal("1,1,1", statuses())
         Finally
-            ExitProgram(main)
+            MainProgramTests.ExitProgram(main)
         End Try
     End Sub
 
     <Fact>
     Public Sub DeleteRowRemovesTheCurrentRecipientAndTheTotalsFollow()
-        Dim main As MainForm = OpenMainWindow()
+        Dim main As MainForm = MainProgramTests.OpenMainWindow()
         Try
             NewCampaign(main, "Delete")
             AddRecipient(main, "j@example.com")
@@ -253,7 +215,7 @@ Public Class CampaignTests
             Assert.Equal("2", Part(Of Label)(main, "LblTotalSubscribed").Text)
             Assert.Equal("0", Part(Of Label)(main, "LblTotalHardBounce").Text)
         Finally
-            ExitProgram(main)
+            MainProgramTests.ExitProgram(main)
         End Try
     End Sub
 End Class

@@ -33,9 +33,7 @@ Public Class ImportExportTests
         Dim mailcap As String = Path.Combine(root, "mailcap")
         File.WriteAllText(mailcap, "text/csv; touch %s.opened" & vbLf)
         Environment.SetEnvironmentVariable("MAILCAPS", mailcap)
-        Dim main As New MainForm(New DispatcherForm, If(session, MainProgramTests.NewSession()))
-        Assert.Equal("", Answering(DialogResult.OK, Sub() main.Show()))
-        Return main
+        Return MainProgramTests.OpenMainWindow(session)
     End Function
 
     ''' <summary>Clicks the menu item; returns the import or export window it opened.</summary>
@@ -63,28 +61,6 @@ Public Class ImportExportTests
         Dim cbxUserName As ComboBox = Part(Of ComboBox)(import, "CbxUserName")
         cbxEmail.SelectedIndex = cbxEmail.FindStringExact(email)
         cbxUserName.SelectedIndex = cbxUserName.FindStringExact(userName)
-    End Sub
-
-    ''' <summary>Clicks the button while a timer types the path into the file dialog it opens.</summary>
-    Private Shared Sub ChooseFile(ByVal button As Button, ByVal path As String)
-        Dim chosen As Boolean = False
-        Dim flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
-        Dim timer As New Timer With {.Interval = 100}
-        AddHandler timer.Tick, Sub()
-                                   Dim dialogForm As Form = OpenForm("DialogForm")
-                                   If chosen OrElse dialogForm Is Nothing OrElse Not dialogForm.Visible Then Return
-                                   chosen = True
-                                   Dim dialog As Object = dialogForm.GetType().GetField("owner", flags).GetValue(dialogForm)
-                                   CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dialog), ComboBox).Text = path
-                                   CType(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dialog), Button).PerformClick()
-                               End Sub
-        timer.Start()
-        Try
-            button.PerformClick()
-        Finally
-            timer.Dispose()
-        End Try
-        Assert.True(chosen, "no file dialog")
     End Sub
 
     Private Shared Sub WriteXls(ByVal path As String, ByVal sheet As String, ByVal ParamArray rows()() As String)
@@ -144,7 +120,7 @@ Public Class ImportExportTests
 
             ' An .xls appended, duplicates ignored; its work sheet is chosen once the file is.
             import = OpenFrom(main, "MenuImportMail")
-            ChooseFile(Part(Of Button)(import, "CmdOpen"), xls)
+            Driving(Sub() Part(Of Button)(import, "CmdOpen").PerformClick(), ChooseFile(xls))
             Dim sheets As ComboBox = Part(Of ComboBox)(import, "CbxXLSWrokSheet")
             Assert.Equal("Members", CStr(sheets.Items(0)))
             sheets.SelectedIndex = 0
@@ -298,14 +274,13 @@ Public Class ImportExportTests
             For Each menu As String In {"MenuExportMail", "MenuExportMailTemp", "MenuExportOptOut", "MenuExportOptOutTemp"}
                 Assert.False(Part(Of MenuItem)(main, menu).Enabled, menu)
             Next
-            Dim toolbar As ToolBar = Part(Of ToolBar)(main, "ToolBar1")
             For Each index As Integer In {10, 11}
-                GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(toolbar, New Object() {New ToolBarButtonClickEventArgs(toolbar.Buttons(index))})
+                MainProgramTests.ClickToolbar(main, index)
                 Assert.Null(OpenForm("ExportFileForm"))
             Next
             Assert.True(main.Enabled)
             ' Import stays: toolbar 9 opens it, Cancel gives the main window back.
-            GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(toolbar, New Object() {New ToolBarButtonClickEventArgs(toolbar.Buttons(9))})
+            MainProgramTests.ClickToolbar(main, 9)
             Dim import As Form = OpenForm("ImportFileForm")
             Assert.False(main.Enabled)
             Part(Of Button)(import, "CmdCancel").PerformClick()

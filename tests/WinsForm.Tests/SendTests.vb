@@ -1,4 +1,3 @@
-Imports System.Diagnostics
 Imports System.IO
 Imports System.Reflection
 Imports System.Resources
@@ -11,43 +10,11 @@ Imports MELRANIX.WinsForm.Common
 Imports MELRANIX.WinsForm.Main
 Imports Xunit
 
-''' <summary>The stand-in SMTP and POP3 servers (stubs/mail/mail.sh) on ports of these tests, in a temp folder.</summary>
-Public Class StandInMailServers
-    Implements IDisposable
-    Public Const SmtpPort As Integer = 10125
-    Public Const Pop3Port As Integer = 11210
-    Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "melranix-send-" & Guid.NewGuid().ToString("N"))
-
+''' <summary>The stand-in mail servers on ports of these tests.</summary>
+Public Class SendMailServers
+    Inherits MailServers
     Public Sub New()
-        MailScript("start")
-    End Sub
-
-    ''' <summary>The texts of the messages the SMTP server has stored (any recipient lands in melranix).</summary>
-    Public Function Received() As String()
-        Return Directory.GetFiles(Path.Combine(Folder, "mail", "melranix", "new")).Select(Function(f) File.ReadAllText(f)).ToArray()
-    End Function
-
-    Public Sub Clear()
-        For Each f As String In Directory.GetFiles(Path.Combine(Folder, "mail", "melranix", "new"))
-            File.Delete(f)
-        Next
-    End Sub
-
-    Private Sub MailScript(ByVal action As String)
-        Dim script As String = Path.Combine(Path.GetDirectoryName(GetType(StandInMailServers).Assembly.Location), "..", "..", "stubs", "mail", "mail.sh")
-        Dim info As New ProcessStartInfo("bash", String.Format("""{0}"" {1} ""{2}""", script, action, Folder)) With {.UseShellExecute = False}
-        info.EnvironmentVariables("SMTP_PORT") = SmtpPort.ToString()
-        info.EnvironmentVariables("POP3_PORT") = Pop3Port.ToString()
-        info.EnvironmentVariables("POP3S_PORT") = "10995"
-        Using p As Process = Process.Start(info)
-            p.WaitForExit()
-            Assert.True(p.ExitCode = 0, "mail.sh " & action)
-        End Using
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        MailScript("stop")
-        Directory.Delete(Folder, True)
+        MyBase.New(10125, 11210, 10995)
     End Sub
 End Class
 
@@ -56,21 +23,26 @@ End Class
 ''' 'SMTP' mail server settings name (the stand-in here).
 ''' </summary>
 Public Class SendTests
-    Implements IClassFixture(Of StandInMailServers)
+    Implements IClassFixture(Of SendMailServers)
     Private Shared ReadOnly MainLabel As New ResourceManager("MELRANIX.WinsForm.MainLabel", GetType(MainForm).Assembly)
-    Private ReadOnly m_Mail As StandInMailServers
+    Private ReadOnly m_Mail As SendMailServers
     Private ReadOnly m_Attachment As String
 
-    Public Sub New(ByVal mail As StandInMailServers)
+    Public Sub New(ByVal mail As SendMailServers)
         m_Mail = mail
-        mail.Clear()
+        mail.Clear("melranix")
         m_Attachment = Path.Combine(TestHost.Root, "price-list.txt")
         File.WriteAllText(m_Attachment, "prices")
     End Sub
 
+    ''' <summary>The texts of the messages the SMTP server has stored (any recipient lands in melranix).</summary>
+    Private Function Received() As String()
+        Return m_Mail.Messages("melranix").Select(Function(f) File.ReadAllText(f)).ToArray()
+    End Function
+
     ''' <summary>The 'SMTP' row: server 127.0.0.1 at the port, sending speed (8 = no waits), POP before send.</summary>
-    Private Shared Sub SetMailServer(ByVal port As Integer, Optional ByVal speed As String = "8", Optional ByVal popBeforeSend As Boolean = False)
-        Dim handler As New MailServerConfigHandler(NewSession())
+    Private Sub SetMailServer(ByVal port As Integer, Optional ByVal speed As String = "8", Optional ByVal popBeforeSend As Boolean = False)
+        Dim handler As New MailServerConfigHandler(MainProgramTests.NewSession())
         Try
             Dim config As New MailServerConfigRO
             config.FLD_SERVER_TYPE = "SMTP"
@@ -78,7 +50,7 @@ Public Class SendTests
             config.Modify()
             config.FLD_SETTING_1 = "127.0.0.1" : config.FLD_SETTING_10 = port.ToString() : config.FLD_SETTING_14 = speed
             config.FLD_SETTING_26 = IIf(popBeforeSend, "1", "0") : config.FLD_SETTING_27 = "127.0.0.1"
-            config.FLD_SETTING_28 = "melranix" : config.FLD_SETTING_29 = "melranix" : config.FLD_SETTING_30 = StandInMailServers.Pop3Port.ToString()
+            config.FLD_SETTING_28 = "melranix" : config.FLD_SETTING_29 = "melranix" : config.FLD_SETTING_30 = m_Mail.Pop3Port.ToString()
             config.FLD_SETTING_31 = "0"
             ' Plain SMTP without login, whatever other tests left.
             config.FLD_CONNECTSSL = "0" : config.FLD_SETTING_33 = "0"
@@ -93,9 +65,7 @@ Public Class SendTests
     ''' attachment, and a recipient for each address (subscribed unless named in unsubscribed).
     ''' </summary>
     Private Function OpenCampaign(ByVal session As MELRANIXSession, ByVal emails() As String, Optional ByVal unsubscribed As String = "") As MainForm
-        Dim root As String = TestHost.Root
-        Dim main As New MainForm(New DispatcherForm, session)
-        Answering(DialogResult.OK, Sub() main.Show())
+        Dim main As MainForm = MainProgramTests.OpenMainWindow(session)
         Dim header As CampaignHeaderForm = Part(Of CampaignHeaderForm)(main, "m_frmCampaignHeaderForm")
         Part(Of TextBox)(header, "TxtCampaignName").Text = "Send " & Guid.NewGuid().ToString("N")
         Part(Of TextBox)(header, "TxtSendFromName").Text = "Sales"
@@ -114,22 +84,16 @@ Public Class SendTests
         Return main
     End Function
 
-    Private Shared Function NewSession() As MELRANIXSession
-        Return New MELRANIXSession("en-US", "", "", "", Nothing, Nothing, Date.Now, True, 0, "", False, False, Nothing, Nothing)
-    End Function
-
     ''' <summary>Send (toolbar 5), answering the save message, and waits for the run to end.</summary>
     Private Shared Sub Send(ByVal main As MainForm)
-        Dim toolbar As ToolBar = Part(Of ToolBar)(main, "ToolBar1")
-        Answering(DialogResult.OK, Sub() GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(toolbar, New Object() {New ToolBarButtonClickEventArgs(toolbar.Buttons(5))}))
+        Answering(DialogResult.OK, Sub() MainProgramTests.ClickToolbar(main, 5))
         WaitFor(Function() Not main.m_timerChecker)
     End Sub
 
     ''' <summary>OK on the progress window, then File, Exit.</summary>
     Private Shared Sub CloseAll(ByVal main As MainForm)
         If main.m_progress IsNot Nothing Then Part(Of Button)(main.m_progress, "CmdOK").PerformClick()
-        Answering(DialogResult.Yes, Sub() Part(Of MenuItem)(main, "MenuExit").PerformClick())
-        WaitFor(Function() main.IsDisposed)
+        MainProgramTests.ExitProgram(main)
     End Sub
 
     Private Shared Function Statuses(ByVal main As MainForm) As String
@@ -157,15 +121,15 @@ Public Class SendTests
 
     <Fact>
     Public Sub CampaignSentFromTheMainWindowArrivesMergedWithItsAttachment()
-        SetMailServer(StandInMailServers.SmtpPort)
-        Dim main As MainForm = OpenCampaign(NewSession(), New String() {"ann@send.test", "bob@send.test", "cy@send.test"}, "bob@send.test")
+        SetMailServer(m_Mail.SmtpPort)
+        Dim main As MainForm = OpenCampaign(MainProgramTests.NewSession(), New String() {"ann@send.test", "bob@send.test", "cy@send.test"}, "bob@send.test")
         Try
             Send(main)
-            Dim received() As String = m_Mail.Received()
-            Assert.Equal(2, received.Length)
-            Assert.Single(received.Where(Function(m) m.Contains("Subject: Offer for ann") AndAlso m.Contains("To: ann <ann@send.test>")))
-            Assert.Single(received.Where(Function(m) m.Contains("Subject: Offer for cy")))
-            Assert.All(received, Sub(m) Assert.Contains("filename=price-list.txt", m))
+            Dim mails() As String = Received()
+            Assert.Equal(2, mails.Length)
+            Assert.Single(mails.Where(Function(m) m.Contains("Subject: Offer for ann") AndAlso m.Contains("To: ann <ann@send.test>")))
+            Assert.Single(mails.Where(Function(m) m.Contains("Subject: Offer for cy")))
+            Assert.All(mails, Sub(m) Assert.Contains("filename=price-list.txt", m))
             Assert.Equal("0,1,0", Statuses(main))
             Assert.Equal("0,1,0 2/0", Saved(main))
             Assert.Equal(String.Format(MainLabel.GetString("SuccessFailStatus"), 2, 0), Part(Of StatusBarPanel)(main, "StatusPanel2").Text)
@@ -182,8 +146,8 @@ Public Class SendTests
     <Fact>
     Public Sub PausedResumedAndStoppedSendLeavesTheRestNotSent()
         ' Speed 0 waits 10 seconds between mails: Stop comes after the first.
-        SetMailServer(StandInMailServers.SmtpPort, "0")
-        Dim main As MainForm = OpenCampaign(NewSession(), New String() {"ann@send.test", "bob@send.test", "cy@send.test"})
+        SetMailServer(m_Mail.SmtpPort, "0")
+        Dim main As MainForm = OpenCampaign(MainProgramTests.NewSession(), New String() {"ann@send.test", "bob@send.test", "cy@send.test"})
         Try
             Answering(DialogResult.OK, Sub() Part(Of MenuItem)(main, "MenuSend").PerformClick())
             WaitFor(Function() Statuses(main) <> "1,1,1")
@@ -199,7 +163,7 @@ Public Class SendTests
             Assert.Null(main.m_progress)
             Assert.Equal("0,1,1", Statuses(main))
             Assert.Equal("0,1,1 1/0", Saved(main))
-            Assert.Single(m_Mail.Received())
+            Assert.Single(Received())
         Finally
             CloseAll(main)
         End Try
@@ -212,7 +176,7 @@ Public Class SendTests
         Dim closedPort As Integer = CType(listener.LocalEndpoint, Net.IPEndPoint).Port
         listener.Stop()
         SetMailServer(closedPort)
-        Dim main As MainForm = OpenCampaign(NewSession(), New String() {"ann@send.test", "bob@send.test"})
+        Dim main As MainForm = OpenCampaign(MainProgramTests.NewSession(), New String() {"ann@send.test", "bob@send.test"})
         Try
             Send(main)
             Assert.Equal("2,2", Statuses(main))
@@ -224,8 +188,8 @@ Public Class SendTests
 
     <Fact>
     Public Sub TrialSessionStopsAtTheSendLimit()
-        SetMailServer(StandInMailServers.SmtpPort)
-        Dim session As MELRANIXSession = NewSession()
+        SetMailServer(m_Mail.SmtpPort)
+        Dim session As MELRANIXSession = MainProgramTests.NewSession()
         session.IsValidated = True
         session.IsTrailVersion = True
         Dim main As MainForm = OpenCampaign(session, New String() {"ann@send.test", "bob@send.test"})
@@ -234,7 +198,7 @@ Public Class SendTests
             GetType(MainForm).GetField("m_TrialSendCount", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(main, Infrastructure.InfConstant.MELRANIX_TRAIL_SEND_LIMIT - 1)
             Send(main)
             Assert.Equal("0,1", Statuses(main))
-            Assert.Single(m_Mail.Received())
+            Assert.Single(Received())
             Assert.Equal(String.Format(MainLabel.GetString("TrialSendLimit"), Infrastructure.InfConstant.MELRANIX_TRAIL_SEND_LIMIT), Part(Of Label)(main.m_progress, "LblProgress").Text)
         Finally
             CloseAll(main)
@@ -243,8 +207,8 @@ Public Class SendTests
 
     <Fact>
     Public Sub PopBeforeSendLogsInBeforeSending()
-        SetMailServer(StandInMailServers.SmtpPort, popBeforeSend:=True)
-        Dim main As MainForm = OpenCampaign(NewSession(), New String() {"ann@send.test"})
+        SetMailServer(m_Mail.SmtpPort, popBeforeSend:=True)
+        Dim main As MainForm = OpenCampaign(MainProgramTests.NewSession(), New String() {"ann@send.test"})
         Try
             Send(main)
             Assert.Equal("0", Statuses(main))
@@ -256,38 +220,21 @@ Public Class SendTests
 
     <Fact>
     Public Sub TestEmailGoesToTheGivenAddressMergedForIt()
-        SetMailServer(StandInMailServers.SmtpPort)
-        Dim main As MainForm = OpenCampaign(NewSession(), New String() {"ann@send.test"})
-        Dim messages As New List(Of String)
-        Dim timer As New Timer With {.Interval = 100}
-        Dim typed As Boolean = False
-        AddHandler timer.Tick, Sub()
-                                   For Each f As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form).ToList()
-                                       If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible Then
-                                           messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)))
-                                           f.DialogResult = DialogResult.OK
-                                       ElseIf TypeOf f Is SendTestEmailForm AndAlso f.Visible AndAlso Not typed Then
-                                           typed = True
-                                           Part(Of TextBox)(f, "TxtEmailAddress").Text = "ann@send.test"
-                                           ' Out of this tick, so that the next tick answers the message box.
-                                           f.BeginInvoke(New MethodInvoker(Sub()
-                                                                               Part(Of Button)(f, "CmdSend").PerformClick()
-                                                                               Part(Of Button)(f, "CmdClose").PerformClick()
-                                                                           End Sub))
-                                       End If
-                                   Next
-                               End Sub
+        SetMailServer(m_Mail.SmtpPort)
+        Dim main As MainForm = OpenCampaign(MainProgramTests.NewSession(), New String() {"ann@send.test"})
         Try
-            timer.Start()
-            Part(Of Button)(main, "CmdSendTest").PerformClick()
-            timer.Stop()
-            Assert.Equal(New String() {"A test email has been sent to ann@send.test."}, messages.ToArray())
-            Assert.Contains("Subject: Offer for ann", m_Mail.Received().Single())
+            Dim shown As String = Answering(DialogResult.OK, Sub() Driving(Sub() Part(Of Button)(main, "CmdSendTest").PerformClick(),
+                Dialog("SendTestEmailForm", Sub(f)
+                    Part(Of TextBox)(f, "TxtEmailAddress").Text = "ann@send.test"
+                    Part(Of Button)(f, "CmdSend").PerformClick()
+                    Part(Of Button)(f, "CmdClose").PerformClick()
+                End Sub)), GetType(SendTestEmailForm))
+            Assert.Equal("A test email has been sent to ann@send.test." & Environment.NewLine, shown)
+            Assert.Contains("Subject: Offer for ann", Received().Single())
             ' A test e-mail saves nothing.
             Assert.Equal("", Part(Of TextBox)(main, "TxtCampaignID").Text)
             Assert.Equal("1", Statuses(main))
         Finally
-            timer.Dispose()
             CloseAll(main)
         End Try
     End Sub
