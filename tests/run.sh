@@ -10,6 +10,7 @@ export MONO_REGISTRY_PATH="$(mktemp -d)"
 # process with another test assembly (each gets its own AppDomain there).
 status=0
 for dll in out/tests/*.Tests.dll; do
-  xvfb-run -a mono "$runner" "$dll" -noshadow -parallel none || status=1
+  # A test left hanging by a dialog fails the run after 15 minutes instead of holding it.
+  timeout -k 30 900 xvfb-run -a mono "$runner" "$dll" -noshadow -parallel none || status=1
 done
 exit $status
