@@ -34,7 +34,7 @@ Namespace Main
             HtmlEditorControl.BodyHtml = String.Empty
             RadHTML.Checked = True
             ChkEnableMailMerge.Checked = False
-            Me.Text = m_CommonLabel.GetString("LblSystemName") & " " & IIf(IsTrailVerson, m_CommonLabel.GetString("LblTrialVersion"), IIf(IsSponsorVerson, m_CommonLabel.GetString("LblSponsorVersion"), ""))
+            ShowEmptyPageTitle()
             StatusPanel1.Text = String.Empty
             StatusPanel2.Text = String.Empty
             SetSaveAsEnable(False)

@@ -78,7 +78,7 @@ Namespace Main
                 Me.GetType().GetField("m_lblCustomer" & i, BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(Me, m_MainFormLabel.GetString("LblCustom" & i))
             Next
 
-            Me.Text = m_CommonLabel.GetString("LblSystemName") & " " & IIf(IsTrailVerson, m_CommonLabel.GetString("LblTrialVersion"), IIf(IsSponsorVerson, m_CommonLabel.GetString("LblSponsorVersion"), ""))
+            ShowEmptyPageTitle()
             For Each prop As PropertyInfo In GetType(MainForm).GetProperties(BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly)
                 Dim caption As String
                 If prop.PropertyType Is GetType(MenuItem) Then
@@ -90,6 +90,13 @@ Namespace Main
                 End If
             Next
             SetControlCaptions(Me)
+        End Sub
+
+        ''' <summary>
+        ''' The window title of a page with no campaign: the system name and the copy's version.
+        ''' </summary>
+        Private Sub ShowEmptyPageTitle()
+            Me.Text = m_CommonLabel.GetString("LblSystemName") & " " & IIf(IsTrailVerson, m_CommonLabel.GetString("LblTrialVersion"), IIf(IsSponsorVerson, m_CommonLabel.GetString("LblSponsorVersion"), ""))
         End Sub
 
         Private Sub SetControlCaptions(ByVal parent As Control)
