@@ -466,11 +466,11 @@ Public Class WinSerOptOut
                                 If email.HtmlData Is Nothing Then
                                     optoutMail.Body = email.HtmlDataString
                                     optoutMail.BodyContent = email.HtmlDataString
-                                    optoutMail.m_SourceCode = email.HtmlDataString
+                                    optoutMail.m_SourceCode = DirectCast(email, ISmtpMail).GetSmtpData
                                 Else
                                     optoutMail.Body = email.TextDataString
                                     optoutMail.BodyContent = email.TextDataString
-                                    optoutMail.m_SourceCode = email.TextDataString
+                                    optoutMail.m_SourceCode = DirectCast(email, ISmtpMail).GetSmtpData
                                 End If
                                 optoutMail.Date = email.Date
                                 optoutMail.InReplyTo = email.InReplyTo

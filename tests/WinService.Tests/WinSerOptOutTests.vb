@@ -84,7 +84,8 @@ Public Class WinSerOptOutTests
         Tick(ssl)
 
         Assert.Equal(1, Rows(New OptOutRO, " WHERE email = ?", "reader@example.com").Rows.Count)
-        Assert.True(File.Exists(Path.Combine(TestHost.Root, "OptOut", "reader@example.com", "reader@example.com_0000000001.eml")))
+        ' The archived mail is the whole mail, headers included.
+        Assert.Contains("Subject: Re: Unsubscribe From Mailing List", File.ReadAllText(Path.Combine(TestHost.Root, "OptOut", "reader@example.com", "reader@example.com_0000000001.eml")))
         Dim undetermined As DataTable = Rows(New OptOutUndetermineListRO, "")
         Assert.Equal("Hello", undetermined.Rows.Cast(Of DataRow).Single()("email_subject"))
         Assert.True(File.Exists(Path.Combine(TestHost.Root, "OptOut_Undetermine", undetermined.Rows(0)("email_id") & ".eml")))
