@@ -63,17 +63,7 @@ Public Class BounceOptOutTests
 
     ''' <summary>Dead flag and status of the address in the campaign's mail list.</summary>
     Private Shared Function MailStatus(ByVal id As String, ByVal email As String) As String
-        Dim handler As New CampaignHandler(MainProgramTests.NewSession())
-        ' The detail read takes the connection of a transaction.
-        Dim tran As Infrastructure.Application.AppTransaction = handler.Transaction
-        tran.BeginTrans()
-        handler.Transaction = tran
-        Dim criteria As New CampaignDtlRO
-        criteria.TableName = handler.GetTableName(id)
-        criteria.FLD_EMAIL = email
-        Dim row As CampaignDtlRO = handler.FindDtlByField(criteria)(0)
-        tran.CommitTrans()
-        handler.Remove()
+        Dim row As CampaignDtlRO = CampaignTests.SavedRecipient(id, email)
         Return row.FLD_DEAD_EMAIL & "/" & row.FLD_STATUS
     End Function
 

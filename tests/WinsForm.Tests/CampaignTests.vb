@@ -101,6 +101,53 @@ Public Class CampaignTests
         End Try
     End Sub
 
+    ''' <summary>The saved row of the address in the campaign's mail list.</summary>
+    Friend Shared Function SavedRecipient(ByVal id As String, ByVal email As String) As CampaignDtlRO
+        Dim handler As New CampaignHandler(MainProgramTests.NewSession())
+        ' The detail read takes the connection of a transaction.
+        Dim tran As Infrastructure.Application.AppTransaction = handler.Transaction
+        tran.BeginTrans()
+        handler.Transaction = tran
+        Try
+            Return handler.FindDtlByField(New CampaignDtlRO With {.TableName = handler.GetMialListTableName(id), .FLD_EMAIL = email})(0)
+        Finally
+            tran.CommitTrans()
+            handler.Remove()
+        End Try
+    End Function
+
+    ''' <summary>Types the text into the grid's edit box, one key at a time.</summary>
+    Private Shared Sub TypeKeys(ByVal grid As DataGrid, ByVal text As String)
+        Dim box As Control = grid.Controls.Cast(Of Control).First(Function(c) c.Focused)
+        Dim wndProc As MethodInfo = GetType(Control).GetMethod("WndProc", BindingFlags.Instance Or BindingFlags.NonPublic)
+        For Each c As Char In text
+            wndProc.Invoke(box, New Object() {System.Windows.Forms.Message.Create(box.Handle, &H102, New IntPtr(AscW(c)), IntPtr.Zero)})
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub NameTypedInANewRowIsSavedWhenSaveIsClickedWithoutLeavingTheCell()
+        Dim main As MainForm = MainProgramTests.OpenMainWindow()
+        Try
+            NewCampaign(main, "Typed")
+            Dim grid As DataGrid = Part(Of DataGrid)(main, "dgEmail")
+            grid.Focus()
+            grid.CurrentCell = New DataGridCell(0, 3)
+            TypeKeys(grid, "fay@example.com")
+            grid.CurrentCell = New DataGridCell(0, 4)
+            TypeKeys(grid, "Fay Moe")
+            ' Toolbar 2 saves; the name's cell is still being edited.
+            Assert.Contains(Msg("InfoSaveSuccess"), Answering(DialogResult.OK, Sub() MainProgramTests.ClickToolbar(main, 2)))
+            Assert.Equal("Fay Moe", SavedRecipient(CampaignID(main), "fay@example.com").FLD_USER_NAME)
+            ' A new row that nothing is typed into is not saved.
+            grid.CurrentCell = New DataGridCell(1, 4)
+            Answering(DialogResult.OK, Sub() MainProgramTests.ClickToolbar(main, 2))
+            Assert.Equal(1, main.dtEmail.Rows.Count)
+        Finally
+            MainProgramTests.ExitProgram(main)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub SaveAsMakesASecondCampaignAndRemoveDropsItsTable()
         Dim main As MainForm = MainProgramTests.OpenMainWindow()

@@ -156,20 +156,6 @@ Public Class ImportExportTests
         End Try
     End Sub
 
-    ''' <summary>The subscribe flag of the address in the campaign's mail list.</summary>
-    Private Shared Function Subscribed(ByVal id As String, ByVal email As String) As String
-        Dim handler As New CampaignHandler(MainProgramTests.NewSession())
-        ' The detail read takes the connection of a transaction.
-        Dim tran As Infrastructure.Application.AppTransaction = handler.Transaction
-        tran.BeginTrans()
-        handler.Transaction = tran
-        Try
-            Return handler.FindDtlByField(New CampaignDtlRO With {.TableName = handler.GetMialListTableName(id), .FLD_EMAIL = email})(0).FLD_SUBSCRIBE
-        Finally
-            tran.CommitTrans()
-            handler.Remove()
-        End Try
-    End Function
 
     <Fact>
     Public Sub OptOutImportUnsubscribesTheAddressInEveryCampaign()
@@ -194,9 +180,9 @@ Public Class ImportExportTests
             Finally
                 handler.Remove()
             End Try
-            Assert.Equal("0", Subscribed(first, "zed@example.com"))
-            Assert.Equal("0", Subscribed(second, "zed@example.com"))
-            Assert.Equal("1", Subscribed(first, "amy@example.com"))
+            Assert.Equal("0", CampaignTests.SavedRecipient(first, "zed@example.com").FLD_SUBSCRIBE)
+            Assert.Equal("0", CampaignTests.SavedRecipient(second, "zed@example.com").FLD_SUBSCRIBE)
+            Assert.Equal("1", CampaignTests.SavedRecipient(first, "amy@example.com").FLD_SUBSCRIBE)
         Finally
             MainProgramTests.ExitProgram(main)
         End Try

@@ -114,12 +114,23 @@ Public Class UIUtility
     End Sub
     ''' <summary>
     ''' Setting Enabled to False and then True leaves it as it was. A disabled grid is skipped, so
-    ''' this call never switches on a grid that was disabled elsewhere.
+    ''' this call never switches on a grid that was disabled elsewhere. The current cell's edit is
+    ''' then ended and the current row, a new one included, committed to the bound list, as
+    ''' leaving the grid does (a toolbar or menu click takes no focus from the grid); a new row
+    ''' that nothing was typed into is dropped, as leaving the grid drops it.
     ''' </summary>
     Public Shared Sub ApplyDataGridChanges(ByVal grid As DataGrid)
         If grid.Enabled Then
             grid.Enabled = False
             grid.Enabled = True
+            grid.EndEdit(grid.TableStyles(0).GridColumnStyles(grid.CurrentCell.ColumnNumber), grid.CurrentCell.RowNumber, False)
+            Dim manager As CurrencyManager = CType(grid.BindingContext(grid.DataSource, grid.DataMember), CurrencyManager)
+            Dim current As System.Data.DataRowView = If(manager.Count > 0, TryCast(manager.Current, System.Data.DataRowView), Nothing)
+            If current IsNot Nothing AndAlso current.IsNew AndAlso CType(current.Row.ItemArray, System.Collections.IStructuralEquatable).Equals(current.Row.Table.NewRow().ItemArray, System.Collections.StructuralComparisons.StructuralEqualityComparer) Then
+                manager.CancelCurrentEdit()
+            Else
+                manager.EndCurrentEdit()
+            End If
         End If
     End Sub
 
