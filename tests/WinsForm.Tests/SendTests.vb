@@ -40,8 +40,8 @@ Public Class SendTests
         Return m_Mail.Messages("melranix").Select(Function(f) File.ReadAllText(f)).ToArray()
     End Function
 
-    ''' <summary>The 'SMTP' row: server 127.0.0.1 at the port, sending speed (8 = no waits), POP before send.</summary>
-    Private Sub SetMailServer(ByVal port As Integer, Optional ByVal speed As String = "8", Optional ByVal popBeforeSend As Boolean = False)
+    ''' <summary>The 'SMTP' row: server 127.0.0.1 at the port, sending speed (8 = no waits), POP before send, bounce handling.</summary>
+    Private Sub SetMailServer(ByVal port As Integer, Optional ByVal speed As String = "8", Optional ByVal popBeforeSend As Boolean = False, Optional ByVal bounceHandling As Boolean = False)
         Dim handler As New MailServerConfigHandler(MainProgramTests.NewSession())
         Try
             Dim config As New MailServerConfigRO
@@ -51,7 +51,7 @@ Public Class SendTests
             config.FLD_SETTING_1 = "127.0.0.1" : config.FLD_SETTING_10 = port.ToString() : config.FLD_SETTING_14 = speed
             config.FLD_SETTING_26 = IIf(popBeforeSend, "1", "0") : config.FLD_SETTING_27 = "127.0.0.1"
             config.FLD_SETTING_28 = "melranix" : config.FLD_SETTING_29 = "melranix" : config.FLD_SETTING_30 = m_Mail.Pop3Port.ToString()
-            config.FLD_SETTING_31 = "0"
+            config.FLD_SETTING_31 = "0" : config.FLD_SETTING_18 = IIf(bounceHandling, "1", "0")
             ' Plain SMTP without login, whatever other tests left.
             config.FLD_CONNECTSSL = "0" : config.FLD_SETTING_33 = "0"
             handler.Save(config)
@@ -119,17 +119,27 @@ Public Class SendTests
         End Try
     End Function
 
-    <Fact>
-    Public Sub CampaignSentFromTheMainWindowArrivesMergedWithItsAttachment()
-        SetMailServer(m_Mail.SmtpPort)
+    <Theory>
+    <InlineData(False, "sales@example.com", "sales@example.com")>
+    <InlineData(True, "bounce@send.test", "me@reply.test")>
+    Public Sub CampaignSentFromTheMainWindowArrivesMergedWithItsAttachment(ByVal bounceHandling As Boolean, ByVal from As String, ByVal replyTo As String)
+        SetMailServer(m_Mail.SmtpPort, bounceHandling:=bounceHandling)
         Dim main As MainForm = OpenCampaign(MainProgramTests.NewSession(), New String() {"ann@send.test", "bob@send.test", "cy@send.test"}, "bob@send.test")
         Try
+            ' With bounce handling the mail goes out from the bounce address, replies go to the reply-to address.
+            Dim header As CampaignHeaderForm = Part(Of CampaignHeaderForm)(main, "m_frmCampaignHeaderForm")
+            Part(Of RadioButton)(header, "RdoNeedBounceHandling").Checked = bounceHandling
+            Part(Of RadioButton)(header, "RdoNoBounceHandling").Checked = Not bounceHandling
+            Part(Of TextBox)(header, "TxtBounceSendFrom").Text = "bounce@send.test"
+            Part(Of TextBox)(header, "TxtReplyTo").Text = "me@reply.test"
             Send(main)
             Dim mails() As String = Received()
             Assert.Equal(2, mails.Length)
             Assert.Single(mails.Where(Function(m) m.Contains("Subject: Offer for ann") AndAlso m.Contains("To: ann <ann@send.test>")))
             Assert.Single(mails.Where(Function(m) m.Contains("Subject: Offer for cy")))
             Assert.All(mails, Sub(m) Assert.Contains("filename=price-list.txt", m))
+            Assert.All(mails, Sub(m) Assert.Contains("From: Sales <" & from & ">", m))
+            Assert.All(mails, Sub(m) Assert.Contains("Reply-To: Sales <" & replyTo & ">", m))
             Assert.Equal("0,1,0", Statuses(main))
             Assert.Equal("0,1,0 2/0", Saved(main))
             Assert.Equal(String.Format(MainLabel.GetString("SuccessFailStatus"), 2, 0), Part(Of StatusBarPanel)(main, "StatusPanel2").Text)

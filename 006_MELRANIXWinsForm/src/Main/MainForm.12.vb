@@ -262,14 +262,16 @@ Namespace Main
         ''' <summary>
         ''' Sends the page's message (subject, body, attachments, sender) to the one recipient,
         ''' merged with its fields when mail merge is on: over SSL when the SMTP setting asks for it,
-        ''' else through the SMTP e-mail handler. False when it was not sent.
+        ''' else through the SMTP e-mail handler. False when it was not sent. With bounce handling
+        ''' it goes out from the bounce address with replies to the reply-to address, else from
+        ''' and with replies to the sender address.
         ''' </summary>
         Friend Function SendComposedEmail(ByVal recipient As CampaignDtlTO) As Boolean
             Dim v_campaignRO As New CampaignRO
             With m_frmCampaignHeaderForm
                 v_campaignRO.FLD_SENDER_NAME = .TxtSendFromName.Text
-                v_campaignRO.FLD_SEND_FROM = .TxtSendFrom.Text
-                v_campaignRO.FLD_REPLY_TO = .TxtReplyTo.Text
+                v_campaignRO.FLD_SEND_FROM = IIf(.RdoNeedBounceHandling.Checked, .TxtBounceSendFrom.Text, .TxtSendFrom.Text)
+                v_campaignRO.FLD_REPLY_TO = IIf(.RdoNeedBounceHandling.Checked, .TxtReplyTo.Text, .TxtSendFrom.Text)
             End With
             v_campaignRO.FLD_SEND_TYPE = IIf(ChkEnableMailMerge.Checked, "1", "0")
             v_campaignRO.FLD_EMAIL_TYPE = IIf(RadHTML.Checked, "1", "0")
