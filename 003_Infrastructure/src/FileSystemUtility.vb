@@ -220,14 +220,20 @@ Public Class FileSystemUtility
 
     Public Sub DisplayFile(ByVal fileFullPath As String)
         If File.Exists(fileFullPath) Then
-            ' Starting a file path opens it in the program Windows associates with its type;
-            ' elsewhere the desktop's opener (xdg-open) does, given the path in the system's own
-            ' separators.
-            If Environment.OSVersion.Platform = PlatformID.Unix Then
-                Process.Start("xdg-open", """" & fileFullPath.Replace("\"c, "/"c) & """")
-            Else
-                Process.Start(fileFullPath)
-            End If
+            OpenWithDesktop(fileFullPath)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Starting a file path or a URL opens it in the program Windows associates with it;
+    ''' elsewhere the desktop's opener (xdg-open) does, given a path in the system's own
+    ''' separators.
+    ''' </summary>
+    Public Sub OpenWithDesktop(ByVal fileOrUrl As String)
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            Process.Start("xdg-open", """" & fileOrUrl.Replace("\"c, "/"c) & """")
+        Else
+            Process.Start(fileOrUrl)
         End If
     End Sub
 

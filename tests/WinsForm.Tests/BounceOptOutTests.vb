@@ -199,30 +199,21 @@ Public Class BounceOptOutTests
 
     <Fact>
     Public Sub ClickOnTheReadColumnOpensThatRowsMail()
-        ' The desktop's opener is one that writes down what it was given.
-        Dim opener As String = Path.Combine(TestHost.Root, "opener")
-        Directory.CreateDirectory(opener)
-        File.WriteAllText(Path.Combine(opener, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" > '" & opener & "/opened'" & vbLf)
-        Process.Start("chmod", "+x " & Path.Combine(opener, "xdg-open")).WaitForExit()
-        Dim searchPath As String = Environment.GetEnvironmentVariable("PATH")
-        Environment.SetEnvironmentVariable("PATH", opener & ":" & searchPath)
         Dim id As String = Unique("U")
         Dim main As MainForm = MainProgramTests.OpenMainWindow()
         Try
             AddUndetermined(Unique("U"))
             AddUndetermined(id)
-            InBounceManagement(main, Sub(form)
+            Dim shown As String = Opened(Sub() InBounceManagement(main, Sub(form)
                                          Dim grid As DataGrid = Part(Of DataGrid)(form, "dgUndetermine")
                                          Dim cell As Drawing.Rectangle = grid.GetCellBounds(RowOf(grid, BounceUndetermineListRO.FN_EMAIL_ID, id), 5)
                                          Dim press As New MouseEventArgs(MouseButtons.Left, 1, cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2, 0)
                                          For Each name As String In New String() {"OnMouseDown", "OnMouseUp"}
                                              GetType(DataGrid).GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(grid, New Object() {press})
                                          Next
-                                         WaitFor(Function() File.Exists(Path.Combine(opener, "opened")))
-                                     End Sub)
-            Assert.EndsWith("/bin/../Bounce_Undetermine/" & id & ".eml", File.ReadAllText(Path.Combine(opener, "opened")).Trim())
+                                     End Sub))
+            Assert.EndsWith("/bin/../Bounce_Undetermine/" & id & ".eml", shown)
         Finally
-            Environment.SetEnvironmentVariable("PATH", searchPath)
             MainProgramTests.ExitProgram(main)
         End Try
     End Sub

@@ -1,3 +1,4 @@
+Imports System.IO
 Imports System.Reflection
 Imports Xunit
 
@@ -100,6 +101,27 @@ Public Module FormDriver
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
         Assert.Equal(steps.Length, done)
     End Sub
+
+    ''' <summary>
+    ''' Runs the action with a desktop opener (xdg-open) on the PATH that writes down what it is
+    ''' given; returns that (Nothing when nothing was opened within 10 s).
+    ''' </summary>
+    Public Function Opened(ByVal action As Action) As String
+        Dim opener As String = IO.Path.Combine(TestHost.Root, "opener")
+        Directory.CreateDirectory(opener)
+        File.Delete(IO.Path.Combine(opener, "opened"))
+        File.WriteAllText(IO.Path.Combine(opener, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" > '" & opener & "/opened'" & vbLf)
+        Process.Start("chmod", "+x " & IO.Path.Combine(opener, "xdg-open")).WaitForExit()
+        Dim searchPath As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", opener & ":" & searchPath)
+        Try
+            action()
+            WaitFor(Function() File.Exists(IO.Path.Combine(opener, "opened")) AndAlso File.ReadAllText(IO.Path.Combine(opener, "opened")) <> "")
+            Return If(File.Exists(IO.Path.Combine(opener, "opened")), File.ReadAllText(IO.Path.Combine(opener, "opened")).Trim(), Nothing)
+        Finally
+            Environment.SetEnvironmentVariable("PATH", searchPath)
+        End Try
+    End Function
 
     ''' <summary>A step: once a dialog of that type name shows, onDialog works in it.</summary>
     Public Function Dialog(ByVal typeName As String, ByVal onDialog As Action(Of Form)) As Func(Of Boolean)

@@ -59,15 +59,21 @@ Public Class MainProgramTests
                             Return False
                         End Try
                     End Function)
+            ' The main window keeps its language in the registry: the key is there, with nothing registered.
+            Infrastructure.Resource.ConfigManager.SetRegConfig("Lang Code", "en-US")
             Dim dispatcher As New DispatcherForm
             dispatcher.Show()
             WaitFor(Function() OpenForm("LicenseInfoForm") IsNot Nothing)
             Dim licence As Form = OpenForm("LicenseInfoForm")
             Assert.NotNull(licence)
+            Dim version As Label = Part(Of Label)(licence, "LblVersionType")
+            Assert.False(version.Visible AndAlso version.Text.Contains("{0}"), version.Text)
             Part(Of TextBox)(licence, "TxtLiveSN").Text = "SN-0001"
             Part(Of TextBox)(licence, "TxtRegistrationName").Text = "Tester"
             Part(Of TextBox)(licence, "TxtContactEmail").Text = "tester@example.com"
             Part(Of TextBox)(licence, "TxtActivationCode").Text = "0123456789ABCDEF"
+            ' Request Activation Code opens the request page with the desktop's opener.
+            Assert.StartsWith("http://127.0.0.1:8732/OnlineValidation/GenActivationCode.aspx?sn=SN-0001&", Opened(Sub() Assert.Equal("", Answering(DialogResult.OK, Sub() Part(Of Button)(licence, "CmdRequest").PerformClick()))))
 
             ' OK and Online validation both ask the licence server, which refuses.
             Assert.Contains("grants no licence", Answering(DialogResult.OK, Sub() Part(Of Button)(licence, "CmdOK").PerformClick()))
@@ -107,6 +113,19 @@ Public Class MainProgramTests
             Part(Of MenuItem)(main, "MenuLangEN").PerformClick()
             Assert.Equal(MenuLabel.GetString("MenuFile", CultureInfo.GetCultureInfo("en-US")), Part(Of MenuItem)(main, "MenuFile").Text)
             Assert.NotEqual(MenuLabel.GetString("MenuFile", CultureInfo.GetCultureInfo("zh-TW")), Part(Of MenuItem)(main, "MenuFile").Text)
+        Finally
+            ExitProgram(main)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub HelpOpensTheHelpFileOfTheLanguage()
+        Dim help As String = Path.Combine(TestHost.Root, "help.html")
+        File.WriteAllText(help, "<html></html>")
+        Infrastructure.Resource.ConfigManager.SetRegConfig("HELP_en-US", help)
+        Dim main As MainForm = OpenMainWindow()
+        Try
+            Assert.Equal(help, Opened(Sub() Assert.Equal("", Answering(DialogResult.OK, Sub() Part(Of MenuItem)(main, "MenuHelpPage").PerformClick()))))
         Finally
             ExitProgram(main)
         End Try

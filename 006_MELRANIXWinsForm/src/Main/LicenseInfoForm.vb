@@ -130,7 +130,7 @@ Public Class LicenseInfoForm
         End If
         '2008/11/06 FA-104 Short date format for log and sub-forms in UI - End
 
-        If v_RegInfo.Register = 0 Then
+        If Val(v_RegInfo.Register) = 0 Then
             ' The label stays hidden when not registered; its text is still set below.
             LblVersionType.Visible = False
         End If
@@ -213,9 +213,9 @@ Public Class LicenseInfoForm
                 'Prevent crash when the customer choose the X button of Hardware Info Dialog.
                 If String.Compare(Infrastructure.Formatter.ReplaceNullString(v_Url), "") <> 0 Then
 
-                    ' Hands the URL to the shell, which opens it in the default browser; a failure
+                    ' Hands the URL to the desktop, which opens it in the default browser; a failure
                     ' is logged below, not thrown.
-                    Process.Start(v_Url)
+                    Call New Infrastructure.FileSystemUtility().OpenWithDesktop(v_Url)
 
                 End If
 

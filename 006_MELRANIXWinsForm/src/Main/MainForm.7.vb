@@ -511,7 +511,7 @@ Namespace Main
                 ' entry, nothing opens and no message is shown.
                 Dim filePath As String = Resource.ConfigManager.GetRegConfig("HELP_" & Thread.CurrentThread.CurrentUICulture.Name)
                 If String.Compare(Formatter.ReplaceNullString(filePath), "") <> 0 Then
-                    Diagnostics.Process.Start(filePath)
+                    Call New FileSystemUtility().OpenWithDesktop(filePath)
                 End If
             Catch ex As Exception
                 MessageHelper.ShowExceptionWithLog(ex, Me.Name, ex.Message)
