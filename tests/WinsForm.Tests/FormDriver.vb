@@ -108,16 +108,18 @@ Public Module FormDriver
     ''' </summary>
     Public Function Opened(ByVal action As Action) As String
         Dim opener As String = IO.Path.Combine(TestHost.Root, "opener")
+        Dim mark As String = IO.Path.Combine(opener, "opened")
+        Dim script As String = IO.Path.Combine(opener, "xdg-open")
         Directory.CreateDirectory(opener)
-        File.Delete(IO.Path.Combine(opener, "opened"))
-        File.WriteAllText(IO.Path.Combine(opener, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" > '" & opener & "/opened'" & vbLf)
-        Process.Start("chmod", "+x " & IO.Path.Combine(opener, "xdg-open")).WaitForExit()
+        File.Delete(mark)
+        File.WriteAllText(script, "#!/bin/sh" & vbLf & "echo ""$1"" > '" & mark & "'" & vbLf)
+        Process.Start("chmod", "+x " & script).WaitForExit()
         Dim searchPath As String = Environment.GetEnvironmentVariable("PATH")
         Environment.SetEnvironmentVariable("PATH", opener & ":" & searchPath)
         Try
             action()
-            WaitFor(Function() File.Exists(IO.Path.Combine(opener, "opened")) AndAlso File.ReadAllText(IO.Path.Combine(opener, "opened")) <> "")
-            Return If(File.Exists(IO.Path.Combine(opener, "opened")), File.ReadAllText(IO.Path.Combine(opener, "opened")).Trim(), Nothing)
+            WaitFor(Function() File.Exists(mark) AndAlso File.ReadAllText(mark) <> "")
+            Return If(File.Exists(mark), File.ReadAllText(mark).Trim(), Nothing)
         Finally
             Environment.SetEnvironmentVariable("PATH", searchPath)
         End Try

@@ -156,7 +156,6 @@ Public Class ImportExportTests
         End Try
     End Sub
 
-
     <Fact>
     Public Sub OptOutImportUnsubscribesTheAddressInEveryCampaign()
         Dim first As String = "O" & Guid.NewGuid().ToString("N").Substring(0, 8)
