@@ -290,8 +290,8 @@ namespace Dalsadex.WinForms
             // Scroll handling was attached when the editor was shown; it is detached here so
             // handlers do not pile up across edits.
             DataGridTableStyle.DataGrid.Scroll -= this.DataGrid_Scroll;
-            // The combo box stays flagged as in edit mode after the edit ends.
-            this.DataGridComboBox.IsInEditOrNavigateMode = true;
+            // The combo box leaves edit mode when the edit ends.
+            this.DataGridComboBox.IsInEditOrNavigateMode = false;
             this.Invalidate();
             DataGridTableStyle.DataGrid.Invalidate();
             // _source is only set once an edit has started, so it can still be null here.
@@ -483,10 +483,12 @@ namespace Dalsadex.WinForms
                             if(DataGridComboBox.ValueMember.Length > 0)
                             {
                                 // With a ValueMember, the item is found by its display text and
-                                // its value is stored; without one, DBNull is stored.
+                                // its value is stored; without one, the text is stored.
                                 DataGridComboBox.SelectedIndex = this.DataGridComboBox.FindStringExact(_lastText);
                                 columnValue = DataGridComboBox.SelectedValue;
                             }
+                            else
+                                columnValue = _lastText;
                         }
                         catch { }
                         
