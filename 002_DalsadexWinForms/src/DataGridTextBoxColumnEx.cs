@@ -183,39 +183,26 @@ namespace Dalsadex.WinForms
 				// The row count is recorded first, because a set that makes the row leave the
 				// filtered view shows up as a lower count.
 				int countBefore=source.Count;
-				try
-				{
-					base.SetColumnValueAtRow (source, rowNum, value);
-				}
-					catch {};
-				// The row dropped out of the view, so a new row carrying the value is added, and
-				// any extra row past the old count is deleted.
+				base.SetColumnValueAtRow (source, rowNum, value);
+				// The row dropped out of the view, so the view is refreshed to show the change.
 				if (source.Count<countBefore)
 				{
-					DataRowView nr=dv.AddNew();
-					nr.BeginEdit();
-					nr[this.MappingName]=value;
-					nr.EndEdit();
-					if (source.Count>countBefore)
-						dv.Delete (countBefore);
 					source.Refresh();
 				}
 				else
 				{
-					try
-					{
-						// This is a reference comparison, so boxed values that are equal still get
-						// written again.
-						object test=dv[rowNum][this.MappingName];
-						if (test!=value)
-							dv[rowNum][this.MappingName]=value;
-						if (source.Count>countBefore)
-							dv.Delete (countBefore);
-						source.Refresh();
-					}
-					catch {};
+					// This is a reference comparison, so boxed values that are equal still get
+					// written again.
+					object test=dv[rowNum][this.MappingName];
+					if (test!=value)
+						dv[rowNum][this.MappingName]=value;
+					if (source.Count>countBefore)
+						dv.Delete (countBefore);
+					source.Refresh();
 				}
 			}
+			else
+				base.SetColumnValueAtRow (source, rowNum, value);
 		}
 		#endregion
 		/// <summary>
