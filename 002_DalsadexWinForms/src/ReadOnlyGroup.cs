@@ -157,6 +157,11 @@ namespace Dalsadex.WinForms
 						else
 							ReadOnlyOff();
 			}
+			internal void Detach()
+			{
+				_ctrl.VisibleChanged-=new EventHandler(ReadOnlyChanged_Handler);
+				this._rog.ReadOnlyChanged-=new EventHandler(ReadOnlyChanged_Handler);
+			}
 		}
 		#endregion
 		#region Component Designer generated code
@@ -217,7 +222,10 @@ namespace Dalsadex.WinForms
 				}
 				else
 					if(Info != null)
+					{
+						Info.Detach();
 						_controlInfos.Remove(ctrl);
+					}
 			}
 		}
 		#endregion
