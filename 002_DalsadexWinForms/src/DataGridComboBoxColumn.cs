@@ -545,51 +545,31 @@ namespace Dalsadex.WinForms
                 //note row count before the edit
                 int preEditCount = source.Count;
 
-                try
-                {
-                    // Write errors here are ignored; the row count checks below decide what
-                    // happens next.
-                    base.SetColumnValueAtRow(source, rowNum, value);
-                }
-                catch
-                {
-                }
+                // Write errors reach Commit, which then reports the commit as failed.
+                base.SetColumnValueAtRow(source, rowNum, value);
 
-                //if the row count decreased then the row is added again
+                //if the row count decreased then the row left the view, which is refreshed
                 if (source.Count < preEditCount)
                 {
-                    DataRowView dav = dv.AddNew();
-                    dav.BeginEdit();
-                    dav[this.MappingName] = value;
-                    dav.EndEdit();
+                    source.Refresh();
+                }
+                else
+                {
+                    object o = dv[rowNum][this.MappingName];
+                    //avoid the delete-refresh below
+                    if (o != value)
+                        dv[rowNum][this.MappingName] = value;
 
-                    //double check before deleting - may not be needed, but cost is cheap
+                    //don't know what would cause the row to increase, but it is known now that cell update
+                    //update actually does that
                     if (source.Count > preEditCount)
                         dv.Delete(preEditCount);
 
                     source.Refresh();
                 }
-                else
-                {
-                    try
-                    {
-                        object o = dv[rowNum][this.MappingName];
-                        //avoid the delete-refresh below
-                        if (o != value)
-                            dv[rowNum][this.MappingName] = value;
-
-                        //don't know what would cause the row to increase, but it is known now that cell update
-                        //update actually does that
-                        if (source.Count > preEditCount)
-                            dv.Delete(preEditCount);
-
-                        source.Refresh();
-                    }
-                    catch
-                    {
-                    }
-                }
             }
+            else
+                base.SetColumnValueAtRow(source, rowNum, value);
         }
 
         /// <summary>
