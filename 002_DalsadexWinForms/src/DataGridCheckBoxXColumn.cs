@@ -625,10 +625,10 @@ namespace Dalsadex.WinForms
             if ((DataGridCheckBox.Visible) && (_rowNum == rowNum))
             {
                 bounds.Inflate(-1, -1);
-                using (Pen black = new Pen(DataGridTableStyle.DataGrid.SelectionBackColor))
+                using (Pen outlinePen = new Pen(DataGridTableStyle.DataGrid.SelectionBackColor))
                 {
-                    black.DashStyle = System.Drawing.Drawing2D.DashStyle.Dash;
-                    g.DrawRectangle(black, bounds);
+                    outlinePen.DashStyle = System.Drawing.Drawing2D.DashStyle.Dash;
+                    g.DrawRectangle(outlinePen, bounds);
                 }
                 bounds.Inflate(1, 1);
             }

@@ -320,7 +320,7 @@ namespace Dalsadex.WinForms
         protected virtual string GetDisplayText(object value)
         {
             //test for ValueMember property
-            string val = this.DataGridComboBox.ValueMember;
+            string valueMember = this.DataGridComboBox.ValueMember;
 
             //set up a default value
             object ret = NullText;
@@ -333,27 +333,27 @@ namespace Dalsadex.WinForms
             else
             {
                 //if no value member then we are done
-                if (val.Length > 0)
+                if (valueMember.Length > 0)
                 {
                     //write the object to its text representation
                     //against another column
                     try
                     {
                         //get the currency manager holding the combo box items
-                        CurrencyManager jsm = this.DataGridTableStyle.DataGrid.BindingContext[_comboBox.DataSource] as CurrencyManager;
+                        CurrencyManager itemsManager = this.DataGridTableStyle.DataGrid.BindingContext[_comboBox.DataSource] as CurrencyManager;
                         //get the view of the data store
-                        DataView v = jsm.List as DataView;
+                        DataView itemsView = itemsManager.List as DataView;
 
                         //set the return string to the result of the lookup
-                        for (int i = 0; i < v.Count; i++)
+                        for (int i = 0; i < itemsView.Count; i++)
                         {
                             //match found
-                            if ((value == null && v[i][this.DataGridComboBox.ValueMember] == null)
-                                || value.Equals(v[i][this.DataGridComboBox.ValueMember]))
+                            if ((value == null && itemsView[i][this.DataGridComboBox.ValueMember] == null)
+                                || value.Equals(itemsView[i][this.DataGridComboBox.ValueMember]))
                             {
                                 // First match wins; when no item has this key, the result stays
                                 // NullText.
-                                ret = v[i][this.DataGridComboBox.DisplayMember];
+                                ret = itemsView[i][this.DataGridComboBox.DisplayMember];
                                 break;
                             }
                         }

@@ -13,11 +13,11 @@ namespace Dalsadex.WinForms
 	public class DataGridTextBoxColumnEx : DataGridTextBoxColumn	{
 		#region public event CellPainting
 		/// <summary>
-		/// Represents the method that will handle the CellPainting event of a NDataGridColumn.
+		/// Represents the method that will handle the CellPainting event of this column.
 		/// </summary>
 		public event DataGridCellPaintEventHandler CellPainting;
 		/// <summary>
-		/// Represents the method that will handle the CellPainting event of a NDataGridColumn.
+		/// Represents the method that will handle the CellPainting event of this column.
 		/// </summary>
 		/// <param name="e"><see cref="T:DataGridCellPaintEventArgs"/> that contains the event data</param>
 		protected virtual void OnCellPainting(DataGridCellPaintEventArgs e)
@@ -29,7 +29,7 @@ namespace Dalsadex.WinForms
 		#region CellEditing
 		public event DataGridCellChangeEventHandler CellEditing;
 		/// <summary>
-		/// Represents the method that will handle the CellEditing event of a NDataGridColumn.
+		/// Represents the method that will handle the CellEditing event of this column.
 		/// </summary>
 		/// <param name="e"><see cref="T:DataGridCellChangeEventArgs"/> that contains the event data</param>
 		protected virtual void OnCellEditing(DataGridCellChangeEventArgs e)
@@ -67,12 +67,12 @@ namespace Dalsadex.WinForms
 		{
 			// The column index is looked up on every call, so it follows the column's current
 			// position in the table style.
-			DataGridCellChangeEventArgs ge=new DataGridCellChangeEventArgs(rowNum,
+			DataGridCellChangeEventArgs editArgs=new DataGridCellChangeEventArgs(rowNum,
 				DataGridTableStyle.GridColumnStyles.IndexOf(this),GetColumnValueAtRow(source,rowNum));
-			OnCellEditing(ge);
+			OnCellEditing(editArgs);
 			// A handler that sets Cancel keeps the cell out of edit mode; the base edit never
 			// runs.
-			if (!ge.Cancel)
+			if (!editArgs.Cancel)
 				base.Edit (source, rowNum, bounds, readOnly, instantText, cellIsVisible);
 		}
 		#endregion
@@ -84,29 +84,29 @@ namespace Dalsadex.WinForms
 		/// <param name="rowNum">Row number being edited</param>
 		protected override bool Commit(CurrencyManager dataSource, int rowNum)
 		{
-			bool ge=true;
-			DataGridCellChangeEventArgs gce=new DataGridCellChangeEventArgs(rowNum,
+			bool committed=true;
+			DataGridCellChangeEventArgs changeArgs=new DataGridCellChangeEventArgs(rowNum,
 				DataGridTableStyle.GridColumnStyles.IndexOf(this),TextBox.Text,
 				GetColumnValueAtRow(dataSource,rowNum));
 			// Handlers see the typed text as the proposed value and the stored value as the
 			// current one, and can veto the commit.
-			OnCellCommitting(gce);
+			OnCellCommitting(changeArgs);
 			// When the commit is vetoed, no base commit runs, no committed event is raised, and
 			// true is returned.
-			if (!gce.Cancel)
+			if (!changeArgs.Cancel)
 			{
-				ge=base.Commit (dataSource, rowNum);
+				committed=base.Commit (dataSource, rowNum);
 				// Writing the row back can move the currency position, so the grid is put back on
 				// the edited row.
 				if (rowNum!=dataSource.Position)
 					DataGridTableStyle.DataGrid.CurrentRowIndex=rowNum;
-				gce.Cancel=false;
-				// After the commit, the event reports the stored value as the proposed one, so
+				changeArgs.Cancel=false;
+				// After the commit, the event's current value is set to the proposed one, so
 				// committed handlers see the new value in both.
-				gce.CurrentValue=gce.ProposedValue;
-				OnCellCommitted(gce);
+				changeArgs.CurrentValue=changeArgs.ProposedValue;
+				OnCellCommitted(changeArgs);
 			}
-			return ge;
+			return committed;
 		}
 		#endregion
 		#region Public protected method Paint
@@ -123,38 +123,38 @@ namespace Dalsadex.WinForms
 		protected override void Paint(Graphics g, Rectangle bounds, CurrencyManager source, int rowNum, 
 			Brush backBrush, Brush foreBrush,bool alignToRight)
 		{
-			object ge = GetColumnValueAtRow(source, rowNum);
-			int gci=DataGridTableStyle.GridColumnStyles.IndexOf (this);
-			DataGridCellPaintEventArgs pce=new DataGridCellPaintEventArgs(rowNum,gci,ge);
-			OnCellPainting(pce);
-			if (pce!=null)
+			object cellValue = GetColumnValueAtRow(source, rowNum);
+			int columnIndex=DataGridTableStyle.GridColumnStyles.IndexOf (this);
+			DataGridCellPaintEventArgs paintArgs=new DataGridCellPaintEventArgs(rowNum,columnIndex,cellValue);
+			OnCellPainting(paintArgs);
+			if (paintArgs!=null)
 			{
-				if (pce.BackBrush!=null)
-					backBrush=pce.BackBrush;
-				if (pce.ForeBrush!=null)
-					foreBrush=pce.ForeBrush;
+				if (paintArgs.BackBrush!=null)
+					backBrush=paintArgs.BackBrush;
+				if (paintArgs.ForeBrush!=null)
+					foreBrush=paintArgs.ForeBrush;
 			}
 			// A custom font switches to self-drawn text, cut to the number of whole character
 			// cells that fit.
-			if (pce!=null && pce.TextFont!=null)
+			if (paintArgs!=null && paintArgs.TextFont!=null)
 			{
 				g.FillRectangle (backBrush, bounds);
 				// The width of one "c" is taken as the cell width of every character, so narrower
 				// letters may leave space and wider ones may overflow.
-				SizeF sizeChar=g.MeasureString("c",pce.TextFont,20,StringFormat.GenericTypographic);
+				SizeF sizeChar=g.MeasureString("c",paintArgs.TextFont,20,StringFormat.GenericTypographic);
 				int lenChar = Convert.ToInt32(Math.Ceiling(sizeChar.Width));
-				string str=pce.CellValue.ToString();
+				string str=paintArgs.CellValue.ToString();
 				// For example, a 75-pixel cell with 8-pixel characters shows at most 9 characters.
 				int numVisibleChars=Math.Min(str.Length,
 					(bounds.Width/lenChar));
-				g.DrawString (str.Substring(0,numVisibleChars) , pce.TextFont, foreBrush, bounds.X,bounds.Y+2);
+				g.DrawString (str.Substring(0,numVisibleChars) , paintArgs.TextFont, foreBrush, bounds.X,bounds.Y+2);
 			}
 			else
 				base.Paint (g,bounds,source,rowNum,backBrush,foreBrush,alignToRight);
 			// The args are disposed only when the painting handler asked for it through
 			// DisposeByPainter.
-			if (pce!=null && pce.DisposeByPainter)
-				pce.Dispose();
+			if (paintArgs!=null && paintArgs.DisposeByPainter)
+				paintArgs.Dispose();
 		}
 		#endregion
 		#region protected override GetColumnValueAtRow
@@ -162,15 +162,15 @@ namespace Dalsadex.WinForms
 		{
 			// A failed lookup or a null value is returned as DBNull, so painting and event code
 			// never receive null.
-			object ge=DBNull.Value;
+			object cellValue=DBNull.Value;
 			try
 			{
-				ge=base.GetColumnValueAtRow (source, rowNum);
+				cellValue=base.GetColumnValueAtRow (source, rowNum);
 			}
 			catch {};
-			if (ge==null)
-				ge=DBNull.Value;
-			return ge;
+			if (cellValue==null)
+				cellValue=DBNull.Value;
+			return cellValue;
 		}
 		#endregion
 		#region protected override SetColumnValueAtRow
