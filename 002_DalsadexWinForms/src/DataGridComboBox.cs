@@ -33,7 +33,7 @@ namespace Dalsadex.WinForms
         {
             // Enter, Up, Down and Left, Right return false so the grid still sees them for
             // navigation; Tab returns true and is consumed here.
-            switch ((Keys)(int)msg.WParam)
+            switch ((Keys)msg.WParam)
             {
                 case Keys.Enter:
                 case Keys.Up:

@@ -169,7 +169,7 @@ namespace Dalsadex.WinForms
                 if (m.Msg == 0x007b) return;
                 if (m.Msg == 0x0101)
                 {
-                    Keys kc = (Keys)((System.IntPtr)m.WParam).ToInt32();
+                    Keys kc = (Keys)m.WParam.ToInt32();
                     if (kc == Keys.Apps)
                         return;
                 }
@@ -179,9 +179,8 @@ namespace Dalsadex.WinForms
 
         protected override bool ProcessCmdKey(ref Message msg, Keys keyData)
         {
-            // Swallows one specific key combination while entry is restricted, so it never reaches
-            // the base handling.
-            if (DisableEntryNotInList && ((int)keyData) == (int)131158) //131158
+            // Swallows Ctrl+V while entry is restricted, so it never reaches the base handling.
+            if (DisableEntryNotInList && keyData == (Keys.Control | Keys.V))
                 return true;
             return base.ProcessCmdKey(ref msg, keyData);
         }

@@ -196,8 +196,7 @@ namespace Dalsadex.WinForms
 		/// </summary>
 		public bool CanExtend(object extendee)
 		{
-			bool ret=(extendee is Control);
-			return(ret);
+			return extendee is Control;
 		}
 		#endregion
 		#region SetIsInGroup
