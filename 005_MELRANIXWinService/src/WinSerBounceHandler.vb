@@ -227,7 +227,7 @@ Public Class WinSerBounceHandler
 
 		Dim email As New MELRANIX.WinService.Common.Mail.EMail()
 		Dim mailAddress As String = ""
-		Dim bounceList As BounceMsgListTO = Me.GetBounceMsgList(0)
+		Dim bounceList As BounceMsgListTO = Me.GetBounceMsgList(Infrastructure.InfConstant.BOUNCE_HARD_TYPE)
 
 		Return IsBounce(emailContent, bounceList)
 
@@ -282,7 +282,7 @@ Public Class WinSerBounceHandler
 
 	Public Function IsSoftBounce(ByVal emailContent As String) As Boolean
 		Dim bounceList As BounceMsgListTO
-		bounceList = Me.GetBounceMsgList(1)
+		bounceList = Me.GetBounceMsgList(Infrastructure.InfConstant.BOUNCE_SOFT_TYPE)
 		Return IsBounce(emailContent, bounceList)
 	End Function
 
@@ -290,13 +290,13 @@ Public Class WinSerBounceHandler
 	''' Bounce type is filtered as text: 0 is hard and 1 is soft, as IsHardBounce and IsSoftBounce
 	''' pass them.
 	''' </summary>
-	Private Function GetBounceMsgList(ByVal int As Integer) As BounceMsgListTO
+	Private Function GetBounceMsgList(ByVal bounceType As Integer) As BounceMsgListTO
 
 		Dim bounceMsgListHandler As New BounceMsgListHandler(m_MELRANIXSession)
 
 		Dim ro As New BounceMsgListRO()
 
-		ro.FLD_BOUNCE_TYPE = int.ToString
+		ro.FLD_BOUNCE_TYPE = bounceType.ToString
 		Dim bounceMsgListByTypeTO As BounceMsgListTO = bounceMsgListHandler.FindDtlByField(ro)
 
 		bounceMsgListHandler.Remove()
@@ -329,7 +329,7 @@ Public Class WinSerBounceHandler
 	''' <summary>
 	''' Same as RefreshMailCollection, except the Reply-To header is never read.
 	''' </summary>
-	Function RefreshMailCollection1(ByVal emailContent As MELRANIX.WinService.Common.Mail.EMail) As ArrayList
+	Function RefreshMailCollectionWithoutReplyTo(ByVal emailContent As MELRANIX.WinService.Common.Mail.EMail) As ArrayList
 		Dim commonhandler As WinSerCommonHandler = New WinSerCommonHandler
 		Dim addresses As System.Text.RegularExpressions.MatchCollection = commonhandler.GetMailAddressFromSource(emailContent.Body)
 

@@ -9,9 +9,7 @@ Public Class WinSerCommonHandler
 	End Sub
 
 	Function GetMailAddressFromSource(ByVal emailContent As String) As MatchCollection
-		Dim matchCollection As MatchCollection = Regex.Matches(emailContent, "[a-zA-Z0-9._-]+@[a-zA-Z0-9-]+\.[a-zA-Z.]?[a-zA-Z0-9-.]+")
-
-		Return matchCollection
+		Return Regex.Matches(emailContent, "[a-zA-Z0-9._-]+@[a-zA-Z0-9-]+\.[a-zA-Z.]?[a-zA-Z0-9-.]+")
 
 	End Function
 
@@ -28,14 +26,14 @@ Public Class WinSerCommonHandler
 	Function GetUnsubscribAddressFromSubject(ByVal emailSubject As String) As String
 
 		Dim address As Object = ""
-		Dim stratindex As Integer
+		Dim startIndex As Integer
 		Dim endindex As Integer
 
 		If String.Compare(ReplaceNullString(emailSubject), "") <> 0 AndAlso _
 		String.Compare(emailSubject, "Unsubscribe From Mailing List[", True) <> 0 AndAlso emailSubject.EndsWith("]") Then
-			stratindex = emailSubject.IndexOf("[")
+			startIndex = emailSubject.IndexOf("[")
 			endindex = emailSubject.LastIndexOf("]")
-			address = emailSubject.Substring((stratindex + 1), endindex - (stratindex + 1))
+			address = emailSubject.Substring((startIndex + 1), endindex - (startIndex + 1))
 			Return address
 		End If
 

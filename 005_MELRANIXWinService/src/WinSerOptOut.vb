@@ -19,7 +19,7 @@ Imports System.Net.Mail
 Public Class WinSerOptOut
     Inherits System.ServiceProcess.ServiceBase
     Dim winSerBounceListHandler As WinSerBounceHandler
-    Dim winSerOptutListHandler As WinSerOptOutHandler
+    Dim winSerOptOutListHandler As WinSerOptOutHandler
     Dim i As Int32 = 0
 #Region " Component Designer generated code "
 
@@ -32,7 +32,7 @@ Public Class WinSerOptOut
         InitVariables()
     End Sub
 
-    'UserService overrides dispose to clean up the component list.
+    'WinSerOptOut overrides dispose to clean up the component list.
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
         If disposing Then
             If Not (components Is Nothing) Then
@@ -87,14 +87,14 @@ Public Class WinSerOptOut
     Private m_isRunning As Boolean = False
     Private m_DBConn As DbConn
     Private Sub InitVariables()
-        Dim user As String = ""
-        Dim password As String = ""
-        Dim fullName As String = ""
-        Dim department As String = ""
-        Dim userLevelID As String
-        Dim maxUserLevelID As String
-        m_MELRANIXSession = New MELRANIXSession(user, password, fullName, _
-            department, Nothing, Nothing, Nothing, True, 0, "", False, False, userLevelID, maxUserLevelID)
+        Dim langId As String = ""
+        Dim clientIP As String = ""
+        Dim clientHost As String = ""
+        Dim userRec As String = ""
+        Dim compCd As String
+        Dim compName As String
+        m_MELRANIXSession = New MELRANIXSession(langId, clientIP, clientHost, _
+            userRec, Nothing, Nothing, Nothing, True, 0, "", False, False, compCd, compName)
     End Sub
 
     Protected Overrides Sub OnStart(ByVal args() As String)
@@ -167,14 +167,14 @@ Public Class WinSerOptOut
     End Function
     Private Sub DoPOP3Service()
         Try
-            Dim bounceEmail As String
+            Dim connectSSL As String
             Dim pop3Address As String
             Dim pop3PortNo As Int16
             Dim pop3Pwd As String
             Dim pop3UserName As String
-            If RequestServiceHandling("0", pop3Address, pop3UserName, pop3Pwd, pop3PortNo, bounceEmail) Then
+            If RequestServiceHandling("0", pop3Address, pop3UserName, pop3Pwd, pop3PortNo, connectSSL) Then
 
-                If bounceEmail = "1" Then
+                If connectSSL = "1" Then
                     Dim pop3Bounce As New Pop3
                     pop3Bounce.User = pop3UserName
                     pop3Bounce.Password = pop3Pwd
@@ -184,9 +184,9 @@ Public Class WinSerOptOut
                         pop3Bounce.GetAccountStat()
                         For emailNo As Int32 = 1 To pop3Bounce.MessageCount
                             Try
-                                Dim m As New SimpleMailMessageBuilder()
+                                Dim builder As New SimpleMailMessageBuilder()
                                 Dim email As ISimpleMailMessage = _
-                                   m.CreateFromEml(pop3Bounce.GetMessage(emailNo))
+                                   builder.CreateFromEml(pop3Bounce.GetMessage(emailNo))
                                 Console.WriteLine("-- email {0} --", emailNo)
                                 Console.WriteLine(email.Subject)
                                 For Each mb As Lesnikowski.Mail.Headers.MailBox In email.From
@@ -209,20 +209,20 @@ Public Class WinSerOptOut
 
                                 Dim newEmail As New EMail
                                 Dim tmpMailList As New ArrayList
-                                For Each tb As Lesnikowski.Mail.Headers.MailBox In email.From
-                                    newEmail.From = newEmail.From + tb.Address + ";"
+                                For Each mailBox As Lesnikowski.Mail.Headers.MailBox In email.From
+                                    newEmail.From = newEmail.From + mailBox.Address + ";"
                                 Next
-                                For Each tb As Lesnikowski.Mail.Headers.MailBox In email.Bcc
-                                    newEmail.Bcc = newEmail.Bcc + tb.Address + ";"
+                                For Each mailBox As Lesnikowski.Mail.Headers.MailBox In email.Bcc
+                                    newEmail.Bcc = newEmail.Bcc + mailBox.Address + ";"
                                 Next
-                                For Each tb As Lesnikowski.Mail.Headers.MailBox In email.Cc
-                                    newEmail.Cc = newEmail.Cc + tb.Address + ";"
+                                For Each mailBox As Lesnikowski.Mail.Headers.MailBox In email.Cc
+                                    newEmail.Cc = newEmail.Cc + mailBox.Address + ";"
                                 Next
-                                For Each tb As Lesnikowski.Mail.Headers.MailBox In email.ReplyTo
-                                    newEmail.ReplyTo = newEmail.ReplyTo + tb.Address + ";"
+                                For Each mailBox As Lesnikowski.Mail.Headers.MailBox In email.ReplyTo
+                                    newEmail.ReplyTo = newEmail.ReplyTo + mailBox.Address + ";"
                                 Next
-                                For Each tb As Lesnikowski.Mail.Headers.MailBox In email.To
-                                    newEmail.To = newEmail.To + tb.Address + ";"
+                                For Each mailBox As Lesnikowski.Mail.Headers.MailBox In email.To
+                                    newEmail.To = newEmail.To + mailBox.Address + ";"
                                 Next
 
                                 If email.HtmlData Is Nothing Then
@@ -251,7 +251,7 @@ Public Class WinSerOptOut
                                 End If
                                 Dim mailCollection As New ArrayList
                                 If bounceStatus < 2 Then
-                                    mailCollection = winSerBounceListHandler.RefreshMailCollection1(newEmail)
+                                    mailCollection = winSerBounceListHandler.RefreshMailCollectionWithoutReplyTo(newEmail)
                                     winSerBounceListHandler.IsValidBounceEmails(mailCollection)
                                 End If
                                 If winSerBounceListHandler.UpdateBounceLists(mailCollection, bounceStatus, newEmail) Then
@@ -380,10 +380,10 @@ Public Class WinSerOptOut
                     If isOptoutMail Then
                         emailAddress = commonHandler.GetUnsubscribAddressFromSubject(optoutMail.Subject)
                     End If
-                    winSerOptUtListHandler = New WinSerOptOutHandler(m_MELRANIXSession, m_DBConn)
-                    If winSerOptUtListHandler.UpdateOptOutLists(emailAddress, optoutMail, isOptoutMail) = True Then
+                    winSerOptOutListHandler = New WinSerOptOutHandler(m_MELRANIXSession, m_DBConn)
+                    If winSerOptOutListHandler.UpdateOptOutLists(emailAddress, optoutMail, isOptoutMail) = True Then
                         If isOptoutMail Then
-                            filePath = winSerOptUtListHandler.GetFilePathLocation(emailAddress)
+                            filePath = winSerOptOutListHandler.GetFilePathLocation(emailAddress)
                             optoutMail.SaveToFile(filePath, False)
                         End If
                         m_POP3.DeleteMail(optoutMail.UniqueID)
@@ -402,7 +402,7 @@ Public Class WinSerOptOut
 
     Private Sub DoOptOutService()
         Try
-            Dim optoutEmail As String
+            Dim connectSSL As String
             Dim pop3Address As String
             Dim pop3PortNo As Int16
             Dim pop3Pwd As String
@@ -410,9 +410,9 @@ Public Class WinSerOptOut
             Dim deleteMailList As New ArrayList
             Dim deleteDuplicateList As New ArrayList
             Dim duplicateMailList As New ArrayList
-            If RequestServiceHandling("1", pop3Address, pop3UserName, pop3Pwd, pop3PortNo, optoutEmail) Then
+            If RequestServiceHandling("1", pop3Address, pop3UserName, pop3Pwd, pop3PortNo, connectSSL) Then
 
-                If optoutEmail = "1" Then
+                If connectSSL = "1" Then
                     Dim pop3OptOut As New Pop3
                     pop3OptOut.User = pop3UserName
                     pop3OptOut.Password = pop3Pwd
@@ -422,9 +422,9 @@ Public Class WinSerOptOut
                         pop3OptOut.GetAccountStat()
                         For emailNo As Int32 = 1 To pop3OptOut.MessageCount
                             Try
-                                Dim m As New SimpleMailMessageBuilder()
+                                Dim builder As New SimpleMailMessageBuilder()
                                 Dim email As ISimpleMailMessage = _
-                                   m.CreateFromEml(pop3OptOut.GetMessage(emailNo))
+                                   builder.CreateFromEml(pop3OptOut.GetMessage(emailNo))
                                 Console.WriteLine("-- email {0} --", emailNo)
                                 Console.WriteLine(email.Subject)
                                 For Each mb As Lesnikowski.Mail.Headers.MailBox In email.From
@@ -448,20 +448,20 @@ Public Class WinSerOptOut
                                 Dim commonHandler As New WinSerCommonHandler
                                 optoutMail = New EMail
                                 Dim tmpMailList As New ArrayList
-                                For Each tb As Lesnikowski.Mail.Headers.MailBox In email.From
-                                    optoutMail.From = optoutMail.From + tb.Address + ";"
+                                For Each mailBox As Lesnikowski.Mail.Headers.MailBox In email.From
+                                    optoutMail.From = optoutMail.From + mailBox.Address + ";"
                                 Next
-                                For Each tb As Lesnikowski.Mail.Headers.MailBox In email.Bcc
-                                    optoutMail.Bcc = optoutMail.Bcc + tb.Address + ";"
+                                For Each mailBox As Lesnikowski.Mail.Headers.MailBox In email.Bcc
+                                    optoutMail.Bcc = optoutMail.Bcc + mailBox.Address + ";"
                                 Next
-                                For Each tb As Lesnikowski.Mail.Headers.MailBox In email.Cc
-                                    optoutMail.Cc = optoutMail.Cc + tb.Address + ";"
+                                For Each mailBox As Lesnikowski.Mail.Headers.MailBox In email.Cc
+                                    optoutMail.Cc = optoutMail.Cc + mailBox.Address + ";"
                                 Next
-                                For Each tb As Lesnikowski.Mail.Headers.MailBox In email.ReplyTo
-                                    optoutMail.ReplyTo = optoutMail.ReplyTo + tb.Address + ";"
+                                For Each mailBox As Lesnikowski.Mail.Headers.MailBox In email.ReplyTo
+                                    optoutMail.ReplyTo = optoutMail.ReplyTo + mailBox.Address + ";"
                                 Next
-                                For Each tb As Lesnikowski.Mail.Headers.MailBox In email.To
-                                    optoutMail.To = optoutMail.To + tb.Address + ";"
+                                For Each mailBox As Lesnikowski.Mail.Headers.MailBox In email.To
+                                    optoutMail.To = optoutMail.To + mailBox.Address + ";"
                                 Next
                                 If email.HtmlData Is Nothing Then
                                     optoutMail.Body = email.HtmlDataString
@@ -482,11 +482,11 @@ Public Class WinSerOptOut
                                 If isOptoutMail Then
                                     emailAddress = commonHandler.GetUnsubscribAddressFromSubject(optoutMail.Subject)
                                 End If
-                                winSerOptUtListHandler = New WinSerOptOutHandler(m_MELRANIXSession, m_DBConn)
-                                If winSerOptUtListHandler.UpdateOptOutLists(emailAddress, optoutMail, isOptoutMail) = True Then
+                                winSerOptOutListHandler = New WinSerOptOutHandler(m_MELRANIXSession, m_DBConn)
+                                If winSerOptOutListHandler.UpdateOptOutLists(emailAddress, optoutMail, isOptoutMail) = True Then
                                     If isOptoutMail Then
                                         Dim filePath As String
-                                        filePath = winSerOptUtListHandler.GetFilePathLocation(emailAddress)
+                                        filePath = winSerOptOutListHandler.GetFilePathLocation(emailAddress)
                                         optoutMail.SaveToFile(filePath, False)
                                     End If
                                     pop3OptOut.DeleteMessage(emailNo)
@@ -538,7 +538,7 @@ Public Class WinSerOptOut
                 End If
             End Try
 
-            Timer1.Interval = 300000
+            Timer1.Interval = Infrastructure.InfConstant.MELRANIX_WIN_SERVICE_TIME_INTERVAL
             Timer1.Start()
         Catch exp As Exception
             ExceptionLogger.WinServiceLogError("WinSerOptOut.vb", exp)
