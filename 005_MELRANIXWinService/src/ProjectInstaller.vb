@@ -106,7 +106,7 @@ Imports System.Configuration.Install
 	''' </summary>
 	Protected ReadOnly Property ServiceWaitTime() As Integer
 		Get
-			Return 60
+			Return Infrastructure.InfConstant.MELRANIX_WIN_SERVICE_WAIT_TIME
 		End Get
 	End Property
 
