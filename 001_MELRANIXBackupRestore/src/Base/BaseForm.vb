@@ -21,7 +21,7 @@ Namespace Base
         Protected m_IsSponsorVersion As Boolean
 
         ' MELRANIX trigger key (currently is return key)
-        Public Const TRIGGER_ACTION_KEY As Char = CChar(Chr(Keys.Return))
+        Public Const TRIGGER_ACTION_KEY As Char = ControlChars.Cr
 
         Public ReadOnly Property MELRANIXSession() As MELRANIXSession
             Get

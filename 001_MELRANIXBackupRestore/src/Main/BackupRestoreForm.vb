@@ -151,15 +151,15 @@ Public Class BackupRestoreForm
 
     'rollback process
     Private Function RollBackProcess(ByRef msgList As MessageList) As Boolean
-        Dim MyFolder As String = ""
+        Dim tempCopyFile As String = ""
         Dim destinationFileName As String = ""
-        Dim sourceFile As String = ""
+        Dim appPath As String = ""
         Try
             Dim utility As New FileSystemUtility
-            sourceFile = utility.GetAppPath()
-            MyFolder = sourceFile & "..\Temp\" & "PR-MMM.dbm"
-            destinationFileName = sourceFile & "..\PR-MMM.dbm"
-            If utility.CopyFile(MyFolder, destinationFileName) Then
+            appPath = utility.GetAppPath()
+            tempCopyFile = appPath & "..\Temp\" & "PR-MMM.dbm"
+            destinationFileName = appPath & "..\PR-MMM.dbm"
+            If utility.CopyFile(tempCopyFile, destinationFileName) Then
                 Return True
             Else
                 msgList.AddMessage(MessageHelper.GetMessageText(111))
@@ -176,24 +176,24 @@ Public Class BackupRestoreForm
     ''' </summary>
     Private Function UpdateBackupDB(ByVal backupName As String, ByVal dttm As Date) As Boolean
         Dim IsSuccess As Boolean = False
-        Dim bkupERStrDB As New BackupRestoreHandler(m_MELRANIXSession)
-        Dim appTx As AppTransaction = bkupERStrDB.Transaction
+        Dim handler As New BackupRestoreHandler(m_MELRANIXSession)
+        Dim appTx As AppTransaction = handler.Transaction
         appTx.BeginTrans()
-        bkupERStrDB.Transaction = appTx
+        handler.Transaction = appTx
         Try
-            Dim bkupER As New BackupRestoreRO
-            bkupER.FLD_BACKUP_NAME = backupName
-            If Not bkupERStrDB.KeyExist(bkupER) Then
-                bkupER.FLD_LAST_MODIFY_DTTM = dttm
-                bkupERStrDB.Save(bkupER)
+            Dim backupRecord As New BackupRestoreRO
+            backupRecord.FLD_BACKUP_NAME = backupName
+            If Not handler.KeyExist(backupRecord) Then
+                backupRecord.FLD_LAST_MODIFY_DTTM = dttm
+                handler.Save(backupRecord)
                 appTx.CommitTrans()
                 IsSuccess = True
             End If
         Catch ex As Exception
-            bkupERStrDB.Transaction.RollbackTrans()
+            handler.Transaction.RollbackTrans()
             Throw ex
         Finally
-            bkupERStrDB.Remove()
+            handler.Remove()
         End Try
         Return IsSuccess
     End Function
@@ -202,15 +202,15 @@ Public Class BackupRestoreForm
         Dim sFileName As String
         Dim i As Integer
         Dim nEarliestDTTM As Long = 0
-        Dim Path As String = ""
+        Dim appPath As String = ""
         Dim utility As New FileSystemUtility
-        Path = utility.GetAppPath()
+        appPath = utility.GetAppPath()
         ' Runs only after a backup has been recorded. It deletes one file per pass until at most
         ' five .bak files remain. Names are yyyyMMddHHmmss, so the smallest number is the oldest
         ' backup. Names that are not numeric are never picked.
-        While utility.GetFileList(Path & "..\Backup\", "*.bak").Length > 5
-            For i = 0 To utility.GetFileList(Path & "..\Backup\", "*.bak").Length - 1
-                sFileName = System.IO.Path.GetFileNameWithoutExtension(utility.GetFileList(Path & "..\Backup\", "*.bak")(i))
+        While utility.GetFileList(appPath & "..\Backup\", "*.bak").Length > InfConstant.DB_MAX_BACKUP
+            For i = 0 To utility.GetFileList(appPath & "..\Backup\", "*.bak").Length - 1
+                sFileName = System.IO.Path.GetFileNameWithoutExtension(utility.GetFileList(appPath & "..\Backup\", "*.bak")(i))
                 If IsNumeric(sFileName) Then
                     If nEarliestDTTM = 0 Then
                         nEarliestDTTM = CLng(sFileName)
@@ -219,7 +219,7 @@ Public Class BackupRestoreForm
                     End If
                 End If
             Next
-            utility.DeleteFile(Path & "..\Backup\" & CStr(nEarliestDTTM) & ".bak")
+            utility.DeleteFile(appPath & "..\Backup\" & CStr(nEarliestDTTM) & ".bak")
             ' Reset so the next pass looks for a new minimum instead of reusing the file just
             ' deleted.
             nEarliestDTTM = 0
@@ -273,9 +273,7 @@ Public Class BackupRestoreForm
     ''' gives 14 digits, so numeric and time order agree. Resolution is one second.
     ''' </summary>
     Private Function GetCurrentDateTime(ByVal dttm As Date) As String
-        Dim sReturnValue As String = ""
-        sReturnValue = dttm.Year & Format(dttm.Month, "00") & Format(dttm.Day, "00") & Format(dttm.Hour, "00") & Format(dttm.Minute, "00") & Format(dttm.Second, "00")
-        Return sReturnValue
+        Return dttm.Year & Format(dttm.Month, "00") & Format(dttm.Day, "00") & Format(dttm.Hour, "00") & Format(dttm.Minute, "00") & Format(dttm.Second, "00")
     End Function
 
     Private Function RestoreProcess(ByRef msgList As MessageList) As Boolean
@@ -283,16 +281,16 @@ Public Class BackupRestoreForm
         Dim tempFileName As String = ""
         Dim sourceFile As String = ""
         Dim RestoreFile As String = ""
-        Dim MyFolder As String = ""
+        Dim tempCopyFile As String = ""
         Dim utility As New FileSystemUtility
         Dim appPath As String = utility.GetAppPath()
         sourceFile = appPath & "..\PR-MMM.dbm"
-        MyFolder = appPath & "..\Temp\" & "PR-MMM.dbm"
+        tempCopyFile = appPath & "..\Temp\" & "PR-MMM.dbm"
         ' The live database is copied to Temp first. RollBackProcess and the click handler's Catch
         ' copy it back from there if the restore fails.
         Try
             utility.CreateDirectory(appPath & "..\Temp\")
-            If utility.CopyFile(sourceFile, MyFolder) Then
+            If utility.CopyFile(sourceFile, tempCopyFile) Then
                 ' Refreshes m_BackupName so the newest recorded backup is restored. With no rows
                 ' the previous value is kept.
                 DoEnquiryQueryAction()
@@ -383,7 +381,7 @@ Public Class BackupRestoreForm
             If Not IsNothing(sc) AndAlso sc.Status <> ServiceProcess.ServiceControllerStatus.Running Then
                 sc.Start()
                 Dim tStartTime As Date = Date.Now
-                While Date.Now.Subtract(tStartTime).TotalSeconds <= 60.0
+                While Date.Now.Subtract(tStartTime).TotalSeconds <= InfConstant.MELRANIX_WIN_SERVICE_WAIT_TIME
                     sc.Refresh()
                     Threading.Thread.Sleep(2000)
                     If sc.Status = ServiceProcess.ServiceControllerStatus.Running Then
@@ -431,7 +429,7 @@ Public Class BackupRestoreForm
             If Not IsNothing(sc) AndAlso sc.Status = ServiceProcess.ServiceControllerStatus.Running Then
                 sc.Stop()
                 Dim tStartTime As Date = Date.Now
-                While Date.Now.Subtract(tStartTime).TotalSeconds <= 60.0
+                While Date.Now.Subtract(tStartTime).TotalSeconds <= InfConstant.MELRANIX_WIN_SERVICE_WAIT_TIME
                     sc.Refresh()
                     Threading.Thread.Sleep(2000)
                     If sc.Status = ServiceProcess.ServiceControllerStatus.Stopped Then
@@ -452,7 +450,7 @@ Public Class BackupRestoreForm
 
     Protected ReadOnly Property ServiceWaitTime() As Integer
         Get
-            Return 60
+            Return InfConstant.MELRANIX_WIN_SERVICE_WAIT_TIME
         End Get
     End Property
 

@@ -10,7 +10,7 @@ Namespace Common.Message
         ''' <summary>
         ''' Holds the field object of the first message only.
         ''' </summary>
-        Private m_FocustObj As Object
+        Private m_FocusObj As Object
 
         ''' <summary>
         ''' Initializes a new instance of the <see cref="MessageList" /> class.
@@ -40,7 +40,7 @@ Namespace Common.Message
             ' error. If the first message came from the one-argument overload, later field objects
             ' are ignored.
             If m_MessageList.Count = 1 Then
-                m_FocustObj = fieldObject
+                m_FocusObj = fieldObject
             End If
         End Sub : 'AddMessage
 
