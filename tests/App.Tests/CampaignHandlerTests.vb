@@ -13,7 +13,7 @@ Public Class CampaignHandlerTests
         campaign.FLD_CREATE_DTTM = Date.Now
         campaign.FLD_EMAIL_CONTENT = "<p>" & New String("x"c, 1000) & "</p>"
         handler.Save(campaign)
-        handler.CreateMailListTable(handler.GetMialListTableName(id))
+        handler.CreateMailListTable(handler.GetMailListTableName(id))
         For Each email As String In emails
             Dim row As New CampaignDtlRO
             row.TableName = handler.GetTableName(id)
@@ -102,7 +102,7 @@ Public Class CampaignHandlerTests
         key.FLD_CAMPAIGN_ID = "C1"
         Assert.True(dropped)
         Assert.False(handler.KeyExist(key))
-        Assert.False(handler.MailListTableExist(handler.GetMialListTableName("C1")))
+        Assert.False(handler.MailListTableExist(handler.GetMailListTableName("C1")))
         Assert.False(handler.DropMailListTable("C1"))
         handler.Remove()
     End Sub

@@ -47,7 +47,7 @@ Public Class BounceOptOutTests
         campaign.FLD_CAMPAIGN_NAME = id
         campaign.FLD_CREATE_DTTM = Date.Now
         handler.Save(campaign)
-        handler.CreateMailListTable(handler.GetMialListTableName(id))
+        handler.CreateMailListTable(handler.GetMailListTableName(id))
         For Each email As String In emails
             Dim row As New CampaignDtlRO
             row.TableName = handler.GetTableName(id)

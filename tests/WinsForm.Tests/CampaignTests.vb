@@ -109,7 +109,7 @@ Public Class CampaignTests
         tran.BeginTrans()
         handler.Transaction = tran
         Try
-            Return handler.FindDtlByField(New CampaignDtlRO With {.TableName = handler.GetMialListTableName(id), .FLD_EMAIL = email})(0)
+            Return handler.FindDtlByField(New CampaignDtlRO With {.TableName = handler.GetMailListTableName(id), .FLD_EMAIL = email})(0)
         Finally
             tran.CommitTrans()
             handler.Remove()

@@ -147,9 +147,9 @@ Public Class ImportExportTests
         Dim handler As New CampaignHandler(MainProgramTests.NewSession())
         Try
             handler.Save(New CampaignRO With {.FLD_CAMPAIGN_ID = id, .FLD_CAMPAIGN_NAME = id, .FLD_CREATE_DTTM = Date.Now})
-            handler.CreateMailListTable(handler.GetMialListTableName(id))
+            handler.CreateMailListTable(handler.GetMailListTableName(id))
             For Each email As String In emails
-                handler.Save(New CampaignDtlRO With {.TableName = handler.GetMialListTableName(id), .FLD_EMAIL = email, .FLD_LIST_TYPE = "1", .FLD_SUBSCRIBE = "1", .FLD_STATUS = "1", .FLD_DEAD_EMAIL = "0"})
+                handler.Save(New CampaignDtlRO With {.TableName = handler.GetMailListTableName(id), .FLD_EMAIL = email, .FLD_LIST_TYPE = "1", .FLD_SUBSCRIBE = "1", .FLD_STATUS = "1", .FLD_DEAD_EMAIL = "0"})
             Next
         Finally
             handler.Remove()

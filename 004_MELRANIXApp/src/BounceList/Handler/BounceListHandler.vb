@@ -102,7 +102,7 @@ Public Class BounceListHandler
                             dtObj(nCounter).Delete(True)
 
                         ElseIf String.Compare(strMode, "2") = 0 Then
-                            If IsSelectedReocrd(dataSource, dtObj(nCounter).FLD_EMAIL) Then
+                            If IsSelectedRecord(dataSource, dtObj(nCounter).FLD_EMAIL) Then
                                 dtObj(nCounter).Delete(True)
                             End If
                         ElseIf String.Compare(strMode, "3") = 0 Then   'Delete all dead (hard) bounce
@@ -129,7 +129,7 @@ Public Class BounceListHandler
             End Try
         End If
     End Sub
-    Private Function IsSelectedReocrd(ByVal dataSource As DataTable, ByVal strEmail As String)
+    Private Function IsSelectedRecord(ByVal dataSource As DataTable, ByVal strEmail As String)
         Dim nCounter As Long
         Dim bSelected As Boolean = False
 
@@ -181,7 +181,7 @@ Public Class BounceListHandler
         End If
     End Sub
 
-    Public Sub UpdateUndetermineBounceEmailList(ByVal optOutUndetermineListDT As DataTable, ByVal original_optOutUndetermineListDT As Entity.BounceUndetermineListTO)
+    Public Sub UpdateUndetermineBounceEmailList(ByVal bounceUndetermineListDT As DataTable, ByVal originalBounceUndetermineListTO As Entity.BounceUndetermineListTO)
 
         Dim recordAddDttm As DateTime = SystemUtility.GetSystemDateTime()
         Dim strEmailId As String
@@ -197,17 +197,17 @@ Public Class BounceListHandler
             tempIdList = New Collections.ArrayList
             newIdList = New Collections.ArrayList
 
-            ' copy original list into oldEmailList
-            For i = 0 To original_optOutUndetermineListDT.ActiveRecordCount - 1
-                bounceUndetermineObj = original_optOutUndetermineListDT.ActiveRecord(i)
-                oldIdList.Add(original_optOutUndetermineListDT.ActiveRecord(i).FLD_EMAIL_ID)
+            ' copy original list into oldIdList
+            For i = 0 To originalBounceUndetermineListTO.ActiveRecordCount - 1
+                bounceUndetermineObj = originalBounceUndetermineListTO.ActiveRecord(i)
+                oldIdList.Add(originalBounceUndetermineListTO.ActiveRecord(i).FLD_EMAIL_ID)
             Next
 
             ' add new email into temp list
-            For i = 0 To optOutUndetermineListDT.Rows.Count - 1
-                strEmailId = optOutUndetermineListDT.Rows(i).Item(Entity.BounceUndetermineListRO.FN_EMAIL_ID).ToString.Trim
+            For i = 0 To bounceUndetermineListDT.Rows.Count - 1
+                strEmailId = bounceUndetermineListDT.Rows(i).Item(Entity.BounceUndetermineListRO.FN_EMAIL_ID).ToString.Trim
                 If (String.Compare(Formatter.ReplaceNullString(strEmailId), "") <> 0) AndAlso (Not tempIdList.Contains(strEmailId)) Then
-                    tempIdList.Add(optOutUndetermineListDT.Rows(i).Item(Entity.BounceUndetermineListRO.FN_EMAIL_ID).ToString.Trim)
+                    tempIdList.Add(bounceUndetermineListDT.Rows(i).Item(Entity.BounceUndetermineListRO.FN_EMAIL_ID).ToString.Trim)
                 End If
             Next i
 

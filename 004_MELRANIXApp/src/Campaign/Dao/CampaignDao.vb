@@ -197,7 +197,7 @@ Public Class CampaignDao
     End Function
 
     Public Function MailListTableExist(ByVal strTableName As String) As Boolean
-        Dim canCreate As Boolean = False
+        Dim tableExists As Boolean = False
         Dim iRowAffected As Integer
 
         ' Open And Close Db Connection Individual
@@ -207,17 +207,17 @@ Public Class CampaignDao
         Try
             iRowAffected = m_dbConn.ExecuteNonQuery(rowSQL)
             If (iRowAffected >= 0) Then
-                canCreate = True
+                tableExists = True
             End If
 
         Catch ex As Exception
             'Meaning the table is not exist
-            canCreate = False
+            tableExists = False
 
         End Try
 
 
-        Return canCreate
+        Return tableExists
 
     End Function
 
@@ -321,7 +321,7 @@ Public Class CampaignDao
         updateSQL &= Entity.CampaignDtlRO.FN_LIST_TYPE & " = " & Formatter.ToSQLString(mailListRO.FLD_LIST_TYPE)
         updateSQL &= " and " & Entity.CampaignDtlImportRO.FN_EMAIL & " = " & Formatter.ToSQLString(mailListRO.FLD_EMAIL)
 
-        iRowAffected = m_dbConn.ExecuteNonQuery(updateSQL.ToString())
+        iRowAffected = m_dbConn.ExecuteNonQuery(updateSQL)
         If iRowAffected = 1 Then
             Return True
         Else

@@ -96,18 +96,18 @@ Namespace Campaign.Handler
             Return m_Dao.FindByField4CampaignID(campaignRO)
         End Function
 
-        Function GetMialListTableName(ByVal campaignRO As CampaignRO) As String
-            Return GetMialListTableName(campaignRO.FLD_CAMPAIGN_ID)
+        Function GetMailListTableName(ByVal campaignRO As CampaignRO) As String
+            Return GetMailListTableName(campaignRO.FLD_CAMPAIGN_ID)
         End Function
 
-        Public Function GetMialListTableName(ByVal camnpaignID As String) As String
-            Return CampaignDtlRO.TABLE_NAME_PREFIX.ToString() + camnpaignID
+        Public Function GetMailListTableName(ByVal campaignID As String) As String
+            Return CampaignDtlRO.TABLE_NAME_PREFIX + campaignID
         End Function
 
-        Public Function DropMailListTable(ByVal campaignTableName As String) As Boolean
-            If (Me.m_Dao.DropMailListTable(Me.GetMialListTableName(campaignTableName))) Then
+        Public Function DropMailListTable(ByVal campaignId As String) As Boolean
+            If (Me.m_Dao.DropMailListTable(Me.GetMailListTableName(campaignId))) Then
                 Dim campaign As New CampaignRO
-                campaign.FLD_CAMPAIGN_ID = campaignTableName
+                campaign.FLD_CAMPAIGN_ID = campaignId
                 If (KeyExist(campaign)) Then
                     campaign = FindByPK(campaign)
                     campaign.Delete(True)
@@ -127,7 +127,7 @@ Namespace Campaign.Handler
                 Dim idx As Integer
                 For idx = 0 To campaignTable.ActiveRecordCount - 1
                     objCampaignRO = campaignTable.ActiveRecord(idx)
-                    tableNames.Add(Me.GetMialListTableName(objCampaignRO))
+                    tableNames.Add(Me.GetMailListTableName(objCampaignRO))
                 Next
                 Try
                     Transaction.BeginTrans()

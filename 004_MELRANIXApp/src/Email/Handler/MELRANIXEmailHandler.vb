@@ -119,8 +119,8 @@ Public Class MELRANIXEmailHandler
 
             ' The unmerged body is kept so it can be restored if the send is abandoned.
             If Not htmlDocument Is Nothing Then
-                tempBodyHtml = CType(htmlDocument, HTMLDocument).body.innerHTML
-                emailHldr.SetBodyBackUp(CType(htmlDocument, HTMLDocument).body.outerHTML)
+                tempBodyHtml = htmlDocument.body.innerHTML
+                emailHldr.SetBodyBackUp(htmlDocument.body.outerHTML)
             End If
 
             ' The merge runs only when FLD_SEND_TYPE is "1", ignoring case, and uses the first
@@ -136,7 +136,7 @@ Public Class MELRANIXEmailHandler
                 For i = 0 To attachments.Count - 1
                     If System.IO.File.Exists(attachments(i)) = False Then
                         attachments = attachmentTemp
-                        CType(htmlDocument, HTMLDocument).body.innerHTML = tempBodyHtml
+                        htmlDocument.body.innerHTML = tempBodyHtml
                         Exit Function
                     End If
                 Next
@@ -150,7 +150,7 @@ Public Class MELRANIXEmailHandler
 
             ' This is added after the merge, so placeholders inside poweredBy are not filled.
             If poweredBy <> String.Empty AndAlso Not htmlDocument Is Nothing Then
-                CType(htmlDocument, HTMLDocument).body.innerHTML = ControlChars.NewLine + CType(htmlDocument, HTMLDocument).body.innerHTML + "<P>&nbsp;</P>" + poweredBy
+                htmlDocument.body.innerHTML = ControlChars.NewLine + htmlDocument.body.innerHTML + "<P>&nbsp;</P>" + poweredBy
             End If
 
             ' In plain-text mode this body is replaced below by the document's innerText when a
@@ -164,7 +164,7 @@ Public Class MELRANIXEmailHandler
             Else
                 emailHldr.SetFormat(EmailHandler.sendMessageFormat.PlainText)
                 If Not htmlDocument Is Nothing Then
-                    emailHldr.SetBody(CType(htmlDocument, HTMLDocument).body.innerText)
+                    emailHldr.SetBody(htmlDocument.body.innerText)
                 End If
 
             End If
@@ -202,7 +202,7 @@ Public Class MELRANIXEmailHandler
         Try
             campaignDtlRO = campaignDtlSendToTO.ActiveRecord(0)
             If mailConfigHldr.GetOptOutEmailConfig(_MailService, OptOutEmailAddress, CharSet, Encoding, UserName, showImportanceHigh) = True Then
-                If Not CType(htmlDocument, HTMLDocument).body.innerHTML Is Nothing Then
+                If Not htmlDocument.body.innerHTML Is Nothing Then
                     Dim unsubscribeFromMailingList As String = ""
                     ' A "+" at the first position is not counted. The configured address only
                     ' decides which marker text is searched for and is not written into the body.
@@ -227,7 +227,7 @@ Public Class MELRANIXEmailHandler
                     ' The marker becomes the replacement text followed by the recipient in
                     ' brackets, e.g. "...Unsubscribe From Mailing List[recipient address]". Only
                     ' the first active record is used.
-                    CType(htmlDocument, HTMLDocument).body.innerHTML = CType(htmlDocument, HTMLDocument).body.innerHTML.Replace(OptOutEmailAddress, unsubscribeFromMailingList + "[" + campaignDtlRO.FLD_EMAIL + "]")
+                    htmlDocument.body.innerHTML = htmlDocument.body.innerHTML.Replace(OptOutEmailAddress, unsubscribeFromMailingList + "[" + campaignDtlRO.FLD_EMAIL + "]")
                 End If
             End If
         Catch ex As Exception
@@ -400,16 +400,16 @@ Public Class MELRANIXEmailHandler
     Public Function Send(ByVal attchments As ArrayList, ByVal emailBody As String, ByRef sslConnection As String, ByVal sendTestEmail As String, ByVal campaignRO As CampaignRO, ByVal campaignDtlSendToTO As CampaignDtlTO, ByVal htmlDocument As HTMLDocument, ByVal campaignDtlHeaderRO As CampaignDtlRO) As Boolean
 
         Dim mailService As String
-        Dim HostName, PortNo, UserName, Password, sslConn, sendFrom As String
+        Dim HostName, PortNo, UserName, Password, sslConn, optOutSsl As String
 
-        Dim charSet As String
+        Dim hardBounceSsl As String
 
         Dim mailConfigHldr As New MailServerConfigHandler(New Infrastructure.Application.AppSession)
         Try
             mailService = "SMTP"
             Select Case mailService
                 Case "SMTP"
-                    If mailConfigHldr.GetSSLConfig(mailService, HostName, PortNo, UserName, Password, sslConn, sendFrom, charSet) Then
+                    If mailConfigHldr.GetSSLConfig(mailService, HostName, PortNo, UserName, Password, sslConn, optOutSsl, hardBounceSsl) Then
 
                         sslConnection = sslConn
                         ' sslConnection is a String, so the comparison converts it to Double. "1"
@@ -474,7 +474,7 @@ Public Class MELRANIXEmailHandler
             Dim OptOutEmailAddress As String = ""
             Try
                 tempAttch = attchments
-                tempbody = CType(htmlDocument, HTMLDocument).body.innerHTML
+                tempbody = htmlDocument.body.innerHTML
                 MailMerge(htmlDocument, campaignRO.FLD_EMAIL_SUBJECT, campaignDtlSendToTO.ActiveRecord(0), campaignDtlHeaderRO, attchments)
 
                 If AttachmentIgnore = 0 Then
@@ -483,7 +483,7 @@ Public Class MELRANIXEmailHandler
                         ' loop below skips them because no such file exists.
                         If Not System.IO.File.Exists(attchments(i)) And Not Trim(CType(attchments(i), String)) = "" Then
                             attchments = tempAttch
-                            CType(htmlDocument, HTMLDocument).body.innerHTML = tempbody
+                            htmlDocument.body.innerHTML = tempbody
                             Exit Function
                         End If
                     Next
@@ -502,7 +502,7 @@ Public Class MELRANIXEmailHandler
         messageBuilder.Subject = campaignRO.FLD_EMAIL_SUBJECT
         messageBuilder.From.Add(New Lesnikowski.Mail.Headers.MailBox("<" + mailFrom + ">", mailFrom))
         messageBuilder.To.Add(New Lesnikowski.Mail.Headers.MailBox("<" + mailto + ">", mailto))
-        messageBuilder.SetHtmlData(CType(htmlDocument, HTMLDocument).body.outerHTML)
+        messageBuilder.SetHtmlData(htmlDocument.body.outerHTML)
 
         For i As Integer = 0 To attchments.Count - 1
             If (System.IO.File.Exists(attchments(i))) Then
@@ -513,7 +513,7 @@ Public Class MELRANIXEmailHandler
         Dim message As Lesnikowski.Mail.ISimpleMailMessage = messageBuilder.Create()
         Dim msgBuilder As String = message.GetSmtpData()
         ' Puts the saved body back so the same document can be used for the next recipient.
-        CType(htmlDocument, HTMLDocument).body.innerHTML = tempbody
+        htmlDocument.body.innerHTML = tempbody
         Return message
     End Function
 

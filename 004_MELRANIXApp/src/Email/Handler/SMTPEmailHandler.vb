@@ -245,7 +245,7 @@ Namespace Email.Handler
                     imgSrcString = imgSrcString.Replace(imageLinkEmailMerge, captureImageEmailAddress)
                     ' Add file to message object need to have the full path of the file
                     If File.Exists(imgSrcString) Then
-                        Dim fi As FileInfo = New System.IO.FileInfo(imgSrcString.ToString)
+                        Dim fi As FileInfo = New System.IO.FileInfo(imgSrcString)
                         ' The content ID num must match the cid: value written to the attribute
                         ' below.
                         Dim imageAttachment As New DotNetOpenMail.FileAttachment(fi, num.ToString)

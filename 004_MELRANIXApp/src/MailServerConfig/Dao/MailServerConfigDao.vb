@@ -12,8 +12,8 @@ Namespace MailServerConfig.Dao
         ''' </summary>
         ''' <param name="sKeyValues">Specifies which fields as search condition</param>
         Public Function SearchByField(ByVal sKeyValues As MELRANIX.App.MailServerConfig.Entity.MailServerConfigRO) As DataTable
-            Dim as1 As String = MailServerConfigRO.FN_SERVER_TYPE
-            Return SearchByField(sKeyValues, as1)
+            Dim orderBy As String = MailServerConfigRO.FN_SERVER_TYPE
+            Return SearchByField(sKeyValues, orderBy)
         End Function
 
         ''' <summary>
@@ -21,9 +21,9 @@ Namespace MailServerConfig.Dao
         ''' </summary>
         Public Function SearchExistByField(ByVal sKeyValues As MELRANIX.App.MailServerConfig.Entity.MailServerConfigRO) As Boolean
             Dim dt As DataTable
-            Dim as1 As String = MailServerConfigRO.FN_SERVER_TYPE
+            Dim orderBy As String = MailServerConfigRO.FN_SERVER_TYPE
             Dim ret As Boolean = False
-            dt = SearchByField(sKeyValues, as1)
+            dt = SearchByField(sKeyValues, orderBy)
             If dt.Rows.Count > 0 Then
                 ret = True
             End If
@@ -78,8 +78,8 @@ Namespace MailServerConfig.Dao
         ''' </summary>
         ''' <param name="sKeyValues">Specifies which fields as search condition</param>
         Public Function SearchByField(ByVal sKeyValues As MELRANIX.App.MailServerConfig.Entity.SendingSpeedConfigRO) As DataTable
-            Dim as1 As String = SendingSpeedConfigRO.FN_SPEED_ID
-            Return SearchByField(sKeyValues, as1)
+            Dim orderBy As String = SendingSpeedConfigRO.FN_SPEED_ID
+            Return SearchByField(sKeyValues, orderBy)
         End Function
 
         ''' <summary>
@@ -87,9 +87,9 @@ Namespace MailServerConfig.Dao
         ''' </summary>
         Public Function SearchExistByField(ByVal sKeyValues As MELRANIX.App.MailServerConfig.Entity.SendingSpeedConfigRO) As Boolean
             Dim dt As DataTable
-            Dim as1 As String = SendingSpeedConfigRO.FN_SPEED_ID
+            Dim orderBy As String = SendingSpeedConfigRO.FN_SPEED_ID
             Dim ret As Boolean = False
-            dt = SearchByField(sKeyValues, as1)
+            dt = SearchByField(sKeyValues, orderBy)
             If dt.Rows.Count > 0 Then
                 ret = True
             End If
@@ -131,17 +131,17 @@ Namespace MailServerConfig.Dao
         ' Find the default value of send speed
         Public Function FindDtlByField4DefaultSendingSpeed(ByVal criteria As MELRANIX.App.MailServerConfig.Entity.SendingSpeedConfigRO) As MELRANIX.App.MailServerConfig.Entity.SendingSpeedConfigTO
             Dim query As String
-            Dim connStr As String
+            Dim whereClause As String
             Dim list As New MELRANIX.App.MailServerConfig.Entity.SendingSpeedConfigTO
 
             InitDbConn()
 
-            connStr = m_SqlBuilder.BuildWhereClause(criteria, Nothing)
+            whereClause = m_SqlBuilder.BuildWhereClause(criteria, Nothing)
             ' The table name comes from criteria, so the query reads send_speed.
             query = "select * from " & criteria.TableName
             ' With an empty clause the query has no where, so every row is loaded.
-            If String.Compare(Infrastructure.Formatter.ReplaceNullString(connStr), "") <> 0 Then
-                query &= " where " & connStr
+            If String.Compare(Infrastructure.Formatter.ReplaceNullString(whereClause), "") <> 0 Then
+                query &= " where " & whereClause
             End If
             FillTableObject(query, list)
 
@@ -156,7 +156,7 @@ Namespace MailServerConfig.Dao
             Dim dt As DataTable
             Dim query As String = "select count(*) from " & criteria.TableName
 
-            dt = m_dbConn.GetDataTable(query.ToString)
+            dt = m_dbConn.GetDataTable(query)
 
             ' count(*) returns exactly one row with one cell.
             Return CInt(dt.Rows(0).Item(0))

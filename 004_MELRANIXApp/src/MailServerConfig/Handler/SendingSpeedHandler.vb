@@ -99,7 +99,7 @@ Namespace MailServerConfig.Handler
 			' first active record wins.
 			result = FindDtlByField4DefaultSendingSpeed(keyRecord)
 			If result.ActiveRecordCount > 0 Then
-				keyRecord = DirectCast(result.ActiveRecord(0), SendingSpeedConfigRO)
+				keyRecord = result.ActiveRecord(0)
 			Else
 				' 0 means no default profile is marked.
 				Return 0

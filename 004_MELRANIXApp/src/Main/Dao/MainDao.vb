@@ -40,16 +40,16 @@ Namespace Main.Dao
 		''' <summary>
 		''' Returns True only when no row in any of the six referencing tables carries this company
 		''' code. The checks run in a fixed order and stop at the first table that has a match.
-		''' bIsDeleted therefore means a reference was found, and the result is its negation.
+		''' isReferenced is set once a reference is found, and the result is its negation.
 		''' </summary>
 		Public Function CheckDelete(ByVal record As MainRO) As Boolean
-			Dim bIsDeleted As Boolean = False
+			Dim isReferenced As Boolean = False
 			Dim sql As StringBuilder
 			Dim dt As DataTable
 			Me.InitDbConn()
 
 			'customer sales
-			If bIsDeleted = False Then
+			If isReferenced = False Then
 				sql = New StringBuilder
 				sql.Append("select * from cust_mas")
 				' The company code is embedded as a text literal through ToTextExpr, the same way
@@ -59,83 +59,83 @@ Namespace Main.Dao
 				dt = m_dbConn.GetDataTable(sql.ToString)
 				' Any single matching row blocks deletion; the row contents are not used.
 				If dt.Rows.Count > 0 Then
-					bIsDeleted = True
+					isReferenced = True
 				Else
-					bIsDeleted = False
+					isReferenced = False
 				End If
 			End If
 
 			'certificate origin
-			If bIsDeleted = False Then
+			If isReferenced = False Then
 				sql = New StringBuilder
 				sql.Append("select * from cert_of_origin")
 				sql.Append(" where comp_cd = " & Infrastructure.Data.Sql.SqlBuilder.ToTextExpr(record.FLD_COMP_CD))
 
 				dt = m_dbConn.GetDataTable(sql.ToString)
 				If dt.Rows.Count > 0 Then
-					bIsDeleted = True
+					isReferenced = True
 				Else
-					bIsDeleted = False
+					isReferenced = False
 				End If
 			End If
 
 			'ExportFormA
-			If bIsDeleted = False Then
+			If isReferenced = False Then
 				sql = New StringBuilder
 				sql.Append("select * from export_form_a")
 				sql.Append(" where comp_cd = " & Infrastructure.Data.Sql.SqlBuilder.ToTextExpr(record.FLD_COMP_CD))
 
 				dt = m_dbConn.GetDataTable(sql.ToString)
 				If dt.Rows.Count > 0 Then
-					bIsDeleted = True
+					isReferenced = True
 				Else
-					bIsDeleted = False
+					isReferenced = False
 				End If
 			End If
 
 			'ExportFormB
-			If bIsDeleted = False Then
+			If isReferenced = False Then
 				sql = New StringBuilder
 				sql.Append("select * from export_form_b")
 				sql.Append(" where comp_cd = " & Infrastructure.Data.Sql.SqlBuilder.ToTextExpr(record.FLD_COMP_CD))
 
 				dt = m_dbConn.GetDataTable(sql.ToString)
 				If dt.Rows.Count > 0 Then
-					bIsDeleted = True
+					isReferenced = True
 				Else
-					bIsDeleted = False
+					isReferenced = False
 				End If
 			End If
 
 			'packing list
-			If bIsDeleted = False Then
+			If isReferenced = False Then
 				sql = New StringBuilder
 				sql.Append("select * from packing_list_hdr")
 				sql.Append(" where comp_cd = " & Infrastructure.Data.Sql.SqlBuilder.ToTextExpr(record.FLD_COMP_CD))
 
 				dt = m_dbConn.GetDataTable(sql.ToString)
 				If dt.Rows.Count > 0 Then
-					bIsDeleted = True
+					isReferenced = True
 				Else
-					bIsDeleted = False
+					isReferenced = False
 				End If
 			End If
 
 			'invoice
-			If bIsDeleted = False Then
+			If isReferenced = False Then
 				sql = New StringBuilder
 				sql.Append("select * from invoice_hdr")
 				sql.Append(" where comp_cd = " & Infrastructure.Data.Sql.SqlBuilder.ToTextExpr(record.FLD_COMP_CD))
 
 				dt = m_dbConn.GetDataTable(sql.ToString)
 				If dt.Rows.Count > 0 Then
-					bIsDeleted = True
+					isReferenced = True
 				Else
-					bIsDeleted = False
+					isReferenced = False
 				End If
 			End If
 
-			Return Not bIsDeleted
+			Return Not isReferenced
 		End Function
 
 	End Class
