@@ -71,15 +71,14 @@ Public Class EmailHandler
         High
     End Enum
     ''' <summary>
-    ''' Compares against enum positions, so sendMessagePriority must keep the order Low, Normal,
-    ''' High. Lower header numbers mean higher priority: Low gives "5", Normal "3" and High "1".
+    ''' Lower header numbers mean higher priority: Low gives "5", Normal "3" and High "1".
     ''' </summary>
     Public Function GetMessagePriority() As String
-        If (_Priority = 0) Then
+        If (_Priority = sendMessagePriority.Low) Then
             GetMessagePriority = "5"
-        ElseIf (_Priority = 1) Then
+        ElseIf (_Priority = sendMessagePriority.Normal) Then
             GetMessagePriority = "3"
-        ElseIf (_Priority = 2) Then
+        ElseIf (_Priority = sendMessagePriority.High) Then
             GetMessagePriority = "1"
         End If
     End Function
@@ -93,18 +92,14 @@ Public Class EmailHandler
         SevenBit
     End Enum
 
-    ''' <summary>
-    ''' Each branch is tied to a member's position in sendMessageEncoding, so reordering or
-    ''' inserting members changes which transfer encoding is chosen.
-    ''' </summary>
     Public Function GetEncodingType() As String
-        If (_Encoding = 0) Then
+        If (_Encoding = sendMessageEncoding.Base64) Then
             GetEncodingType = CType(System.Net.Mime.TransferEncoding.Base64, String)
-        ElseIf (_Encoding = 1) Then
+        ElseIf (_Encoding = sendMessageEncoding.EightBit) Then
             GetEncodingType = CType(System.Net.Mime.TransferEncoding.EightBit, String)
-        ElseIf (_Encoding = 2) Then
+        ElseIf (_Encoding = sendMessageEncoding.QuotedPrintable) Then
             GetEncodingType = CType(System.Net.Mime.TransferEncoding.QuotedPrintable, String)
-        ElseIf (_Encoding = 3) Then
+        ElseIf (_Encoding = sendMessageEncoding.SevenBit) Then
             GetEncodingType = CType(System.Net.Mime.TransferEncoding.SevenBit, String)
         End If
     End Function
@@ -119,23 +114,23 @@ Public Class EmailHandler
         UTF8
     End Enum
     ''' <summary>
-    ''' Positions must match sendCharSet's order. Defaults maps to Encoding.Default, which is the
-    ''' machine's ANSI code page on .NET Framework, so output can differ between servers.
+    ''' Defaults maps to Encoding.Default, which is the machine's ANSI code page on .NET
+    ''' Framework, so output can differ between servers.
     ''' </summary>
     Public Function GetCharSetEncoding() As System.Text.Encoding
-        If _CharSet = 5 Then
+        If _CharSet = sendCharSet.UTF7 Then
             GetCharSetEncoding = System.Text.Encoding.GetEncoding("UTF-7")
-        ElseIf _CharSet = 6 Then
+        ElseIf _CharSet = sendCharSet.UTF8 Then
             GetCharSetEncoding = System.Text.Encoding.GetEncoding("UTF-8")
-        ElseIf _CharSet = 1 Then
+        ElseIf _CharSet = sendCharSet.ASCII Then
             GetCharSetEncoding = System.Text.Encoding.GetEncoding("AscII")
-        ElseIf _CharSet = 4 Then
+        ElseIf _CharSet = sendCharSet.UniCodes Then
             GetCharSetEncoding = System.Text.Encoding.GetEncoding("Unicode")
-        ElseIf _CharSet = 2 Then
+        ElseIf _CharSet = sendCharSet.Big5 Then
             GetCharSetEncoding = System.Text.Encoding.GetEncoding("Big5")
-        ElseIf _CharSet = 3 Then
+        ElseIf _CharSet = sendCharSet.GB2312 Then
             GetCharSetEncoding = System.Text.Encoding.GetEncoding("GB2312")
-        ElseIf _CharSet = 0 Then
+        ElseIf _CharSet = sendCharSet.Defaults Then
             GetCharSetEncoding = System.Text.Encoding.Default
         End If
     End Function

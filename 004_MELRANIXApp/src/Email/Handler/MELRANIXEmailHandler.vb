@@ -125,7 +125,7 @@ Public Class MELRANIXEmailHandler
 
             ' The merge runs only when FLD_SEND_TYPE is "1", ignoring case, and uses the first
             ' active recipient.
-            If String.Compare(campaignRO.FLD_SEND_TYPE, "1", True) = 0 AndAlso _SendTestEmail = False Then
+            If String.Compare(campaignRO.FLD_SEND_TYPE, InfConstant.STR_ENABLE_MAIL_MERGE, True) = 0 AndAlso _SendTestEmail = False Then
                 MailMerge(htmlDocument, campaignRO.FLD_EMAIL_SUBJECT, campaignDtlSendToTO.ActiveRecord(0), campaignDtlHeaderRO, attachments)
             End If
 
@@ -159,7 +159,7 @@ Public Class MELRANIXEmailHandler
                 emailHldr.SetBody(sendTestMsgContent)
             End If
 
-            If String.Compare(campaignRO.FLD_EMAIL_TYPE, "1", True) = 0 Then
+            If String.Compare(campaignRO.FLD_EMAIL_TYPE, InfConstant.STR_EMAIL_HTML, True) = 0 Then
                 emailHldr.SetFormat(EmailHandler.sendMessageFormat.HTML)
             Else
                 emailHldr.SetFormat(EmailHandler.sendMessageFormat.PlainText)

@@ -131,7 +131,7 @@ Namespace MailServerConfig.Handler
 			Dim config As MailServerConfigRO
 
 			If Me.GetSMTPServerConfig(serverType, config) = True Then
-				If String.Compare(config.FLD_SETTING_18, "0", True) = 0 Then
+				If String.Compare(config.FLD_SETTING_18, InfConstant.STR_NOT_REQUEST_BOUNCE, True) = 0 Then
 					Return False
 				End If
 				Return True
@@ -165,14 +165,14 @@ Namespace MailServerConfig.Handler
 				optOutSubject = Formatter.ReplaceNullString(config.FLD_SETTING_23)
 				linkDescription = Formatter.ReplaceNullString(config.FLD_SETTING_22)
 				' Only "1" enables opt-out. Blank or any other value disables it.
-				If String.Compare(config.FLD_SETTING_21, "1", True) = 0 Then
+				If String.Compare(config.FLD_SETTING_21, InfConstant.STR_REQUEST_OPTOUT, True) = 0 Then
 					needOptOut = True
 				Else
 					needOptOut = False
 				End If
 				' The footer text is returned only when setting 24 is "1"; otherwise it is empty
 				' even if text is stored.
-				If String.Compare(config.FLD_SETTING_24, "1", True) = 0 Then
+				If String.Compare(config.FLD_SETTING_24, InfConstant.STR_INCLUDE_FOORTER, True) = 0 Then
 					footer = Formatter.ReplaceNullString(config.FLD_SETTING_25)
 				Else
 					footer = ""
@@ -196,7 +196,7 @@ Namespace MailServerConfig.Handler
 
 			Try
 				If Me.GetSMTPServerConfig(serverType, config) = True Then
-					requestBounce = IIf(String.Compare(config.FLD_SETTING_18, "1", True) = 0, True, False)
+					requestBounce = IIf(String.Compare(config.FLD_SETTING_18, InfConstant.STR_REQUEST_BOUNCE, True) = 0, True, False)
 					pop3Address = Formatter.ReplaceNullString(config.FLD_SETTING_4)
 					pop3UserName = Formatter.ReplaceNullString(config.FLD_SETTING_5)
 					pop3Pwd = Formatter.ReplaceNullString(config.FLD_SETTING_6)
@@ -220,7 +220,7 @@ Namespace MailServerConfig.Handler
 			Dim config As MailServerConfigRO
 
 			If Me.GetSMTPServerConfig(serverType, config) = True Then
-				requestOptOut = IIf(String.Compare(config.FLD_SETTING_21, "1", True) = 0, True, False)
+				requestOptOut = IIf(String.Compare(config.FLD_SETTING_21, InfConstant.STR_REQUEST_OPTOUT, True) = 0, True, False)
 				pop3Address = Formatter.ReplaceNullString(config.FLD_SETTING_7)
 				pop3UserName = Formatter.ReplaceNullString(config.FLD_SETTING_8)
 				pop3Pwd = Formatter.ReplaceNullString(config.FLD_SETTING_9)
@@ -337,13 +337,13 @@ Namespace MailServerConfig.Handler
 				' A blank port means the SMTP default of 25. The value is returned as text without
 				' a numeric check.
 				If String.Compare(Formatter.ReplaceNullString(config.FLD_SETTING_10), "", True) = 0 Then
-					portNo = "25"
+					portNo = InfConstant.STR_DEFAULT_SMTP_PORT_N0
 				Else
 					portNo = Formatter.ReplaceNullString(config.FLD_SETTING_10)
 				End If
 				' Credentials are returned only when setting 33 is "1". Otherwise empty strings
 				' are returned, even if a login is stored.
-				If String.Compare(Formatter.ReplaceNullString(config.FLD_SETTING_33), "1", True) = 0 Then
+				If String.Compare(Formatter.ReplaceNullString(config.FLD_SETTING_33), InfConstant.STR_SMTP_AUTH, True) = 0 Then
 
 					userName = Formatter.ReplaceNullString(config.FLD_SETTING_2)
 					password = Formatter.ReplaceNullString(config.FLD_SETTING_3)
@@ -422,7 +422,7 @@ Namespace MailServerConfig.Handler
 			' POP-before-SMTP is requested only when setting 26 is exactly "1"; a missing row
 			' gives False.
 			If Me.GetSMTPServerConfig(serverType, config) = True AndAlso _
-			(String.Compare(Formatter.ReplaceNullString(config.FLD_SETTING_26), "1", True) = 0) Then
+			(String.Compare(Formatter.ReplaceNullString(config.FLD_SETTING_26), InfConstant.STR_POP_BEFORE_SEND, True) = 0) Then
 				Return True
 			Else
 				Return False
@@ -436,7 +436,7 @@ Namespace MailServerConfig.Handler
 
 			Dim config As MailServerConfigRO
 			If Me.GetSMTPServerConfig(serverType, config) = True AndAlso _
-			(String.Compare(Formatter.ReplaceNullString(config.FLD_SETTING_26), "1", True) = 0) Then
+			(String.Compare(Formatter.ReplaceNullString(config.FLD_SETTING_26), InfConstant.STR_POP_BEFORE_SEND, True) = 0) Then
 
 				hostName = Formatter.ReplaceNullString(config.FLD_SETTING_27)
 				userName = Formatter.ReplaceNullString(config.FLD_SETTING_28)
@@ -447,9 +447,9 @@ Namespace MailServerConfig.Handler
 				Dim popDelayTime As String = Formatter.ReplaceNullString(config.FLD_SETTING_32)
 
 				' Blank values take these defaults: port 110, login delay 40 and POP delay 15.
-				If String.Compare(incomingPortNo, "", True) = 0 Then incomingPortNo = "110"
-				If String.Compare(loginDelayTime, "", True) = 0 Then loginDelayTime = "40"
-				If String.Compare(popDelayTime, "", True) = 0 Then popDelayTime = "15"
+				If String.Compare(incomingPortNo, "", True) = 0 Then incomingPortNo = InfConstant.STR_DEFAULT_POP3_PORT_N0
+				If String.Compare(loginDelayTime, "", True) = 0 Then loginDelayTime = InfConstant.STR_POP_WAIT_INTERVAL
+				If String.Compare(popDelayTime, "", True) = 0 Then popDelayTime = InfConstant.STR_POP_INTERVAL
 
 				' CType throws if the text is not numeric, or if the port does not fit in a Short.
 				portNo = CType(incomingPortNo, Short)
@@ -478,11 +478,11 @@ Namespace MailServerConfig.Handler
 				hardBounceSSL = Formatter.ReplaceNullString(config.FLD_HARDBOUNCESSL)
 				' The port and credential rules are the same as in GetSMTPIncomingServerConfig.
 				If String.Compare(Formatter.ReplaceNullString(config.FLD_SETTING_10), "", True) = 0 Then
-					portNo = "25"
+					portNo = InfConstant.STR_DEFAULT_SMTP_PORT_N0
 				Else
 					portNo = Formatter.ReplaceNullString(config.FLD_SETTING_10)
 				End If
-				If String.Compare(Formatter.ReplaceNullString(config.FLD_SETTING_33), "1", True) = 0 Then
+				If String.Compare(Formatter.ReplaceNullString(config.FLD_SETTING_33), InfConstant.STR_SMTP_AUTH, True) = 0 Then
 
 					userName = Formatter.ReplaceNullString(config.FLD_SETTING_2)
 					password = Formatter.ReplaceNullString(config.FLD_SETTING_3)
