@@ -108,7 +108,7 @@ Public Class Formatter
     Public Shared Function ParseDoubleObj(ByVal data As Object) As Object
         ' Nothing, DBNull and blank text give Nothing so the result can stand for an empty field.
         If (data Is Nothing OrElse _
-        CBool(IsDBNull(data)) OrElse _
+        IsDBNull(data) OrElse _
         CStr(data).Trim.Equals(String.Empty)) Then
             Return Nothing
         End If
@@ -119,7 +119,7 @@ Public Class Formatter
         If data.GetType.Equals(System.Type.GetType("System.Double")) Or data.GetType.Equals(System.Type.GetType("System.Decimal")) Then
             Return CType(data, Double)
         Else
-            Return CType(Double.Parse(CStr(data).Replace(",", String.Empty)), Double)
+            Return Double.Parse(CStr(data).Replace(",", String.Empty))
         End If
     End Function
 
@@ -133,7 +133,7 @@ Public Class Formatter
     ''' </remarks>
     Public Shared Function ParseIntObj(ByVal data As Object) As Object
         If (data Is Nothing OrElse _
-        CBool(IsDBNull(data)) OrElse _
+        IsDBNull(data) OrElse _
         CStr(data).Trim.Equals(String.Empty)) Then
             Return Nothing
         End If
@@ -145,7 +145,7 @@ Public Class Formatter
         Else
             ' Int32.Parse accepts no decimal point, so text such as "2.5" throws, unlike a Double
             ' of the same value.
-            Return CInt(Int32.Parse(CStr(data).Replace(",", String.Empty)))
+            Return Int32.Parse(CStr(data).Replace(",", String.Empty))
         End If
     End Function
 
@@ -159,7 +159,7 @@ Public Class Formatter
     ''' </remarks>
     Public Shared Function ParseLongObj(ByVal data As Object) As Object
         If (data Is Nothing OrElse _
-        CBool(IsDBNull(data)) OrElse _
+        IsDBNull(data) OrElse _
         CStr(data).Trim.Equals(String.Empty)) Then
             Return Nothing
         End If
@@ -167,7 +167,7 @@ Public Class Formatter
         If data.GetType.Equals(System.Type.GetType("System.Double")) Or data.GetType.Equals(System.Type.GetType("System.Decimal")) Then
             Return CLng(data)
         Else
-            Return CLng(Long.Parse(CStr(data).Replace(",", String.Empty)))
+            Return Long.Parse(CStr(data).Replace(",", String.Empty))
         End If
     End Function
 
@@ -181,7 +181,7 @@ Public Class Formatter
     ''' </remarks>
     Public Shared Function ParseDecimalObj(ByVal data As Object) As Object
         If (data Is Nothing OrElse _
-        CBool(IsDBNull(data)) OrElse _
+        IsDBNull(data) OrElse _
         CStr(data).Trim.Equals(String.Empty)) Then
             Return Nothing
         End If
@@ -189,7 +189,7 @@ Public Class Formatter
         If data.GetType.Equals(System.Type.GetType("System.Double")) Or data.GetType.Equals(System.Type.GetType("System.Decimal")) Then
             Return CDec(data)
         Else
-            Return CDec(Decimal.Parse(CStr(data).Replace(",", String.Empty)))
+            Return Decimal.Parse(CStr(data).Replace(",", String.Empty))
         End If
     End Function
 
@@ -203,7 +203,7 @@ Public Class Formatter
     ''' </remarks>
     Public Shared Function ParseDateObj(ByVal data As Object) As Object
         If (data Is Nothing OrElse _
-        CBool(IsDBNull(data)) OrElse _
+        IsDBNull(data) OrElse _
         CStr(data).Trim.Equals(String.Empty)) Then
             Return Nothing
         End If

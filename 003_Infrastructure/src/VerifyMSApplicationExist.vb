@@ -15,22 +15,22 @@ Public Class VerifyMSApplicationExist
     ''' <returns>True/False</returns>
     ''' <remarks>Reads the Registry from HKEY_CLASSES_ROOT registry key in the client machine.</remarks>
     Private Function isInstalled(ByVal App As MSApplications) As Boolean
-        Dim curVer As String = ""
+        Dim progId As String = ""
         Select Case App
             Case MSApplications.Excel
-                curVer = "Excel.Application"
+                progId = "Excel.Application"
             Case MSApplications.Word
-                curVer = "Word.Application"
+                progId = "Word.Application"
             Case MSApplications.Access
-                curVer = "Access.Application"
+                progId = "Access.Application"
         End Select
         Try
             Dim key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.ClassesRoot
-            Dim sub_key As Microsoft.Win32.RegistryKey = key.OpenSubKey(curVer)
-            If Not sub_key Is Nothing Then
-                Dim verNo As Microsoft.Win32.RegistryKey = sub_key.OpenSubKey("CurVer")
-                If Not verNo Is Nothing Then
-                    Dim ver As String = CType(verNo.GetValue(""), String)
+            Dim appKey As Microsoft.Win32.RegistryKey = key.OpenSubKey(progId)
+            If Not appKey Is Nothing Then
+                Dim curVerKey As Microsoft.Win32.RegistryKey = appKey.OpenSubKey("CurVer")
+                If Not curVerKey Is Nothing Then
+                    Dim ver As String = CType(curVerKey.GetValue(""), String)
                     If App = MSApplications.Excel Then
                         Return CheckExcelCurrentVersion(ver)
                     End If
@@ -48,7 +48,7 @@ Public Class VerifyMSApplicationExist
     Private Function CheckExcelCurrentVersion(ByVal curVer As String) As Boolean
         Try
             curVer = curVer.Replace("Excel.Application.", "")
-            If Int32.Parse(curVer) > 9 Then
+            If Int32.Parse(curVer) > InfConstant.EXCEL_VERSION_9 Then
                 Return True
             End If
         Catch ex As Exception

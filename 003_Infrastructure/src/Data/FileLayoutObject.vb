@@ -48,7 +48,7 @@ Namespace Data
         ''' Default constructor. Assigns default values to the class members.	
         ''' </summary>	
         ''' <remarks>	
-        ''' The line separated character is coma, the null string for text and numeric is none.
+        ''' The column separator is a comma, the null string for text and numeric is none.
         ''' </remarks>	
         Public Sub New()
             Me.m_ColumnSeparater = ","c

@@ -14,7 +14,7 @@ Namespace Data
 
         'Stores the string format of generic fields
         ''' <summary>
-        ''' This the expression of the field length
+        ''' The format string of the field (a date or number pattern)
         ''' </summary>
         ''' <remarks>
         ''' It can be one of those types

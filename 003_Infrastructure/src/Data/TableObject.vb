@@ -57,7 +57,7 @@ Namespace Data
         ''' </summary>
         Public ReadOnly Property ActiveRecordCount() As Integer Implements IDataCacheObject.RecordCount
             Get
-                Return CType(m_ActiveRecords.Count, Integer)
+                Return m_ActiveRecords.Count
             End Get
         End Property
 

@@ -18,7 +18,6 @@ Public Class QueryStringParameterSet
     Dim count As Integer
     Dim name As String
     Dim i As Integer
-    Dim pname As String
     Dim pvalue As String
 
     m_Params = New Hashtable()
@@ -26,10 +25,8 @@ Public Class QueryStringParameterSet
     ' A missing or non-numeric count makes Integer.Parse throw, and the catch leaves the set
     ' empty. Pairs read before a failure are kept.
     If Not queryString Is Nothing Then
-      pname = queryString(PARAM_SET_COUNT)
-
       Try
-        count = Integer.Parse(pname)
+        count = Integer.Parse(queryString(PARAM_SET_COUNT))
 
         For i = 0 To count - 1
           name = queryString(PARAM_SET_NAME & i)

@@ -112,17 +112,17 @@ Namespace Web.UI
                 Return Nothing
             End If
 
-            Dim sb As String
+            Dim result As String
             ' CRLF must be replaced before lone CR and LF, or one break would become two "\n"
             ' sequences.
-            sb = s.Replace(Microsoft.VisualBasic.vbCrLf, _
+            result = s.Replace(Microsoft.VisualBasic.vbCrLf, _
              SYMB_JS_LINEBREAK)
             ' the following are for esoteric conversion
-            sb = sb.Replace(Microsoft.VisualBasic.vbCr, _
+            result = result.Replace(Microsoft.VisualBasic.vbCr, _
              SYMB_JS_LINEBREAK)
-            sb = sb.Replace(Microsoft.VisualBasic.vbLf, _
+            result = result.Replace(Microsoft.VisualBasic.vbLf, _
              SYMB_JS_LINEBREAK)
-            Return sb
+            Return result
         End Function
 
         ''' <summary>
@@ -138,16 +138,16 @@ Namespace Web.UI
                 Return Nothing
             End If
 
-            Dim sb As String
+            Dim result As String
             ' Only doubled breaks are converted. A single CRLF, CR or LF stays in the text as raw
             ' characters.
-            sb = s.Replace(Microsoft.VisualBasic.vbCrLf & _
+            result = s.Replace(Microsoft.VisualBasic.vbCrLf & _
              Microsoft.VisualBasic.vbCrLf, SYMB_JS_PARAGRAPH)
-            sb = sb.Replace(Microsoft.VisualBasic.vbCr & _
+            result = result.Replace(Microsoft.VisualBasic.vbCr & _
              Microsoft.VisualBasic.vbCr, SYMB_JS_PARAGRAPH)
-            sb = sb.Replace(Microsoft.VisualBasic.vbLf & _
+            result = result.Replace(Microsoft.VisualBasic.vbLf & _
              Microsoft.VisualBasic.vbLf, SYMB_JS_PARAGRAPH)
-            Return sb
+            Return result
         End Function
 #End Region
 

@@ -106,11 +106,11 @@ Public Class BounceListHandler
                                 dtObj(nCounter).Delete(True)
                             End If
                         ElseIf String.Compare(strMode, "3") = 0 Then   'Delete all dead (hard) bounce
-                            If String.Compare(dtObj(nCounter).FLD_BOUNCE_TYPE, 0) = 0 Then
+                            If String.Compare(dtObj(nCounter).FLD_BOUNCE_TYPE, InfConstant.BOUNCE_HARD_TYPE) = 0 Then
                                 dtObj(nCounter).Delete(True)
                             End If
                         ElseIf String.Compare(strMode, "4") = 0 Then
-                            If String.Compare(dtObj(nCounter).FLD_BOUNCE_TYPE, 1) = 0 Then
+                            If String.Compare(dtObj(nCounter).FLD_BOUNCE_TYPE, InfConstant.BOUNCE_SOFT_TYPE) = 0 Then
                                 dtObj(nCounter).Delete(True)
                             End If
                         End If
