@@ -30,7 +30,7 @@ Public Class BounceTypeMessageForm
     ''' The order matters: InitDataGrid must bind the empty two-column table before LoadDataToGrid,
     ''' because the rows are appended to the grid's current DataSource.
     ''' </summary>
-    Private Sub MainForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub BounceTypeMessageForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             LoadLabel()
             InitDataGrid()

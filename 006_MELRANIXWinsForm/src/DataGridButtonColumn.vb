@@ -50,11 +50,11 @@ Public Class DataGridButtonColumn
         Inherits DataGridTextBoxColumn
 
         ''' <summary>
-        ''' Raised with the DataGrid row and the column number held in c.
+        ''' Raised with the DataGrid row and the column number held in m_ColumnIndex.
         ''' </summary>
         Public Event Click(ByVal sender As Object, ByVal e As DataGridColumnClickArgs)
 
-        Private c As Integer
+        Private m_ColumnIndex As Integer
         Private rectPaint As New Rectangle
         Private fnt As New Font(Me.TextBox.Font.Name, Me.TextBox.Font.Size, FontStyle.Regular)
         Private WithEvents dg As DataGrid
@@ -120,9 +120,9 @@ Public Class DataGridButtonColumn
 
             'the column number will change if the Column is moved to a different position
             'so lets check against the original column number
-            If DG_HTI.Column = c And DG_HTI.Type = DataGrid.HitTestType.Cell Then
+            If DG_HTI.Column = m_ColumnIndex And DG_HTI.Type = DataGrid.HitTestType.Cell Then
                 'HitTestType IS Cell
-                RaiseEvent Click(Me, New DataGridColumnClickArgs(DG_HTI.Row, c))
+                RaiseEvent Click(Me, New DataGridColumnClickArgs(DG_HTI.Row, m_ColumnIndex))
             End If
         End Sub
 
@@ -134,9 +134,9 @@ Public Class DataGridButtonColumn
             ' The point is taken to the grid's coordinates, whichever control raised the event.
             DG_HTI = dg.HitTest(dg.PointToClient(CType(sender, Control).PointToScreen(New Point(e.X, e.Y))))
 
-            If DG_HTI.Column = c And DG_HTI.Type = DataGrid.HitTestType.Cell Then
-                ptRedraw = New Point(DG_HTI.Row, c)
-                rectPaint = dg.GetCellBounds(DG_HTI.Row, c)
+            If DG_HTI.Column = m_ColumnIndex And DG_HTI.Type = DataGrid.HitTestType.Cell Then
+                ptRedraw = New Point(DG_HTI.Row, m_ColumnIndex)
+                rectPaint = dg.GetCellBounds(DG_HTI.Row, m_ColumnIndex)
                 tmrRedraw.Enabled = True
                 dg.Invalidate(rectPaint)
             End If
@@ -144,13 +144,13 @@ Public Class DataGridButtonColumn
 
         ''' <summary>
         ''' Joins the grid whose mouse events the column follows, and keeps the column's position in
-        ''' its table style as c.
+        ''' its table style as m_ColumnIndex.
         ''' </summary>
         Protected Overrides Sub SetDataGridInColumn(ByVal value As DataGrid)
             MyBase.SetDataGridInColumn(value)
             dg = value
             If Not Me.DataGridTableStyle Is Nothing Then
-                c = Me.DataGridTableStyle.GridColumnStyles.IndexOf(Me)
+                m_ColumnIndex = Me.DataGridTableStyle.GridColumnStyles.IndexOf(Me)
             End If
         End Sub
 

@@ -105,7 +105,7 @@ Namespace Base
         ''' Order matters. The labels are set first, then the fields are cleared, then query mode
         ''' sets m_FuncMode and the enabled state for the first time.
         ''' </summary>
-        Private Sub BaseForm_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+        Private Sub BaseEditForm_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
             Try
 
                 Me.InitBaseEditLabels()

@@ -48,14 +48,14 @@ Public Class AboutForm
     Private Sub Lnkwww_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles Lnkwww.LinkClicked
         Try
             Me.Cursor = Cursors.WaitCursor
-            Dim wwwList As New System.Diagnostics.Process
+            Dim browserProcess As New System.Diagnostics.Process
             ' The browser target comes from the registry config entry, not from Lnkwww's text, so
             ' changing the label text does not change where the link goes.
-            wwwList.StartInfo.FileName = ConfigManager.GetRegConfig("Pop Right Web Link")
+            browserProcess.StartInfo.FileName = ConfigManager.GetRegConfig("Pop Right Web Link")
             ' Shell execute lets Windows open the URL with its default handler instead of treating
             ' it as an executable path.
-            wwwList.StartInfo.UseShellExecute = True
-            wwwList.Start()
+            browserProcess.StartInfo.UseShellExecute = True
+            browserProcess.Start()
             Me.Cursor = Cursors.Default
         Catch ex As Exception
             ' The cursor is reset here too, so a failed launch does not leave the wait cursor

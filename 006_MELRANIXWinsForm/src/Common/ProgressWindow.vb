@@ -60,7 +60,7 @@ Namespace Common
             End If
         End Sub
 
-        Private Sub MainForm_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+        Private Sub ProgressWindow_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
             Try
                 LoadLabel()
             Catch ex As Exception
@@ -129,7 +129,7 @@ Namespace Common
 			PbrProgress.Value = 100
 		End Sub
 
-        Private Sub CmdExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOK.Click
+        Private Sub CmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOK.Click
             stopButtonClicked = True
             ExitForm()
         End Sub

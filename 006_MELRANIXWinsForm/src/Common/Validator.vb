@@ -179,7 +179,7 @@ Public Class Validator
         str = Formatter.ReplaceNullString(str).Trim
         Dim flag As Int32
         Dim inda, indp, indap As Int32
-        Dim ind3, ind4 As Int32
+        Dim colonIndex, spaceIndex As Int32
         Dim username As String
         Dim domain As String
         If String.Compare(str, "") <> 0 Then
@@ -188,8 +188,8 @@ Public Class Validator
             indp = str.IndexOf(".")
             indap = str.LastIndexOf("@")
 
-            ind3 = str.IndexOf(":")
-            ind4 = str.IndexOf(" ")
+            colonIndex = str.IndexOf(":")
+            spaceIndex = str.IndexOf(" ")
 
             If indp < inda Then
                 indp = str.Substring(inda + 1, str.Length - inda - 1).IndexOf(".")
@@ -200,12 +200,12 @@ Public Class Validator
 
             ' Fails when there is no "@", more than one "@", a leading "@", no "." after "@", a
             ' "." right after "@", or any ":".
-            If inda = -1 Or indp = -1 Or indp - inda = 1 Or inda = 0 Or Not indap = inda Or ind3 >= 0 Then
+            If inda = -1 Or indp = -1 Or indp - inda = 1 Or inda = 0 Or Not indap = inda Or colonIndex >= 0 Then
                 flag = 1
             Else
                 username = str.Substring(0, inda)
                 domain = str.Substring(indp + 1, str.Length - indp - 1)
-                If flag = 0 And (isSpecialChar(username) = False Or isSpecialChar(domain) = False) Then
+                If flag = 0 And (HasNoSpecialChar(username) = False Or HasNoSpecialChar(domain) = False) Then
                     flag = 1
                 End If
             End If
@@ -237,7 +237,7 @@ Public Class Validator
     ''' <summary>
     ''' Returns False when value contains any of the listed characters, and True otherwise.
     ''' </summary>
-    Private Shared Function isSpecialChar(ByVal value As String) As Boolean
+    Private Shared Function HasNoSpecialChar(ByVal value As String) As Boolean
 
         Dim str As String = "'\<>!$%^&#,()@"
         Dim temp As String

@@ -29,7 +29,7 @@ Public Class BounceListUpdateForm
 #End Region
 
 #Region "Page Event"
-    Private Sub MainForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub BounceListUpdateForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             Me.Cursor = Cursors.WaitCursor
             'Load Label
@@ -168,60 +168,60 @@ Public Class BounceListUpdateForm
 
 
         'Email Column
-        Dim reCipient As New DataGridTextBoxColumn
-        reCipient.MappingName = BounceListRO.FN_EMAIL
-        reCipient.HeaderText = m_MainFormLabel.GetString("Email")
-        reCipient.Width = 140
-        reCipient.NullText = ""
-        reCipient.ReadOnly = True
-        ts.GridColumnStyles.Add(reCipient)
+        Dim emailColumn As New DataGridTextBoxColumn
+        emailColumn.MappingName = BounceListRO.FN_EMAIL
+        emailColumn.HeaderText = m_MainFormLabel.GetString("Email")
+        emailColumn.Width = 140
+        emailColumn.NullText = ""
+        emailColumn.ReadOnly = True
+        ts.GridColumnStyles.Add(emailColumn)
 
         Dim dtf As New Globalization.DateTimeFormatInfo
-        Dim tPINameColumn As New DataGridTextBoxColumn
-        tPINameColumn.MappingName = BounceListRO.FN_LAST_MODIFY_DTTM
-        tPINameColumn.HeaderText = m_MainFormLabel.GetString("LblLastModifyDate")
-        tPINameColumn.Width = 100
-        tPINameColumn.Alignment = HorizontalAlignment.Center
-        tPINameColumn.NullText = ""
-        tPINameColumn.ReadOnly = True
-        ts.GridColumnStyles.Add(tPINameColumn)
+        Dim lastModifyColumn As New DataGridTextBoxColumn
+        lastModifyColumn.MappingName = BounceListRO.FN_LAST_MODIFY_DTTM
+        lastModifyColumn.HeaderText = m_MainFormLabel.GetString("LblLastModifyDate")
+        lastModifyColumn.Width = 100
+        lastModifyColumn.Alignment = HorizontalAlignment.Center
+        lastModifyColumn.NullText = ""
+        lastModifyColumn.ReadOnly = True
+        ts.GridColumnStyles.Add(lastModifyColumn)
 
         'Hide hard bounce column
-        Dim deliveryDateColumn As New DataGridTextBoxColumn
-        deliveryDateColumn.MappingName = BounceListRO.FN_COUNT_HARD_BOUNCE
-        deliveryDateColumn.HeaderText = ""
+        Dim hardBounceColumn As New DataGridTextBoxColumn
+        hardBounceColumn.MappingName = BounceListRO.FN_COUNT_HARD_BOUNCE
+        hardBounceColumn.HeaderText = ""
         ' A zero width hides the column but keeps it in the column indices used by the MouseMove
         ' tooltips.
-        deliveryDateColumn.Width = 0
-        deliveryDateColumn.Alignment = HorizontalAlignment.Center
-        deliveryDateColumn.NullText = ""
-        deliveryDateColumn.ReadOnly = True
-        ts.GridColumnStyles.Add(deliveryDateColumn)
+        hardBounceColumn.Width = 0
+        hardBounceColumn.Alignment = HorizontalAlignment.Center
+        hardBounceColumn.NullText = ""
+        hardBounceColumn.ReadOnly = True
+        ts.GridColumnStyles.Add(hardBounceColumn)
 
-        Dim attemptDeliveryColumn As New DataGridTextBoxColumn
-        attemptDeliveryColumn.MappingName = BounceListRO.FN_COUNT_SOFT_BOUNCE
-        attemptDeliveryColumn.HeaderText = m_MainFormLabel.GetString("LblTotBounceCount")
-        attemptDeliveryColumn.Width = 105
-        attemptDeliveryColumn.Alignment = HorizontalAlignment.Center
-        attemptDeliveryColumn.NullText = ""
-        attemptDeliveryColumn.ReadOnly = True
-        ts.GridColumnStyles.Add(attemptDeliveryColumn)
+        Dim totalBounceColumn As New DataGridTextBoxColumn
+        totalBounceColumn.MappingName = BounceListRO.FN_COUNT_SOFT_BOUNCE
+        totalBounceColumn.HeaderText = m_MainFormLabel.GetString("LblTotBounceCount")
+        totalBounceColumn.Width = 105
+        totalBounceColumn.Alignment = HorizontalAlignment.Center
+        totalBounceColumn.NullText = ""
+        totalBounceColumn.ReadOnly = True
+        ts.GridColumnStyles.Add(totalBounceColumn)
 
-        Dim resultColumn As New DataGridTextBoxColumn
-        resultColumn.MappingName = BounceListRO.FN_EMAIL_SUBJECT
-        resultColumn.HeaderText = m_MainFormLabel.GetString("LblSubject")
-        resultColumn.Width = 120
-        resultColumn.NullText = ""
-        resultColumn.ReadOnly = True
-        ts.GridColumnStyles.Add(resultColumn)
+        Dim subjectColumn As New DataGridTextBoxColumn
+        subjectColumn.MappingName = BounceListRO.FN_EMAIL_SUBJECT
+        subjectColumn.HeaderText = m_MainFormLabel.GetString("LblSubject")
+        subjectColumn.Width = 120
+        subjectColumn.NullText = ""
+        subjectColumn.ReadOnly = True
+        ts.GridColumnStyles.Add(subjectColumn)
 
-        Dim statusColumn As New DataGridTextBoxColumn
-        statusColumn.MappingName = BounceListRO.FN_EMAIL_CONTENT
-        statusColumn.HeaderText = m_MainFormLabel.GetString("LblEmailContent")
-        statusColumn.Width = 120
-        statusColumn.NullText = ""
-        statusColumn.ReadOnly = True
-        ts.GridColumnStyles.Add(statusColumn)
+        Dim contentColumn As New DataGridTextBoxColumn
+        contentColumn.MappingName = BounceListRO.FN_EMAIL_CONTENT
+        contentColumn.HeaderText = m_MainFormLabel.GetString("LblEmailContent")
+        contentColumn.Width = 120
+        contentColumn.NullText = ""
+        contentColumn.ReadOnly = True
+        ts.GridColumnStyles.Add(contentColumn)
 
         ts.AlternatingBackColor = System.Drawing.Color.LightBlue
 
@@ -239,7 +239,7 @@ Public Class BounceListUpdateForm
             ' shell, so it opens in whatever program the file type is associated with; elsewhere
             ' than Windows the desktop's opener (xdg-open) does, given the path in the system's own
             ' separators. Reordering the column styles breaks this index.
-            Dim strPath As String = dgUndetermine.Item(CInt(e.Row.ToString), 4).ToString
+            Dim strPath As String = dgUndetermine.Item(e.Row, 4).ToString
             If Environment.OSVersion.Platform = PlatformID.Unix Then
                 System.Diagnostics.Process.Start("xdg-open", """" & strPath.Replace("\"c, "/"c) & """")
             Else
@@ -389,27 +389,27 @@ Public Class BounceListUpdateForm
 
     Private Function LoadBounceListOnGrid() As DataTable
 
-        Dim m_Handler As New App.BounceList.Handler.BounceListHandler(m_MELRANIXSession)
+        Dim handler As New App.BounceList.Handler.BounceListHandler(m_MELRANIXSession)
 
         Try
-            Dim cmpTO As BounceListTO = m_Handler.FindDtlByField4UpdateBounce()
+            Dim bounceListTO As BounceListTO = handler.FindDtlByField4UpdateBounce()
 
-            Return LoadBounceListData(cmpTO)
+            Return LoadBounceListData(bounceListTO)
         Catch ex As Exception
             Message.MessageHelper.ShowExceptionWithLog(ex, Me.Name, ex.Message)
         Finally
-            m_Handler.Remove()
+            handler.Remove()
         End Try
     End Function
 
     Private Function LoadBounceUndetermineListOnGrid() As DataTable
 
         Dim bounceRO As New BounceUndetermineListRO
-        Dim m_Handler As New App.BounceList.Handler.BounceListHandler(m_MELRANIXSession)
+        Dim handler As New App.BounceList.Handler.BounceListHandler(m_MELRANIXSession)
 
         Try
             ' The filter object is left empty as constructed.
-            Dim bounceTO As BounceUndetermineListTO = m_Handler.FindBounceUndetermineDtlByField(bounceRO)
+            Dim bounceTO As BounceUndetermineListTO = handler.FindBounceUndetermineDtlByField(bounceRO)
             ' Cached so Save can pass the list as loaded along with the edited table.
             m_BounceUndetermineListTO = bounceTO
 
@@ -417,45 +417,45 @@ Public Class BounceListUpdateForm
         Catch ex As Exception
             Message.MessageHelper.ShowExceptionWithLog(ex, Me.Name, ex.Message)
         Finally
-            m_Handler.Remove()
+            handler.Remove()
         End Try
     End Function
 
     Public Function LoadBounceListData(ByVal bounceListInTO As BounceListTO) As DataTable
-        Dim dvData As DataTable
-        dvData = dgBounceList.DataSource
+        Dim table As DataTable
+        table = dgBounceList.DataSource
 
         Dim i As Integer = 0
-        Dim cmpRO As BounceListRO
+        Dim bounceRO As BounceListRO
         Dim newRow As DataRow
 
         While i <= bounceListInTO.ActiveRecordCount - 1
-            cmpRO = bounceListInTO.ActiveRecord(i)
-            newRow = dvData.NewRow
-            newRow(BounceListRO.FN_EMAIL) = cmpRO.FLD_EMAIL
+            bounceRO = bounceListInTO.ActiveRecord(i)
+            newRow = table.NewRow
+            newRow(BounceListRO.FN_EMAIL) = bounceRO.FLD_EMAIL
             ' Stored as a formatted display string, not a date, since the column is string-typed.
-            newRow(BounceListRO.FN_LAST_MODIFY_DTTM) = Infrastructure.Formatter.ToDispDate(cmpRO.FLD_LAST_MODIFY_DTTM)
-            newRow(BounceListRO.FN_COUNT_HARD_BOUNCE) = cmpRO.FLD_COUNT_HARD_BOUNCE
+            newRow(BounceListRO.FN_LAST_MODIFY_DTTM) = Infrastructure.Formatter.ToDispDate(bounceRO.FLD_LAST_MODIFY_DTTM)
+            newRow(BounceListRO.FN_COUNT_HARD_BOUNCE) = bounceRO.FLD_COUNT_HARD_BOUNCE
             Dim countTot As Integer
             ' The column named for soft bounces actually shows the total, headed
             ' LblTotBounceCount. For example, 2 hard plus 3 soft shows 5. The hard count alone
             ' stays in the zero-width column.
-            countTot = cmpRO.FLD_COUNT_HARD_BOUNCE + cmpRO.FLD_COUNT_SOFT_BOUNCE
+            countTot = bounceRO.FLD_COUNT_HARD_BOUNCE + bounceRO.FLD_COUNT_SOFT_BOUNCE
             newRow(BounceListRO.FN_COUNT_SOFT_BOUNCE) = countTot
-            newRow(BounceListRO.FN_EMAIL_SUBJECT) = cmpRO.FLD_EMAIL_SUBJECT
-            newRow(BounceListRO.FN_EMAIL_CONTENT) = cmpRO.FLD_EMAIL_CONTENT
-            newRow(BounceListRO.FN_BOUNCE_TYPE) = cmpRO.FLD_BOUNCE_TYPE
-            dvData.Rows.Add(newRow)
+            newRow(BounceListRO.FN_EMAIL_SUBJECT) = bounceRO.FLD_EMAIL_SUBJECT
+            newRow(BounceListRO.FN_EMAIL_CONTENT) = bounceRO.FLD_EMAIL_CONTENT
+            newRow(BounceListRO.FN_BOUNCE_TYPE) = bounceRO.FLD_BOUNCE_TYPE
+            table.Rows.Add(newRow)
 
             i = i + 1
         End While
 
-        Return dvData
+        Return table
     End Function
 
     Public Function LoadBounceUndetermineListData(ByVal bounceListInTO As BounceUndetermineListTO) As DataTable
-        Dim dvData As DataTable
-        dvData = dgUndetermine.DataSource
+        Dim table As DataTable
+        table = dgUndetermine.DataSource
 
         Dim UndeterminemailRo As BounceUndetermineListRO
         Dim newRow As DataRow
@@ -465,7 +465,7 @@ Public Class BounceListUpdateForm
 
         While i <= bounceListInTO.ActiveRecordCount - 1
             UndeterminemailRo = bounceListInTO.ActiveRecord(i)
-            newRow = dvData.NewRow
+            newRow = table.NewRow
             newRow(BounceUndetermineListRO.FN_EMAIL_ID) = UndeterminemailRo.FLD_EMAIL_ID
             newRow(BounceUndetermineListRO.FN_EMAIL_CONTENT) = UndeterminemailRo.FLD_EMAIL_CONTENT
             newRow(BounceUndetermineListRO.FN_EMAIL_SENT_FROM) = UndeterminemailRo.FLD_EMAIL_SENT_FROM
@@ -475,11 +475,11 @@ Public Class BounceListUpdateForm
             ' "...\bin\..\Bounce_Undetermine\42.eml", one folder above the app path.
             newRow("Path") = fileSystemUtil.GetAppPath() & "..\Bounce_Undetermine\" & UndeterminemailRo.FLD_EMAIL_ID & ".eml"
 
-            dvData.Rows.Add(newRow)
+            table.Rows.Add(newRow)
             i = i + 1
         End While
 
-        Return dvData
+        Return table
     End Function
 
     Private Sub CmdMarkDead_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -599,8 +599,8 @@ Public Class BounceListUpdateForm
 
     Private Sub ShowBounceTypeMessage()
         Try
-            Dim m_BounceMsgFrom As New BounceTypeMessageForm(MELRANIXSession)
-            m_BounceMsgFrom.ShowDialog()
+            Dim bounceMsgForm As New BounceTypeMessageForm(MELRANIXSession)
+            bounceMsgForm.ShowDialog()
         Catch ex As Exception
             Message.MessageHelper.ShowExceptionWithLog(ex, Me.Name, ex.Message)
         End Try
@@ -710,7 +710,7 @@ Public Class BounceListUpdateForm
         End If
     End Function
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdDelete.Click
+    Private Sub CmdDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdDelete.Click
         DeleteUndetermineRecord()
     End Sub
 
@@ -787,7 +787,7 @@ Public Class BounceListUpdateForm
 
                         'kickout email
                         If String.Compare(dtBounceEmail.Rows(i)("Action"), "1") = 0 Then
-                            m_MainForm.dtEmail.Rows(j)(App.Campaign.Entity.CampaignDtlRO.FN_STATUS) = "3"        '(3)Notify = kickout email
+                            m_MainForm.dtEmail.Rows(j)(App.Campaign.Entity.CampaignDtlRO.FN_STATUS) = "3"        '(3)Ignore = kickout email
                         End If
                     End If
                 Next

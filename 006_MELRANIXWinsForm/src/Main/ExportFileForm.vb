@@ -38,7 +38,7 @@ Public Class ExportFileForm
         InitializeComponent()
     End Sub
 
-    Private Sub MainForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ExportFileForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             'load all label from resource file
             LoadLabel()

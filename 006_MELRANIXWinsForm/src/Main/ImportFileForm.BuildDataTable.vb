@@ -84,8 +84,8 @@ Namespace Main
                 Else
                     ' The lookup key is cut to 255 characters, the same limit used when the
                     ' address is stored.
-                    Dim dbName As String = Strings.Left(ReplaceNullString(optRO.FLD_EMAIL), 255)
-                    arrDuplicatePosition = GetDuplicatePosition(dbName)
+                    Dim emailKey As String = Strings.Left(ReplaceNullString(optRO.FLD_EMAIL), 255)
+                    arrDuplicatePosition = GetDuplicatePosition(emailKey)
 
                     If arrDuplicatePosition.Count > 0 Then
                         If RadOverwrite.Checked Then

@@ -88,8 +88,8 @@ Namespace Main
             Dim i, j As Integer
             Dim columnMapping As New ArrayList
             Dim cboColumn As Integer = 0
-            Dim columnName As String
-            Dim columnValue As String
+            Dim headerText As String
+            Dim mappingName As String
             Dim columnTemplateStyle As DataGridColumnStyle
 
             'one by one assign the columnMapping for email Import data 
@@ -111,20 +111,20 @@ Namespace Main
             For i = 0 To m_objForm.dtEmail.Columns.Count - 1
                 ' The first grid table style must have at least as many column styles as dtEmail
                 ' has columns.
-                columnName = m_objForm.dgEmail.TableStyles(0).GridColumnStyles(i).HeaderText
-                columnValue = m_objForm.dgEmail.TableStyles(0).GridColumnStyles(i).MappingName
-                If Not columnValue = CampaignDtlRO.FN_SUBSCRIBE And _
-                       Not columnValue = CampaignDtlRO.FN_DEAD_EMAIL And _
-                       Not columnValue = CampaignDtlRO.FN_STATUS And _
-                       Not columnValue = CampaignDtlImportRO.FN_EMAIL And _
-                       Not columnValue = CampaignDtlImportRO.FN_USER_NAME Then
+                headerText = m_objForm.dgEmail.TableStyles(0).GridColumnStyles(i).HeaderText
+                mappingName = m_objForm.dgEmail.TableStyles(0).GridColumnStyles(i).MappingName
+                If Not mappingName = CampaignDtlRO.FN_SUBSCRIBE And _
+                       Not mappingName = CampaignDtlRO.FN_DEAD_EMAIL And _
+                       Not mappingName = CampaignDtlRO.FN_STATUS And _
+                       Not mappingName = CampaignDtlImportRO.FN_EMAIL And _
+                       Not mappingName = CampaignDtlImportRO.FN_USER_NAME Then
                     For j = 0 To colTitle.DataFieldValues.Length - 1
                         If Not colTitle.DataFieldNames(j) = UCase(CampaignDtlImportRO.FN_EMAIL) And _
                                Not colTitle.DataFieldNames(j) = UCase(CampaignDtlImportRO.FN_USER_NAME) Then
                             If String.Compare(Formatter.ReplaceNullString(colTitle.DataFieldValues(j)), "") = 0 Then
                                 ' A blank file title always leaves its column unmapped.
                                 columnMapping(j) = -1
-                            ElseIf String.Compare(colTitle.DataFieldValues(j).ToString.Trim.ToLower, columnName.ToString.Trim.ToLower, True) = 0 Then
+                            ElseIf String.Compare(colTitle.DataFieldValues(j).ToString.Trim.ToLower, headerText.ToString.Trim.ToLower, True) = 0 Then
                                 ' Each j must be below the number of entries added in the first
                                 ' loop.
                                 columnMapping(j) = i

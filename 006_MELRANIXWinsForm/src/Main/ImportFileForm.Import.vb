@@ -119,7 +119,7 @@ Namespace Main
             End Try
         End Sub
 
-        Private Sub RadDem_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RadDelim.CheckedChanged
+        Private Sub RadDelim_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RadDelim.CheckedChanged
             Try
                 OpenDialog("Text Files (*.txt)|*.txt|All Files|*.*", True)
             Catch ex As Exception

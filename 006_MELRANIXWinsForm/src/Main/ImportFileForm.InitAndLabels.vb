@@ -433,7 +433,7 @@ Partial Public Class ImportFileForm
 
 #End Region
 
-    Private Sub MainForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ImportFileForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             LoadLabel()
             SetControlMaxLength()

@@ -15,11 +15,11 @@ Partial Public Class ImportFileForm
     Private Function AddOptOutListTO(ByVal optTO As OptOutTO) As OptOutTO
         Dim optAddTO As New OptOutTO
 
-        Dim strSysDateTime As Date
+        Dim sysDateTime As Date
 
         ' The timestamp is read once, so every record in one import gets the same modify time and
         ' the same opt-out type.
-        strSysDateTime = Infrastructure.SystemUtility.GetSystemDateTime
+        sysDateTime = Infrastructure.SystemUtility.GetSystemDateTime
         Dim intOptOutType As Object = 1
 
         Dim optHandler As New OptOutHandler(m_MELRANIXSession)
@@ -42,7 +42,7 @@ Partial Public Class ImportFileForm
 
                     If Not rec Is Nothing Then
                         rec.FLD_OPT_OUT_TYPE = intOptOutType
-                        rec.FLD_LAST_MODIFY_DTTM = strSysDateTime
+                        rec.FLD_LAST_MODIFY_DTTM = sysDateTime
 
                         rec.Modify()
 
@@ -50,7 +50,7 @@ Partial Public Class ImportFileForm
 
                 Else
                     rec.FLD_OPT_OUT_TYPE = intOptOutType
-                    rec.FLD_LAST_MODIFY_DTTM = strSysDateTime
+                    rec.FLD_LAST_MODIFY_DTTM = sysDateTime
 
                 End If
 

@@ -312,12 +312,12 @@ Partial Public Class ImportFileForm
         m_progress.SetSuccessFail(String.Format(m_MainFormLabel.GetString("Loading")))
     End Sub
 
-    Private Sub ProgressBarStatus(ByVal i As Long)
+    Private Sub ProgressBarStatus(ByVal total As Long)
         m_progress.Increment()
         m_importing += 1
         ' The first line always shows the total passed in; the second shows the running count.
         ' With a total of 5, the third call shows 5 and 3 when the count started at zero.
-        m_progress.SetText(String.Format(m_MainFormLabel.GetString("ImportProcessTotal"), i))
+        m_progress.SetText(String.Format(m_MainFormLabel.GetString("ImportProcessTotal"), total))
         m_progress.SetSuccessFail(String.Format(m_MainFormLabel.GetString("ImportProcess"), m_importing))
     End Sub
 
@@ -346,10 +346,10 @@ Partial Public Class ImportFileForm
         Dim intPos As Long
         ' A null or empty findBy returns "" without scanning, the same result as no match.
         If String.Compare(ReplaceNullString(findBy), "") <> 0 Then
-            For intPos = 0 To CType(findFromRO, CampaignDtlImportRO).DataFieldValues.Length - 1
+            For intPos = 0 To findFromRO.DataFieldValues.Length - 1
                 ' DataFieldValues and DataFieldNames are read as parallel arrays: the name at the
                 ' same index as the first value that matches without case is returned.
-                If String.Compare(CType(findFromRO, CampaignDtlImportRO).DataFieldValues(intPos), findBy, True) = 0 Then
+                If String.Compare(findFromRO.DataFieldValues(intPos), findBy, True) = 0 Then
                     Return findFromRO.DataFieldNames(intPos)
                 End If
             Next

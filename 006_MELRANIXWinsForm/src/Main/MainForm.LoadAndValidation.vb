@@ -163,10 +163,10 @@ Partial Public Class MainForm
     ''' Search is late-bound on Object, so tableTO must expose a Search method taking these three
     ''' arguments. Any hit returns True.
     ''' </summary>
-    Private Function CheckEmailMatch(ByVal tableTO As Object, ByRef msgList As MessageList, ByVal value As String, ByVal recordfieldNameRO As Object) As Boolean
-        Dim m_ArrTO_Src As Object = New ArrayList
-        m_ArrTO_Src = tableTO.Search(recordfieldNameRO, value, True)
-        If m_ArrTO_Src.count > 0 Then
+    Private Function CheckEmailMatch(ByVal tableTO As Object, ByRef msgList As MessageList, ByVal value As String, ByVal fieldName As Object) As Boolean
+        Dim matches As Object = New ArrayList
+        matches = tableTO.Search(fieldName, value, True)
+        If matches.count > 0 Then
             Return True
         Else
             Return False

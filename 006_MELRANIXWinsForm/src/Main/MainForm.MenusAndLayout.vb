@@ -103,29 +103,29 @@ Namespace Main
 
         Private Sub OptOutContextMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
             Dim mailConfig As MELRANIX.App.MailServerConfig.Handler.MailServerConfigHandler = Nothing
-            Dim strOptOutLink As String = ""
-            Dim strOptOutTaxt As String = ""
-            Dim strEnableOptOut As String
-            Dim strMailServerControlSentItem As String = ""
-            strEnableOptOut = ""
-            Dim bolFound As Boolean = False
+            Dim footer As String = ""
+            Dim optOutAddress As String = ""
+            Dim linkDescription As String
+            Dim optOutSubject As String = ""
+            linkDescription = ""
+            Dim needOptOut As Boolean = False
             Try
                 mailConfig = New MELRANIX.App.MailServerConfig.Handler.MailServerConfigHandler(m_MELRANIXSession)
                 ' The config values come back through ByRef arguments. A False return inserts
-                ' nothing and shows no message; a missing opt-out config shows message 72.
-                If mailConfig.GetOptOutEmailConfig("SMTP", strMailServerControlSentItem, strEnableOptOut, strOptOutLink, strOptOutTaxt, bolFound) Then
-                    If Not bolFound Then
+                ' nothing and shows no message; opt-out turned off in the config shows message 72.
+                If mailConfig.GetOptOutEmailConfig("SMTP", optOutSubject, linkDescription, footer, optOutAddress, needOptOut) Then
+                    If Not needOptOut Then
                         MessageHelper.ShowMsg(ScreenMessage.ScreenMessageType.Error, MessageHelper.GetMessageText(72))
                         Return
                     End If
-                    HtmlEditorControl.SelectedText = strOptOutLink
+                    HtmlEditorControl.SelectedText = footer
                     If RadHTML.Checked Then
-                        ' Format arguments are the opt-out text, the marker line joined to the
-                        ' control value, and the enable flag. The plain-text form gets the control
-                        ' value without the marker.
-                        HtmlEditorControl.SelectedHtml = String.Format(m_MainFormLabel.GetString("OptOutFromMailListInHtml"), strOptOutTaxt, "*** Please do not change this line *** " + strMailServerControlSentItem, strEnableOptOut)
+                        ' Format arguments are the opt-out address, the marker line joined to the
+                        ' subject, and the link description. The plain-text form gets the subject
+                        ' without the marker.
+                        HtmlEditorControl.SelectedHtml = String.Format(m_MainFormLabel.GetString("OptOutFromMailListInHtml"), optOutAddress, "*** Please do not change this line *** " + optOutSubject, linkDescription)
                     Else
-                        HtmlEditorControl.SelectedText = String.Format(m_MainFormLabel.GetString("OptOutFromMailList"), strOptOutTaxt, strMailServerControlSentItem)
+                        HtmlEditorControl.SelectedText = String.Format(m_MainFormLabel.GetString("OptOutFromMailList"), optOutAddress, optOutSubject)
                     End If
                 End If
             Catch ex As Exception
@@ -592,7 +592,7 @@ Namespace Main
             LoadFromTray()
         End Sub
 
-        Private Sub MenuItem1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuTrayMailConfig.Click
+        Private Sub MenuTrayMailConfig_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuTrayMailConfig.Click
             LoadFromTray()
             OpenMailConfigTabPage(0)
         End Sub

@@ -15,7 +15,7 @@ Public Class OpenHtmlForm
         InitializeComponent()
     End Sub
 
-    Private Sub MainForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub OpenHtmlForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             LoadLabel()
             HtmlEditorControl.ToolbarVisible = False
@@ -202,7 +202,7 @@ Public Class OpenHtmlForm
         End Set
     End Property
 
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOk.Click
+    Private Sub CmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOk.Click
         Try
             ' DialogResult is set before Close so the caller sees OK. Finally closes the form even
             ' if reading the body fails.
