@@ -359,8 +359,7 @@ Namespace Base
             ' The button's position in Buttons is used as the command index, so the designer order
             ' must match the FTB_CMD_IDX constants. CmdPrint is hidden but is still in the
             ' collection, so it keeps index 6.
-            Dim tbBtnIdx As Integer = Me.FuncToolBar.Buttons.IndexOf(e.Button)
-            Call FunctionCmd(tbBtnIdx)
+            Call FunctionCmd(Me.FuncToolBar.Buttons.IndexOf(e.Button))
         End Sub
 
 #End Region

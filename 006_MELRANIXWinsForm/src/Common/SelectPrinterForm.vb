@@ -68,9 +68,7 @@ Public Class SelectPrinterForm
 
         LstPrinters.Clear()
         For Each printer As String In PrinterSettings.InstalledPrinters
-            Dim name As String = CStr(printer)
-            Dim lstPrinterItem As String = name
-            LstPrinters.Items.Add(lstPrinterItem)
+            LstPrinters.Items.Add(printer)
         Next
     End Sub
 

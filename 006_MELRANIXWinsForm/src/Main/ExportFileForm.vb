@@ -22,7 +22,7 @@ Public Class ExportFileForm
     ''' The mode is "" for the mailing list, or "ExportTemplate", "ExportOptOut" or
     ''' "ExportOptOutTemplate". The same values are used in LoadHeaderText and ExportFile.
     ''' </summary>
-    Public m_isWhichTmpl As String = "" 'Either Template Or Main
+    Public m_isWhichTmpl As String = ""
     Private Const csvExten As String = ".csv"
     Private Const txtExten As String = ".txt"
     Private m_column_Separater As Char = ","c
@@ -120,7 +120,7 @@ Public Class ExportFileForm
         Dim optOutRO As New OptOutRO
         Dim tmplTO As New OptOutTO
         ' An opt-out template file holds only the header row.
-        optOutRO.FLD_EMAIL = CType(m_objForm.m_CampaignDtlHeaderRO, CampaignDtlImportRO).FLD_EMAIL
+        optOutRO.FLD_EMAIL = m_objForm.m_CampaignDtlHeaderRO.FLD_EMAIL
         tmplTO.AddRecord(optOutRO)
         ExportOptOut(tmplTO)
     End Sub
@@ -153,7 +153,7 @@ Public Class ExportFileForm
         Dim optOutRO As New OptOutRO
         ' The opt-out export has a single email column, and its header caption comes from the
         ' campaign header record.
-        optOutRO.FLD_EMAIL = CType(m_objForm.m_CampaignDtlHeaderRO, CampaignDtlImportRO).FLD_EMAIL
+        optOutRO.FLD_EMAIL = m_objForm.m_CampaignDtlHeaderRO.FLD_EMAIL
         tmplTO.AddRecord(optOutRO)
         'add all optout from main
         m_ExportOptOut = m_objForm.GetMainOptOut

@@ -23,7 +23,7 @@ Namespace Main
             Try
                 If RadDelim.Checked Then
                     If TxtDelimiter.Text.Length < 1 Or Trim(TxtDelimiter.Text) = "" Then
-                        MessageHelper.ShowMsg(0, String.Format(MessageHelper.GetMessageText(1), RadDelim.Text))
+                        MessageHelper.ShowMsg(ScreenMessage.ScreenMessageType.Information, String.Format(MessageHelper.GetMessageText(1), RadDelim.Text))
                         Exit Sub
                     End If
                 End If
@@ -48,13 +48,13 @@ Namespace Main
 
         Private Function CheckFilePath() As Boolean
             If String.Compare(Formatter.ReplaceNullString(TxtFilePath.Text.Trim), "") = 0 Then
-                MessageHelper.ShowMsg(99, MessageHelper.GetMessageText(82))
+                MessageHelper.ShowMsg(MessageHelper.SCRMSG_ERROR, MessageHelper.GetMessageText(82))
                 Return False
             End If
             ' Lowercased so ".CSV" matches the constants.
             Dim exten As String = Path.GetExtension(TxtFilePath.Text).ToLower
             If Not File.Exists(TxtFilePath.Text) Then
-                MessageHelper.ShowMsg(99, MessageHelper.GetMessageText(42))
+                MessageHelper.ShowMsg(MessageHelper.SCRMSG_ERROR, MessageHelper.GetMessageText(42))
                 Return False
             End If
             ' CSV accepts only .csv, tab and custom delimited accept .txt or .csv, and Excel
@@ -72,7 +72,7 @@ Namespace Main
                     Return True
                 End If
             End If
-            MessageHelper.ShowMsg(99, MessageHelper.GetMessageText(43))
+            MessageHelper.ShowMsg(MessageHelper.SCRMSG_ERROR, MessageHelper.GetMessageText(43))
             Return False
         End Function
 
@@ -141,11 +141,11 @@ Namespace Main
         Private Function ImportMailList() As Boolean
             Try
                 If Not CheckEmptyComboValue() Then
-                    MessageHelper.ShowMsg(99, MessageHelper.GetMessageText(71))
+                    MessageHelper.ShowMsg(MessageHelper.SCRMSG_ERROR, MessageHelper.GetMessageText(71))
                     Return False
                 End If
                 If Not CheckComboValue() Then
-                    MessageHelper.ShowMsg(99, MessageHelper.GetMessageText(70))
+                    MessageHelper.ShowMsg(MessageHelper.SCRMSG_ERROR, MessageHelper.GetMessageText(70))
                     Return False
                 End If
 
@@ -173,7 +173,7 @@ Namespace Main
                     flImportFL.Read(TxtFilePath.Text, campaignDtlImportTO, True, GetEncodingCharSet())
                 End If
                 If campaignDtlImportTO Is Nothing Then
-                    MessageHelper.ShowMsg(0, MessageHelper.GetMessageText(44))
+                    MessageHelper.ShowMsg(ScreenMessage.ScreenMessageType.Information, MessageHelper.GetMessageText(44))
                     Me.Cursor = Cursors.Default
                     Return False
                 End If
@@ -206,7 +206,7 @@ Namespace Main
                     ' The error log opens before the summary box, and only when something failed
                     ' or was skipped.
                     ShowExcelErrorLogFile()
-                    MessageHelper.ShowMsg(0, total)
+                    MessageHelper.ShowMsg(ScreenMessage.ScreenMessageType.Information, total)
                     m_objForm.StatusPanel1.Text = total
                     Return True
                 End If

@@ -31,9 +31,7 @@ Partial Public Class ImportFileForm
         Dim TextCol As New System.Windows.Forms.DataGridTextBoxColumn
         TextCol = New DataGridTextBoxColumn
         TextCol.MappingName = CampaignDtlImportRO.FN_EMAIL
-        ' The argument must really be a CampaignDtlImportRO; any other CampaignDtlRO makes each of
-        ' these casts throw InvalidCastException.
-        TextCol.HeaderText = CType(campaignDtlHeaderRO, CampaignDtlImportRO).FLD_EMAIL
+        TextCol.HeaderText = campaignDtlHeaderRO.FLD_EMAIL
         TextCol.Width = 150
         ' An empty NullText shows null cells as blank rather than the grid's default null text.
         TextCol.NullText = ""
@@ -42,7 +40,7 @@ Partial Public Class ImportFileForm
 
         TextCol = New DataGridTextBoxColumn
         TextCol.MappingName = CampaignDtlImportRO.FN_USER_NAME
-        TextCol.HeaderText = CType(campaignDtlHeaderRO, CampaignDtlImportRO).FLD_USER_NAME
+        TextCol.HeaderText = campaignDtlHeaderRO.FLD_USER_NAME
         TextCol.Width = 150
         TextCol.NullText = ""
 
@@ -50,210 +48,210 @@ Partial Public Class ImportFileForm
 
         TextCol = New DataGridTextBoxColumn
         TextCol.MappingName = CampaignDtlImportRO.FN_CUSTOM_1
-        TextCol.HeaderText = CType(campaignDtlHeaderRO, CampaignDtlImportRO).FLD_CUSTOM_1
+        TextCol.HeaderText = campaignDtlHeaderRO.FLD_CUSTOM_1
         TextCol.Width = 150
         TextCol.NullText = ""
         mailListtStyle.GridColumnStyles.Add(TextCol)
 
         TextCol = New DataGridTextBoxColumn
         TextCol.MappingName = CampaignDtlImportRO.FN_CUSTOM_2
-        TextCol.HeaderText = CType(campaignDtlHeaderRO, CampaignDtlImportRO).FLD_CUSTOM_2
+        TextCol.HeaderText = campaignDtlHeaderRO.FLD_CUSTOM_2
         TextCol.Width = 150
         TextCol.NullText = ""
         mailListtStyle.GridColumnStyles.Add(TextCol)
 
         TextCol = New DataGridTextBoxColumn
         TextCol.MappingName = CampaignDtlImportRO.FN_CUSTOM_3
-        TextCol.HeaderText = CType(campaignDtlHeaderRO, CampaignDtlImportRO).FLD_CUSTOM_3
+        TextCol.HeaderText = campaignDtlHeaderRO.FLD_CUSTOM_3
         TextCol.Width = 150
         TextCol.NullText = ""
         mailListtStyle.GridColumnStyles.Add(TextCol)
 
         TextCol = New DataGridTextBoxColumn
         TextCol.MappingName = CampaignDtlImportRO.FN_CUSTOM_4
-        TextCol.HeaderText = CType(campaignDtlHeaderRO, CampaignDtlImportRO).FLD_CUSTOM_4
+        TextCol.HeaderText = campaignDtlHeaderRO.FLD_CUSTOM_4
         TextCol.Width = 150
         TextCol.NullText = ""
         mailListtStyle.GridColumnStyles.Add(TextCol)
 
         TextCol = New DataGridTextBoxColumn
         TextCol.MappingName = CampaignDtlImportRO.FN_CUSTOM_5
-        TextCol.HeaderText = CType(campaignDtlHeaderRO, CampaignDtlImportRO).FLD_CUSTOM_5
+        TextCol.HeaderText = campaignDtlHeaderRO.FLD_CUSTOM_5
         TextCol.Width = 150
         TextCol.NullText = ""
         mailListtStyle.GridColumnStyles.Add(TextCol)
 
         TextCol = New DataGridTextBoxColumn
         TextCol.MappingName = CampaignDtlImportRO.FN_CUSTOM_6
-        TextCol.HeaderText = CType(campaignDtlHeaderRO, CampaignDtlImportRO).FLD_CUSTOM_6
+        TextCol.HeaderText = campaignDtlHeaderRO.FLD_CUSTOM_6
         TextCol.Width = 150
         TextCol.NullText = ""
         mailListtStyle.GridColumnStyles.Add(TextCol)
 
         TextCol = New DataGridTextBoxColumn
         TextCol.MappingName = CampaignDtlImportRO.FN_CUSTOM_7
-        TextCol.HeaderText = CType(campaignDtlHeaderRO, CampaignDtlImportRO).FLD_CUSTOM_7
+        TextCol.HeaderText = campaignDtlHeaderRO.FLD_CUSTOM_7
         TextCol.Width = 150
         TextCol.NullText = ""
         mailListtStyle.GridColumnStyles.Add(TextCol)
 
         TextCol = New DataGridTextBoxColumn
         TextCol.MappingName = CampaignDtlImportRO.FN_CUSTOM_8
-        TextCol.HeaderText = CType(campaignDtlHeaderRO, CampaignDtlImportRO).FLD_CUSTOM_8
+        TextCol.HeaderText = campaignDtlHeaderRO.FLD_CUSTOM_8
         TextCol.Width = 150
         TextCol.NullText = ""
         mailListtStyle.GridColumnStyles.Add(TextCol)
 
         TextCol = New DataGridTextBoxColumn
         TextCol.MappingName = CampaignDtlImportRO.FN_CUSTOM_9
-        TextCol.HeaderText = CType(campaignDtlHeaderRO, CampaignDtlImportRO).FLD_CUSTOM_9
+        TextCol.HeaderText = campaignDtlHeaderRO.FLD_CUSTOM_9
         TextCol.Width = 150
         TextCol.NullText = ""
         mailListtStyle.GridColumnStyles.Add(TextCol)
 
         TextCol = New DataGridTextBoxColumn
         TextCol.MappingName = CampaignDtlImportRO.FN_CUSTOM_10
-        TextCol.HeaderText = CType(campaignDtlHeaderRO, CampaignDtlImportRO).FLD_CUSTOM_10
+        TextCol.HeaderText = campaignDtlHeaderRO.FLD_CUSTOM_10
         TextCol.Width = 150
         TextCol.NullText = ""
         mailListtStyle.GridColumnStyles.Add(TextCol)
 
         TextCol = New DataGridTextBoxColumn
         TextCol.MappingName = CampaignDtlImportRO.FN_CUSTOM_11
-        TextCol.HeaderText = CType(campaignDtlHeaderRO, CampaignDtlImportRO).FLD_CUSTOM_11
+        TextCol.HeaderText = campaignDtlHeaderRO.FLD_CUSTOM_11
         TextCol.Width = 150
         TextCol.NullText = ""
         mailListtStyle.GridColumnStyles.Add(TextCol)
 
         TextCol = New DataGridTextBoxColumn
         TextCol.MappingName = CampaignDtlImportRO.FN_CUSTOM_12
-        TextCol.HeaderText = CType(campaignDtlHeaderRO, CampaignDtlImportRO).FLD_CUSTOM_12
+        TextCol.HeaderText = campaignDtlHeaderRO.FLD_CUSTOM_12
         TextCol.Width = 150
         TextCol.NullText = ""
         mailListtStyle.GridColumnStyles.Add(TextCol)
 
         TextCol = New DataGridTextBoxColumn
         TextCol.MappingName = CampaignDtlImportRO.FN_CUSTOM_13
-        TextCol.HeaderText = CType(campaignDtlHeaderRO, CampaignDtlImportRO).FLD_CUSTOM_13
+        TextCol.HeaderText = campaignDtlHeaderRO.FLD_CUSTOM_13
         TextCol.Width = 150
         TextCol.NullText = ""
         mailListtStyle.GridColumnStyles.Add(TextCol)
 
         TextCol = New DataGridTextBoxColumn
         TextCol.MappingName = CampaignDtlImportRO.FN_CUSTOM_14
-        TextCol.HeaderText = CType(campaignDtlHeaderRO, CampaignDtlImportRO).FLD_CUSTOM_14
+        TextCol.HeaderText = campaignDtlHeaderRO.FLD_CUSTOM_14
         TextCol.Width = 150
         TextCol.NullText = ""
         mailListtStyle.GridColumnStyles.Add(TextCol)
 
         TextCol = New DataGridTextBoxColumn
         TextCol.MappingName = CampaignDtlImportRO.FN_CUSTOM_15
-        TextCol.HeaderText = CType(campaignDtlHeaderRO, CampaignDtlImportRO).FLD_CUSTOM_15
+        TextCol.HeaderText = campaignDtlHeaderRO.FLD_CUSTOM_15
         TextCol.Width = 150
         TextCol.NullText = ""
         mailListtStyle.GridColumnStyles.Add(TextCol)
 
         TextCol = New DataGridTextBoxColumn
         TextCol.MappingName = CampaignDtlImportRO.FN_CUSTOM_16
-        TextCol.HeaderText = CType(campaignDtlHeaderRO, CampaignDtlImportRO).FLD_CUSTOM_16
+        TextCol.HeaderText = campaignDtlHeaderRO.FLD_CUSTOM_16
         TextCol.Width = 150
         TextCol.NullText = ""
         mailListtStyle.GridColumnStyles.Add(TextCol)
 
         TextCol = New DataGridTextBoxColumn
         TextCol.MappingName = CampaignDtlImportRO.FN_CUSTOM_17
-        TextCol.HeaderText = CType(campaignDtlHeaderRO, CampaignDtlImportRO).FLD_CUSTOM_17
+        TextCol.HeaderText = campaignDtlHeaderRO.FLD_CUSTOM_17
         TextCol.Width = 150
         TextCol.NullText = ""
         mailListtStyle.GridColumnStyles.Add(TextCol)
 
         TextCol = New DataGridTextBoxColumn
         TextCol.MappingName = CampaignDtlImportRO.FN_CUSTOM_18
-        TextCol.HeaderText = CType(campaignDtlHeaderRO, CampaignDtlImportRO).FLD_CUSTOM_18
+        TextCol.HeaderText = campaignDtlHeaderRO.FLD_CUSTOM_18
         TextCol.Width = 150
         TextCol.NullText = ""
         mailListtStyle.GridColumnStyles.Add(TextCol)
 
         TextCol = New DataGridTextBoxColumn
         TextCol.MappingName = CampaignDtlImportRO.FN_CUSTOM_19
-        TextCol.HeaderText = CType(campaignDtlHeaderRO, CampaignDtlImportRO).FLD_CUSTOM_19
+        TextCol.HeaderText = campaignDtlHeaderRO.FLD_CUSTOM_19
         TextCol.Width = 150
         TextCol.NullText = ""
         mailListtStyle.GridColumnStyles.Add(TextCol)
 
         TextCol = New DataGridTextBoxColumn
         TextCol.MappingName = CampaignDtlImportRO.FN_CUSTOM_20
-        TextCol.HeaderText = CType(campaignDtlHeaderRO, CampaignDtlImportRO).FLD_CUSTOM_20
+        TextCol.HeaderText = campaignDtlHeaderRO.FLD_CUSTOM_20
         TextCol.Width = 150
         TextCol.NullText = ""
         mailListtStyle.GridColumnStyles.Add(TextCol)
 
         TextCol = New DataGridTextBoxColumn
         TextCol.MappingName = CampaignDtlImportRO.FN_CUSTOM_21
-        TextCol.HeaderText = CType(campaignDtlHeaderRO, CampaignDtlImportRO).FLD_CUSTOM_21
+        TextCol.HeaderText = campaignDtlHeaderRO.FLD_CUSTOM_21
         TextCol.Width = 150
         TextCol.NullText = ""
         mailListtStyle.GridColumnStyles.Add(TextCol)
 
         TextCol = New DataGridTextBoxColumn
         TextCol.MappingName = CampaignDtlImportRO.FN_CUSTOM_22
-        TextCol.HeaderText = CType(campaignDtlHeaderRO, CampaignDtlImportRO).FLD_CUSTOM_22
+        TextCol.HeaderText = campaignDtlHeaderRO.FLD_CUSTOM_22
         TextCol.Width = 150
         TextCol.NullText = ""
         mailListtStyle.GridColumnStyles.Add(TextCol)
 
         TextCol = New DataGridTextBoxColumn
         TextCol.MappingName = CampaignDtlImportRO.FN_CUSTOM_23
-        TextCol.HeaderText = CType(campaignDtlHeaderRO, CampaignDtlImportRO).FLD_CUSTOM_23
+        TextCol.HeaderText = campaignDtlHeaderRO.FLD_CUSTOM_23
         TextCol.Width = 150
         TextCol.NullText = ""
         mailListtStyle.GridColumnStyles.Add(TextCol)
 
         TextCol = New DataGridTextBoxColumn
         TextCol.MappingName = CampaignDtlImportRO.FN_CUSTOM_24
-        TextCol.HeaderText = CType(campaignDtlHeaderRO, CampaignDtlImportRO).FLD_CUSTOM_24
+        TextCol.HeaderText = campaignDtlHeaderRO.FLD_CUSTOM_24
         TextCol.Width = 150
         TextCol.NullText = ""
         mailListtStyle.GridColumnStyles.Add(TextCol)
 
         TextCol = New DataGridTextBoxColumn
         TextCol.MappingName = CampaignDtlImportRO.FN_CUSTOM_25
-        TextCol.HeaderText = CType(campaignDtlHeaderRO, CampaignDtlImportRO).FLD_CUSTOM_25
+        TextCol.HeaderText = campaignDtlHeaderRO.FLD_CUSTOM_25
         TextCol.Width = 150
         TextCol.NullText = ""
         mailListtStyle.GridColumnStyles.Add(TextCol)
 
         TextCol = New DataGridTextBoxColumn
         TextCol.MappingName = CampaignDtlImportRO.FN_CUSTOM_26
-        TextCol.HeaderText = CType(campaignDtlHeaderRO, CampaignDtlImportRO).FLD_CUSTOM_26
+        TextCol.HeaderText = campaignDtlHeaderRO.FLD_CUSTOM_26
         TextCol.Width = 150
         TextCol.NullText = ""
         mailListtStyle.GridColumnStyles.Add(TextCol)
 
         TextCol = New DataGridTextBoxColumn
         TextCol.MappingName = CampaignDtlImportRO.FN_CUSTOM_27
-        TextCol.HeaderText = CType(campaignDtlHeaderRO, CampaignDtlImportRO).FLD_CUSTOM_27
+        TextCol.HeaderText = campaignDtlHeaderRO.FLD_CUSTOM_27
         TextCol.Width = 150
         TextCol.NullText = ""
         mailListtStyle.GridColumnStyles.Add(TextCol)
 
         TextCol = New DataGridTextBoxColumn
         TextCol.MappingName = CampaignDtlImportRO.FN_CUSTOM_28
-        TextCol.HeaderText = CType(campaignDtlHeaderRO, CampaignDtlImportRO).FLD_CUSTOM_28
+        TextCol.HeaderText = campaignDtlHeaderRO.FLD_CUSTOM_28
         TextCol.Width = 150
         TextCol.NullText = ""
         mailListtStyle.GridColumnStyles.Add(TextCol)
 
         TextCol = New DataGridTextBoxColumn
         TextCol.MappingName = CampaignDtlImportRO.FN_CUSTOM_29
-        TextCol.HeaderText = CType(campaignDtlHeaderRO, CampaignDtlImportRO).FLD_CUSTOM_29
+        TextCol.HeaderText = campaignDtlHeaderRO.FLD_CUSTOM_29
         TextCol.Width = 150
         TextCol.NullText = ""
         mailListtStyle.GridColumnStyles.Add(TextCol)
 
         TextCol = New DataGridTextBoxColumn
         TextCol.MappingName = CampaignDtlImportRO.FN_CUSTOM_30
-        TextCol.HeaderText = CType(campaignDtlHeaderRO, CampaignDtlImportRO).FLD_CUSTOM_30
+        TextCol.HeaderText = campaignDtlHeaderRO.FLD_CUSTOM_30
         TextCol.Width = 150
         TextCol.NullText = ""
         mailListtStyle.GridColumnStyles.Add(TextCol)

@@ -3,8 +3,8 @@ Imports MELRANIX.WinsForm.Common
 Namespace Main
     ''' <summary>
     ''' Mail server settings (SMTP, POP3 bounce mailbox, opt-out). This part holds the constructor,
-    ''' Dispose and the controls the designer part creates; loading and saving the settings belong
-    ''' to the mail-server issue.
+    ''' Dispose and the controls the designer part creates; loading and saving the settings are in
+    ''' MailServerConfig.Settings.vb.
     ''' </summary>
     Partial Public Class MailServerConfig
 

@@ -156,7 +156,7 @@ Namespace Main
                         Do
                             nt = DateTime.Now
                             periodT = nt.Subtract(t)
-                            If periodT.TotalSeconds > 60 Then
+                            If periodT.TotalSeconds > InfConstant.MELRANIX_WIN_SERVICE_WAIT_TIME Then
                                 Exit Do
                             End If
 
@@ -204,7 +204,7 @@ Namespace Main
                         Do
                             nt = DateTime.Now
                             periodT = nt.Subtract(t)
-                            If periodT.TotalSeconds > 60 Then
+                            If periodT.TotalSeconds > InfConstant.MELRANIX_WIN_SERVICE_WAIT_TIME Then
                                 Exit Do
                             End If
 

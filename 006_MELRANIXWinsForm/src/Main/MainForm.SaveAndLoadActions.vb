@@ -88,7 +88,7 @@ Namespace Main
             ' False, so nothing is saved.
             If ValidateAttachmentsPath(v_messageList, True) >= 3 Then
                 For i = 0 To v_messageList.Count - 1
-                    v_messagetext += v_messageList.GetMessage(CInt(i)) + Chr(13) + Chr(10)
+                    v_messagetext += v_messageList.GetMessage(i) + Chr(13) + Chr(10)
                 Next
                 If MessageHelper.ConfirmMsg(v_messagetext, System.Windows.Forms.MessageBoxButtons.YesNo) = MsgBoxResult.No Then
                     Exit Function
@@ -357,9 +357,9 @@ Namespace Main
             ' as row 1.
             For i = 0 To dtEmail.Rows.Count - 1
                 'check existing duplicate email
-                If chkEmail(Infrastructure.Formatter.ReplaceNullString(dtEmail.Rows(CInt(i)).Item(CampaignDtlImportRO.FN_EMAIL)), m_MainFormLabel.GetString("Email"), False, v_messageList, CStr(i + 1)) Then
+                If chkEmail(Infrastructure.Formatter.ReplaceNullString(dtEmail.Rows(i).Item(CampaignDtlImportRO.FN_EMAIL)), m_MainFormLabel.GetString("Email"), False, v_messageList, CStr(i + 1)) Then
                     ' Duplicates are checked only for addresses that passed the format check.
-                    IsEmailDuplicate(Infrastructure.Formatter.ReplaceNullString(dtEmail.Rows(CInt(i)).Item(CampaignDtlImportRO.FN_EMAIL)), v_messageList, i + 1)
+                    IsEmailDuplicate(Infrastructure.Formatter.ReplaceNullString(dtEmail.Rows(i).Item(CampaignDtlImportRO.FN_EMAIL)), v_messageList, i + 1)
                 End If
             Next
             ' The cursor is restored before any message box appears.

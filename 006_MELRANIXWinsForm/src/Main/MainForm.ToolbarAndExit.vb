@@ -251,8 +251,7 @@ Namespace Main
         Private Sub ToolBar1_ButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles ToolBar1.ButtonClick
             ' Commands are chosen by the button's position in ToolBar1.Buttons. Inserting,
             ' removing or reordering buttons changes which command each button runs.
-            Dim btnIndex As Integer = ToolBar1.Buttons.IndexOf(e.Button)
-            FunctionCmd(btnIndex)
+            FunctionCmd(ToolBar1.Buttons.IndexOf(e.Button))
         End Sub
 
 #End Region
