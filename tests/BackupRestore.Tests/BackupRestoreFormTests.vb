@@ -7,7 +7,7 @@ Imports Xunit
 ''' <summary>
 ''' BackupRestoreForm driven through its own buttons over a fresh database from PR-MMM.sql. Every
 ''' message box the form opens is answered with its first button (Yes / OK) by a timer on the form's
-''' thread, and its text is kept in Shown.
+''' thread, and its text is kept in m_Shown.
 ''' </summary>
 Public Class BackupRestoreFormTests
     Implements IDisposable
@@ -56,7 +56,7 @@ Public Class BackupRestoreFormTests
         CType(m_Form.Controls(button), Button).PerformClick()
     End Sub
 
-    Private Function Shown(ByVal form As BackupRestoreForm, ByVal label As String) As String
+    Private Function LabelText(ByVal form As BackupRestoreForm, ByVal label As String) As String
         Return form.Controls(label).Text
     End Function
 
@@ -75,22 +75,22 @@ Public Class BackupRestoreFormTests
     Private Function Backup() As String
         WaitNextSecond()
         Click("CmdBackup")
-        Return Shown(m_Form, "LblShowBackupName")
+        Return LabelText(m_Form, "LblShowBackupName")
     End Function
 
     <Fact>
     Public Sub Backup_MakesTheBakAndItsRow_AndShowsItAsTheNewest()
-        Assert.Equal("", Shown(m_Form, "LblShowBackupName"))
-        Assert.NotEqual("", Shown(m_Form, "LblShowDBSize"))
+        Assert.Equal("", LabelText(m_Form, "LblShowBackupName"))
+        Assert.NotEqual("", LabelText(m_Form, "LblShowDBSize"))
 
         Dim name As String = Backup()
 
         Assert.Matches("^\d{14}\.bak$", name)
         Assert.True(File.Exists(BackupFile(name)))
-        Assert.NotEqual("", Shown(m_Form, "LblShowCreatedTime"))
+        Assert.NotEqual("", LabelText(m_Form, "LblShowCreatedTime"))
         Assert.Contains("The database has been backed up.", m_Shown)
         ' The row is in the database: a new form reads it as the newest backup.
-        Assert.Equal(name, Shown(OpenForm(), "LblShowBackupName"))
+        Assert.Equal(name, LabelText(OpenForm(), "LblShowBackupName"))
     End Sub
 
     <Fact>
@@ -117,7 +117,7 @@ Public Class BackupRestoreFormTests
         Click("CmdRestore")
 
         Assert.Contains("The database has been restored from the newest backup.", m_Shown)
-        Assert.Equal(first, Shown(m_Form, "LblShowBackupName"))
+        Assert.Equal(first, LabelText(m_Form, "LblShowBackupName"))
         Assert.False(File.Exists(BackupFile(second)))
         Assert.False(File.Exists(Path.Combine(m_Root, "Temp", "PR-MMM.dbm")))
     End Sub
@@ -130,7 +130,7 @@ Public Class BackupRestoreFormTests
 
         Assert.Contains("The database has been compacted.", m_Shown)
         Assert.False(File.Exists(Path.Combine(m_Root, "Temp", "Compact.dbm")))
-        Assert.Equal(name, Shown(OpenForm(), "LblShowBackupName"))
+        Assert.Equal(name, LabelText(OpenForm(), "LblShowBackupName"))
     End Sub
 
     <Fact>

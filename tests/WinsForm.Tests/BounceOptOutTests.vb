@@ -28,9 +28,9 @@ Public Class BounceOptOutTests
         Return name & Guid.NewGuid().ToString("N").Substring(0, 8)
     End Function
 
-    ''' <summary>Toolbar 16 opens the bounce list; onForm works in it and the form is then closed.</summary>
+    ''' <summary>The toolbar's bounce management opens the bounce list; onForm works in it and the form is then closed.</summary>
     Private Shared Sub InBounceManagement(ByVal main As MainForm, ByVal onForm As Action(Of Form))
-        Driving(Sub() MainProgramTests.ClickToolbar(main, 16),
+        Driving(Sub() MainProgramTests.ClickToolbar(main, Infrastructure.InfConstant.TB_CMD_IDX_BOUNCE_MANAGEMENT),
                 Dialog("BounceListUpdateForm", Sub(form)
                     Try
                         onForm(form)
@@ -222,7 +222,7 @@ Public Class BounceOptOutTests
     Public Sub OptOutListOpensTheOptOutImport()
         Dim main As MainForm = MainProgramTests.OpenMainWindow()
         Try
-            MainProgramTests.ClickToolbar(main, 17)
+            MainProgramTests.ClickToolbar(main, Infrastructure.InfConstant.TB_CMD_IDX_OPTOUTEMAILLIST)
             Dim import As Form = OpenForm("ImportFileForm")
             Assert.True(Part(Of Boolean)(import, "m_isOptOut"))
             import.Close()
@@ -250,7 +250,7 @@ Public Class BounceOptOutTests
             handler.SaveDetail(list)
             handler.Remove()
 
-            Assert.Equal("", Answering(DialogResult.OK, Sub() MainProgramTests.ClickToolbar(main, 6)))
+            Assert.Equal("", Answering(DialogResult.OK, Sub() MainProgramTests.ClickToolbar(main, Infrastructure.InfConstant.TB_CMD_IDX_SYN_MAIL_LIST_SUBSCRIPTION_STATUS)))
             Assert.Equal("0", main.dtEmail.Rows(0)(CampaignDtlRO.FN_SUBSCRIBE))
             Assert.Equal("1", main.dtEmail.Rows(1)(CampaignDtlRO.FN_SUBSCRIBE))
             Assert.Equal("1", Part(Of Label)(main, "LblTotalSubscribed").Text)

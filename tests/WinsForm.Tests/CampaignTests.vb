@@ -60,14 +60,13 @@ Public Class CampaignTests
             AddRecipient(main, "cy@example.com")
             Part(Of TextBox)(main, "TxtSubject").Text = "Spring offers"
             Part(Of ListView)(main, "LVAttachment").Items.Add(New ListViewItem("price-list.txt(1KB)") With {.Tag = attachment})
-            ' Toolbar 12 renames the first custom field.
-            Driving(Sub() MainProgramTests.ClickToolbar(main, 12),
+            ' The toolbar's rename form renames the first custom field.
+            Driving(Sub() MainProgramTests.ClickToolbar(main, Infrastructure.InfConstant.TB_CMD_IDX_RENAME_FORM),
                     Dialog("ColumnRenameForm", Sub(rename)
                         rename.Controls.Find("TxtCustom1", True)(0).Text = "Reference"
                         Part(Of Button)(rename, "CmdOK").PerformClick()
                     End Sub))
-            ' Toolbar 2 saves.
-            Assert.Contains(Msg("InfoSaveSuccess"), Answering(DialogResult.OK, Sub() MainProgramTests.ClickToolbar(main, 2)))
+            Assert.Contains(Msg("InfoSaveSuccess"), Answering(DialogResult.OK, Sub() MainProgramTests.ClickToolbar(main, Infrastructure.InfConstant.TB_CMD_IDX_SAVE)))
             Assert.NotEqual("", CampaignID(main))
             Assert.Equal("3", Part(Of Label)(main, "LblTotRecipient").Text)
         Finally
@@ -136,12 +135,12 @@ Public Class CampaignTests
             TypeKeys(grid, "fay@example.com")
             grid.CurrentCell = New DataGridCell(0, 4)
             TypeKeys(grid, "Fay Moe")
-            ' Toolbar 2 saves; the name's cell is still being edited.
-            Assert.Contains(Msg("InfoSaveSuccess"), Answering(DialogResult.OK, Sub() MainProgramTests.ClickToolbar(main, 2)))
+            ' The toolbar saves while the name's cell is still being edited.
+            Assert.Contains(Msg("InfoSaveSuccess"), Answering(DialogResult.OK, Sub() MainProgramTests.ClickToolbar(main, Infrastructure.InfConstant.TB_CMD_IDX_SAVE)))
             Assert.Equal("Fay Moe", SavedRecipient(CampaignID(main), "fay@example.com").FLD_USER_NAME)
             ' A new row that nothing is typed into is not saved.
             grid.CurrentCell = New DataGridCell(1, 4)
-            Answering(DialogResult.OK, Sub() MainProgramTests.ClickToolbar(main, 2))
+            Answering(DialogResult.OK, Sub() MainProgramTests.ClickToolbar(main, Infrastructure.InfConstant.TB_CMD_IDX_SAVE))
             Assert.Equal(1, main.dtEmail.Rows.Count)
         Finally
             MainProgramTests.ExitProgram(main)

@@ -259,13 +259,13 @@ Public Class ImportExportTests
             For Each menu As String In {"MenuExportMail", "MenuExportMailTemp", "MenuExportOptOut", "MenuExportOptOutTemp"}
                 Assert.False(Part(Of MenuItem)(main, menu).Enabled, menu)
             Next
-            For Each index As Integer In {10, 11}
+            For Each index As Integer In {Infrastructure.InfConstant.TB_CMD_IDX_EXPORT_MAIL_LIST, Infrastructure.InfConstant.TB_CMD_IDX_EXPORT_MAIL_LIST_TEMPLATE}
                 MainProgramTests.ClickToolbar(main, index)
                 Assert.Null(OpenForm("ExportFileForm"))
             Next
             Assert.True(main.Enabled)
-            ' Import stays: toolbar 9 opens it, Cancel gives the main window back.
-            MainProgramTests.ClickToolbar(main, 9)
+            ' Import stays: the toolbar opens it, Cancel gives the main window back.
+            MainProgramTests.ClickToolbar(main, Infrastructure.InfConstant.TB_CMD_IDX_IMPORT_MAIL_LIST)
             Dim import As Form = OpenForm("ImportFileForm")
             Assert.False(main.Enabled)
             Part(Of Button)(import, "CmdCancel").PerformClick()

@@ -50,7 +50,7 @@ Public Class MailServerConfigTests
             ' POP3 Management opens tab 1; OK saves all three tabs.
             OnScreen(Sub() Part(Of MenuItem)(main, "MenuPOP3Management").PerformClick(),
                      Sub(screen)
-                         Assert.Equal(1, Part(Of TabControl)(screen, "TabMailServerConfig").SelectedIndex)
+                         Assert.Equal(Infrastructure.InfConstant.TAB_CMD_IDX_POP3, Part(Of TabControl)(screen, "TabMailServerConfig").SelectedIndex)
                          Assert.False(Part(Of GroupBox)(screen, "GbxBouncePOP3").Enabled)
                          Type(screen, "TxtSmtpAddress", "smtp.test")
                          Part(Of RadioButton)(screen, "RdoNeedBounceHandling").Checked = True
@@ -73,7 +73,7 @@ Public Class MailServerConfigTests
             ' Configure Mail Server opens tab 0 with the saved values; Cancel keeps the row.
             OnScreen(Sub() Part(Of MenuItem)(main, "MenuSMTPConfigure").PerformClick(),
                      Sub(screen)
-                         Assert.Equal(0, Part(Of TabControl)(screen, "TabMailServerConfig").SelectedIndex)
+                         Assert.Equal(Infrastructure.InfConstant.TAB_CMD_IDX_SMTP, Part(Of TabControl)(screen, "TabMailServerConfig").SelectedIndex)
                          Assert.Equal("smtp.test", Part(Of TextBox)(screen, "TxtSmtpAddress").Text)
                          Assert.True(Part(Of RadioButton)(screen, "RdoNeedBounceHandling").Checked)
                          Assert.Equal("bounce@mail.test", Part(Of TextBox)(screen, "TxtBounceEmailAddress").Text)
@@ -106,7 +106,7 @@ Public Class MailServerConfigTests
         Try
             ' Toolbar button 15 (Configuration).
             Dim functionCmd As MethodInfo = GetType(MainForm).GetMethod("FunctionCmd", BindingFlags.Instance Or BindingFlags.NonPublic)
-            Dim shown As String = OnScreen(Sub() functionCmd.Invoke(main, New Object() {15}),
+            Dim shown As String = OnScreen(Sub() functionCmd.Invoke(main, New Object() {Infrastructure.InfConstant.TB_CMD_IDX_CONFIGURATION}),
                      Sub(screen)
                          Type(screen, "TxtSendFromAddress", "me@mail.test")
                          Part(Of CheckBox)(screen, "ChkNeedAuth").Checked = True
@@ -168,7 +168,7 @@ Public Class MailServerConfigTests
         Try
             Dim shown As String = OnScreen(Sub() Part(Of MenuItem)(main, "MenuOptOutSetting").PerformClick(),
                      Sub(screen)
-                         Assert.Equal(2, Part(Of TabControl)(screen, "TabMailServerConfig").SelectedIndex)
+                         Assert.Equal(Infrastructure.InfConstant.TAB_CMD_IDX_OPTOUT, Part(Of TabControl)(screen, "TabMailServerConfig").SelectedIndex)
                          Part(Of RadioButton)(screen, "RdoRequestOptOut").Checked = True
                          Type(screen, "TxtOptOutPOP3Address", "127.0.0.1")
                          Type(screen, "TxtOptOutPOP3AccName", "optout")

@@ -86,7 +86,7 @@ Public Class SendTests
 
     ''' <summary>Send (toolbar 5), answering the save message, and waits for the run to end.</summary>
     Private Shared Sub Send(ByVal main As MainForm)
-        Answering(DialogResult.OK, Sub() MainProgramTests.ClickToolbar(main, 5))
+        Answering(DialogResult.OK, Sub() MainProgramTests.ClickToolbar(main, Infrastructure.InfConstant.TB_CMD_IDX_SEND))
         WaitFor(Function() Not main.m_timerChecker)
     End Sub
 
