@@ -34,7 +34,7 @@ Namespace Main
             Dim msgList As New MessageList
             Dim intMapping As ArrayList = New ArrayList
             Dim intMappingRemove As ArrayList = New ArrayList
-            Dim m_InvalidRow As String
+            Dim invalidRow As String
             Dim row As DataRow
             Dim rowCounter As Long = 0
             Dim arrDuplicatePosition As ArrayList
@@ -80,7 +80,7 @@ Namespace Main
                     m_failCount += 1
                     m_failEmail = m_failEmail & optRO.FLD_EMAIL & vbNewLine
 
-                    m_InvalidRow = m_InvalidRow & CStr(i + 1) & "," & "'" & optRO.FLD_EMAIL & "'" & ", Invalid Email Format" & vbNewLine
+                    invalidRow = invalidRow & CStr(i + 1) & "," & "'" & optRO.FLD_EMAIL & "'" & ", Invalid Email Format" & vbNewLine
                 Else
                     ' The lookup key is cut to 255 characters, the same limit used when the
                     ' address is stored.
@@ -91,7 +91,7 @@ Namespace Main
                         If RadOverwrite.Checked Then
                             m_ignoreCount += 1
 
-                            m_InvalidRow = m_InvalidRow & CStr(i + 1) & "," & "'" & optRO.FLD_EMAIL & "'" & ", Duplicate Email Address" & vbNewLine
+                            invalidRow = invalidRow & CStr(i + 1) & "," & "'" & optRO.FLD_EMAIL & "'" & ", Duplicate Email Address" & vbNewLine
                         ElseIf RadAppendReplace.Checked Then
                             m_successCount += 1
                             ' Only the first matching row is reused, and it is overwritten in
@@ -99,7 +99,7 @@ Namespace Main
                             row = m_objForm.dtEmail.Rows(arrDuplicatePosition(0))
                         Else
                             m_ignoreCount += 1
-                            m_InvalidRow = m_InvalidRow & CStr(i + 1) & "," & "'" & optRO.FLD_EMAIL & "'" & ", Duplicate Email Address" & vbNewLine
+                            invalidRow = invalidRow & CStr(i + 1) & "," & "'" & optRO.FLD_EMAIL & "'" & ", Duplicate Email Address" & vbNewLine
                         End If
                     Else
                         row = m_objForm.dtEmail.NewRow
@@ -169,9 +169,9 @@ Namespace Main
 
             ' The error log is written only when at least one row was rejected, with the header
             ' added once at the top.
-            If String.Compare(ReplaceNullString(m_InvalidRow), "") <> 0 Then
-                m_InvalidRow = ExcelErrorLogFileHeader() + m_InvalidRow
-                ExceptionLogger.ExcelErrorLog(m_InvalidRow)
+            If String.Compare(ReplaceNullString(invalidRow), "") <> 0 Then
+                invalidRow = ExcelErrorLogFileHeader() + invalidRow
+                ExceptionLogger.ExcelErrorLog(invalidRow)
 
             End If
 

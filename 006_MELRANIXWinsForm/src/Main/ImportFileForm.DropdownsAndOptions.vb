@@ -374,16 +374,16 @@ Partial Public Class ImportFileForm
     ''' Fills the worksheet list from the workbook at TxtFilePath.
     ''' </summary>
     Private Sub GetWorkSheetsFromADO()
-        Dim m_objADOConnection As New MELRANIX.App.ADOConnection.Dao.ADOConnectionDao(False, True)
+        Dim adoConnection As New MELRANIX.App.ADOConnection.Dao.ADOConnectionDao(False, True)
         ' Needs m_objForm to be set beforehand, because it is used here before any connection is
         ' made.
         m_objForm.SetPathLocation(TxtFilePath.Text)
         Try
             Try
                 Dim lstWorkSeets As New ArrayList
-                m_objADOConnection.SetDataSource(TxtFilePath.Text)
-                m_objADOConnection.MakeConnection()
-                lstWorkSeets = m_objADOConnection.GetWorkSheetList()
+                adoConnection.SetDataSource(TxtFilePath.Text)
+                adoConnection.MakeConnection()
+                lstWorkSeets = adoConnection.GetWorkSheetList()
                 ' With no sheets this only shows the message; the list below is still cleared and
                 ' left empty, so IsWorkSheetSelected will refuse later.
                 If lstWorkSeets.Count < 1 Then
@@ -401,7 +401,7 @@ Partial Public Class ImportFileForm
             End Try
         Finally
             ' Closes the connection whether listing succeeded or threw.
-            m_objADOConnection.CloseConnection()
+            adoConnection.CloseConnection()
         End Try
 
     End Sub
@@ -440,12 +440,12 @@ Partial Public Class ImportFileForm
         EnableAppendOption(RadAppend.Checked)
     End Sub
 
-    Private Function IsDuplicateEmail(ByVal emailValue As String, ByRef m_email_list As ArrayList) As Boolean
+    Private Function IsDuplicateEmail(ByVal emailValue As String, ByRef seenEmails As ArrayList) As Boolean
         emailValue = emailValue.Trim().ToLower()
-        If m_email_list.Contains(emailValue) Then
+        If seenEmails.Contains(emailValue) Then
             Return True
         End If
-        m_email_list.Add(emailValue)
+        seenEmails.Add(emailValue)
         Return False
     End Function
 

@@ -478,12 +478,12 @@ Partial Public Class ImportFileForm
     End Sub
 
     Private Sub LoadHeaderText()
-        Dim m_MenuLabel As New ResourceManager("MELRANIX.WinsForm.MenuLabel", GetType(MainForm).Assembly)
+        Dim menuLabel As New ResourceManager("MELRANIX.WinsForm.MenuLabel", GetType(MainForm).Assembly)
 
         If m_isOptOut Then
-            Me.Text = m_MenuLabel.GetString("MenuImportOptOut")
+            Me.Text = menuLabel.GetString("MenuImportOptOut")
         Else
-            Me.Text = m_MenuLabel.GetString("MenuImportMail")
+            Me.Text = menuLabel.GetString("MenuImportMail")
         End If
 
     End Sub
@@ -499,10 +499,10 @@ Partial Public Class ImportFileForm
     End Sub
 
     Private Sub DisableExcel4NotExist()
-        Dim m_VerifyMSApp As New Infrastructure.VerifyMSApplicationExist
+        Dim verifyMSApp As New Infrastructure.VerifyMSApplicationExist
         ' Without Excel, the Excel option is disabled and CSV is checked so that a usable format
         ' stays selected.
-        If Not m_VerifyMSApp.IsExcelExistWithVersion10() Then
+        If Not verifyMSApp.IsExcelExistWithVersion10() Then
             RadExcel.Enabled = False
             RadCSV.Checked = True
         End If

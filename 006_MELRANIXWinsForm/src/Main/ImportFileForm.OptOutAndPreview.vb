@@ -96,7 +96,7 @@ Partial Public Class ImportFileForm
                 If optTO.ActiveRecordCount > 0 Then
 
                     Dim i As Integer
-                    Dim m_intCounter As Integer
+                    Dim batchCount As Integer
                     ' " 1=2 " is always false, so each " or email = ..." clause can be appended
                     ' without treating the first one differently, and a filter with no clauses
                     ' matches no rows.
@@ -104,13 +104,13 @@ Partial Public Class ImportFileForm
 
                     For i = 0 To optTO.ActiveRecordCount - 1
                         strFilter &= " or " & CampaignDtlImportRO.FN_EMAIL & " = " & Infrastructure.Formatter.ToSQLString(optTO.ActiveRecord(i).FLD_EMAIL)
-                        m_intCounter += 1
+                        batchCount += 1
 
                         ' Addresses are sent in batches of 50 per UpdateOptOut call. For example,
                         ' 120 addresses give calls with 50, 50 and then 20 addresses.
-                        If m_intCounter >= 50 Then
+                        If batchCount >= 50 Then
                             campHandler.UpdateOptOut(strFilter)
-                            m_intCounter = 0
+                            batchCount = 0
 
                             strFilter = " 1=2 "
                         End If

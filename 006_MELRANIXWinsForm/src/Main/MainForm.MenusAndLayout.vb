@@ -41,10 +41,10 @@ Namespace Main
                 For i As Integer = 0 To m_CampaignDtlHeaderRO.DataFieldNames.Length - 1
                     strEmailAdr = "[@Email]"
                     strEmailAdr = "[@Name]"
-                    Dim strAttachmentsSmplType As String = CStr(m_CampaignDtlHeaderRO.DataFieldValue(m_CampaignDtlHeaderRO.DataFieldNames(i)))
+                    Dim fieldCaption As String = CStr(m_CampaignDtlHeaderRO.DataFieldValue(m_CampaignDtlHeaderRO.DataFieldNames(i)))
                     Dim strAttchmntName As String = ""
                     Dim headerText As String = Formatter.ReplaceNullString(m_CampaignDtlHeaderRO.DataFieldValue(m_CampaignDtlHeaderRO.DataFieldNames(i)))
-                    If String.Compare(headerText, "") <> 0 And String.Compare(headerText, strAttachmentsSmplType, True) = 0 Then
+                    If String.Compare(headerText, "") <> 0 And String.Compare(headerText, fieldCaption, True) = 0 Then
                         strAttchmntName = m_CampaignDtlHeaderRO.DataFieldNames(i)
                     End If
                     ' An attachment placeholder is accepted only when the chosen item matches the
@@ -52,8 +52,8 @@ Namespace Main
                     ' "Invoice" turns the menu item "Invoice" into "[@Invoice]". The built-in send
                     ' date, email and name items match only if a field happens to hold that exact
                     ' text, and this comparison is case-sensitive.
-                    If strAttchmntName <> "" And MailMergeVariable = "[@" + strAttachmentsSmplType + "]" Then
-                        attachment = "[@" + strAttachmentsSmplType + "]"
+                    If strAttchmntName <> "" And MailMergeVariable = "[@" + fieldCaption + "]" Then
+                        attachment = "[@" + fieldCaption + "]"
                     End If
                 Next
                 If attachment IsNot Nothing Then
