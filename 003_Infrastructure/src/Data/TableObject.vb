@@ -492,8 +492,7 @@ Namespace Data
         End Function
 
         Public Overridable Function ToDataView() As DataView
-            Dim dv As DataView = New DataView(ToDataTable)
-            Return dv
+            Return New DataView(ToDataTable)
         End Function
 #End Region
     End Class

@@ -111,19 +111,13 @@ Namespace Resource
 
         Public Shared Function GetEnvID() As String
 
-            Dim Param As String
-
-            Param = GetConfig("SYS_ENV_ID")
-            Return Param
+            Return GetConfig("SYS_ENV_ID")
 
         End Function
 
         Public Shared Function GetSystemName() As String
 
-            Dim Param As String
-
-            Param = GetConfig("SYS_NAME")
-            Return Param
+            Return GetConfig("SYS_NAME")
 
         End Function
 

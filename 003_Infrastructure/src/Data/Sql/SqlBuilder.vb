@@ -148,8 +148,7 @@ Public Class SqlBuilder
         End If
 
         If (GetType(ArrayList).IsInstanceOfType(value)) Then
-            Dim arrayValue As Object = "(" & Me.CreateValueList(value) & ")"
-            Return arrayValue
+            Return "(" & Me.CreateValueList(value) & ")"
         End If
 
 
