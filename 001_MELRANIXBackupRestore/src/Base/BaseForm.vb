@@ -84,7 +84,9 @@ Namespace Base
             If LangID = "" Then
                 LangID = "en-US"
             End If
-            m_MELRANIXSession = New MELRANIXSession(LangID, "", "", "", Nothing, Nothing, Nothing, True, 0, "", False, False, CompCd, CompName)
+            If m_MELRANIXSession Is Nothing Then
+                m_MELRANIXSession = New MELRANIXSession(LangID, "", "", "", Nothing, Nothing, Nothing, True, 0, "", False, False, CompCd, CompName)
+            End If
 
             Console.WriteLine(Me.MELRANIXSession.LangID)
             m_CommonLabel = New System.Resources.ResourceManager( _
