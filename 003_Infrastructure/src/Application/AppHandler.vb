@@ -192,8 +192,14 @@ Namespace Application
             m_RecordDao.SetTransaction(m_AppTrans)
             Dim index As Integer
             Try
-                ' The master is marked deleted, and Save then writes the delete. The result is
-                ' True when Save reports a nonzero row count.
+                ' The detail records and then the master are marked deleted, and the deletes are saved.
+                ' The result is True when the master's Save reports a nonzero row count.
+                For index = 0 To level1.Length - 1
+                    If Not level1(index) Is Nothing Then
+                        level1(index).DeleteAllRecords()
+                        m_RecordDao.SaveAll(level1(index))
+                    End If
+                Next
                 level0.Delete(True)
                 Dim result As Integer = m_RecordDao.Save(level0)
                 m_AppTrans.CommitTrans()
