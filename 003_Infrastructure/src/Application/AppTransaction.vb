@@ -43,9 +43,12 @@ Namespace Application
             ' whether the work is rolled back or committed.
             m_level = m_level - 1
             If m_level <= 0 Then
-                m_dbConn.RollbackTrans()
-                m_inTrans = False
-                CloseDbConnection()
+                Try
+                    m_dbConn.RollbackTrans()
+                Finally
+                    m_inTrans = False
+                    CloseDbConnection()
+                End Try
             End If
         End Sub
 
