@@ -107,7 +107,7 @@ Public Class BindingHelper
         Dim data As String = CType(value, String)
         Dim s As New System.Text.StringBuilder(CStr(mask))
 
-        For i As Integer = 1 To value.Length - 1
+        For i As Integer = 1 To data.Length - 1
             s.Append(CStr(mask))
         Next
 
