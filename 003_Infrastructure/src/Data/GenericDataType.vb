@@ -106,7 +106,11 @@ Namespace Data
                 Else
                     ' Everything else is compared as trimmed, lower-cased text. For example, "Abc
                     ' " equals "abc", and the String "1" equals the Integer 1.
-                    If Not (LCase(Trim(CStr(value1))) = LCase(Trim(CStr(value2)))) Then Return False
+                    Try
+                        If Not (LCase(Trim(CStr(value1))) = LCase(Trim(CStr(value2)))) Then Return False
+                    Catch ex As InvalidCastException
+                        Return value1.Equals(value2)
+                    End Try
                 End If
             End If
 
