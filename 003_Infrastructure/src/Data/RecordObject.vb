@@ -89,10 +89,8 @@ Namespace Data
         ''' Resultant text string which is the class field name.
         ''' </returns>
         Protected Shared Function ToObjectFieldName(ByVal name As String) As String
-            ' Get and set compare class field names against this result case-sensitively. A data
-            ' field is therefore reachable only when its class field is declared as FLD_ followed
-            ' by the upper-case name. FLD_AMOUNT works, while FLD_Amount is discovered as AMOUNT
-            ' but never matched.
+            ' Get and set match class fields through ToDataFieldName, so the name after FLD_ may
+            ' be in any case. FLD_AMOUNT and FLD_Amount are both reached as AMOUNT.
             Return FIELD_PREFIX & name
         End Function
 
@@ -297,7 +295,7 @@ Namespace Data
 
                     'and look for the class field corresponds to the database field name passed in to get that field's value
                     For Each fldInfo In fields
-                        If fldInfo.Name = ToObjectFieldName(dataFieldName) Then
+                        If IsDataField(fldInfo) AndAlso ToDataFieldName(fldInfo.Name) = dataFieldName Then
                             value = fldInfo.GetValue(Me)
                         End If
                     Next
@@ -320,7 +318,7 @@ Namespace Data
                     fields = Me.GetType().GetFields()
 
                     For Each fldInfo In fields
-                        If fldInfo.Name = ToObjectFieldName(dataFieldName) Then
+                        If IsDataField(fldInfo) AndAlso ToDataFieldName(fldInfo.Name) = dataFieldName Then
                             fldInfo.SetValue(Me, Value)
                             Exit For
                         End If
