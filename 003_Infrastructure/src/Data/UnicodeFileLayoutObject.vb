@@ -151,6 +151,9 @@ Namespace Data
                                         identifyCount = identifyCount Mod 2
 
                                         If identifyCount <> 0 Then
+                                            If i >= tokens.Length - 1 Then
+                                                Exit While
+                                            End If
                                             i += 1
                                             strRemove &= Me.m_ColumnSeparater & tokens(i)
                                             identifier = strRemove.ToCharArray
