@@ -173,9 +173,9 @@ Namespace Db
             sb.Append("] ")
             sb.Append(name)
             sb.Append("=")
-            ' CStr throws for values it cannot convert, such as DBNull.Value, before any parameter
-            ' is added.
-            sb.Append(CStr(value))
+            ' Convert.ToString gives an empty string for values such as DBNull.Value, so the
+            ' parameter is still added.
+            sb.Append(Convert.ToString(value))
             LogSQL(sb.ToString())
 
             Select Case m_dbConnector.Type
@@ -441,6 +441,8 @@ Namespace Db
                     If (Not oleConn.State = ConnectionState.Closed) Then
                         If (Not m_transaction Is Nothing) Then
                             m_transaction.Rollback()
+                            m_transaction.Dispose()
+                            m_transaction = Nothing
                         End If
                         oleConn.Close()
                     End If
@@ -450,6 +452,8 @@ Namespace Db
                     If (Not oraConn.State = ConnectionState.Closed) Then
                         If (Not m_transaction Is Nothing) Then
                             m_transaction.Rollback()
+                            m_transaction.Dispose()
+                            m_transaction = Nothing
                         End If
                         oraConn.Close()
                     End If
@@ -506,7 +510,7 @@ Namespace Db
                     sb.Append("[TX] ")
                 End If
                 sb.Append(sql)
-                Debug.WriteLine(sql)
+                Debug.WriteLine(sb.ToString())
             Else
                 Debug.WriteLine(sql)
             End If
