@@ -25,7 +25,7 @@ Namespace Db
 
             ' Initial Catalog is added only when the setting is non-blank after trimming.
             Dim catalog As String = ConfigManager.GetConfig("DB_INITIAL_CATALOG")
-            If (Not Formatter.ToNullString(catalog.Trim()) Is Nothing) Then
+            If (catalog IsNot Nothing AndAlso Not Formatter.ToNullString(catalog.Trim()) Is Nothing) Then
                 strConn.Append(";Initial Catalog=")
                 strConn.Append(catalog)
             End If
