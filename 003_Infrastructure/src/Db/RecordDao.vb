@@ -166,7 +166,6 @@ Namespace Db
         End Function
 
         Public Function SearchDataTable(ByRef resultTable As DataTable, ByVal criteria As Infrastructure.Data.RecordObject, ByVal orderByClause As String, ByVal startIndex As Integer, ByVal maxRecords As Integer) As Boolean
-            If resultTable Is Nothing Then Return False
 
             Dim whereClause As String
             Dim data As DataSet
@@ -294,7 +293,7 @@ Namespace Db
         Public Function InsertOwnSendingSpeed(ByVal sql As String) As Boolean
             m_dbConn.ExecuteNonQuery(sql)
             m_dbConn.CommitTrans()
-            Return Nothing
+            Return True
         End Function
 
         Public Function InsertAll(ByVal tableObj As Infrastructure.Data.TableObject) As Integer
@@ -418,6 +417,8 @@ Namespace Db
         Public Function SelectRecord(ByVal criteria As Infrastructure.Data.RecordObject, ByVal orderBy As String) As Infrastructure.Data.RecordObject
             If criteria Is Nothing Then Return Nothing
             Dim selectStatement As String = m_SqlBuilder.CreateSelectStatement(criteria)
+            Dim whereClause As String = m_SqlBuilder.BuildWhereClause(criteria, Nothing)
+            If whereClause IsNot Nothing Then selectStatement &= " WHERE " & whereClause
             If orderBy IsNot Nothing Then selectStatement &= " ORDER BY " & orderBy
             Dim data As DataTable = Nothing
             Try
