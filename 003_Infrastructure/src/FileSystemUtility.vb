@@ -46,8 +46,9 @@ Public Class FileSystemUtility
         If tmpFileArray.Length > 0 Then
             listFiles.AddRange(tmpFileArray)
         End If
+        listFiles = GetDistinctFileList(listFiles)
         listFiles.Sort()
-        Return GetDistinctFileList(listFiles).ToArray(GetType(String))
+        Return listFiles.ToArray(GetType(String))
 
     End Function
 
