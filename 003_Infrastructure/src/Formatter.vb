@@ -609,7 +609,7 @@ Public Class Formatter
     Public Shared Function ToCrystalFormulaString(ByVal str As String) As String
         ' Each CRLF closes the literal and continues with a new one, e.g. a CRLF b becomes "a"+
         ' Chr(10) + Chr(13) + CRLF "b".
-        str = """" & str & """"
+        str = """" & ReplaceNullString(str).Replace("""", """""") & """"
         str = str.Replace(vbCrLf, """+ Chr(10) + Chr(13) + " & vbCrLf & """")
         Return str
     End Function
