@@ -78,7 +78,7 @@ Public Class UIUtility
             tableStyle.BackColor = Color.GhostWhite
             tableStyle.DataGrid.BackgroundColor = Color.Lavender
             tableStyle.DataGrid.CaptionBackColor = Color.RoyalBlue
-            tableStyle.DataGrid.CaptionForeColor = Color.RoyalBlue
+            tableStyle.DataGrid.CaptionForeColor = Color.Lavender
             tableStyle.ForeColor = Color.MidnightBlue
             tableStyle.GridLineColor = Color.RoyalBlue
             tableStyle.HeaderBackColor = Color.MidnightBlue
