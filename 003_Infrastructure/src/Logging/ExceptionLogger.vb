@@ -114,11 +114,18 @@ Namespace Logging
                     End If
                     fileName = logDirPath + System.IO.Path.DirectorySeparatorChar + STR_EXCEL_ERROR_FILENAME
                     ' An earlier file is renamed by putting the Formatter.ToYYYYMMDDHHMMSS(Now)
-                    ' value before .csv. If a file with that name already exists, Move throws and
-                    ' the call returns False without writing.
+                    ' value before .csv. If a file with that name already exists, a numbered
+                    ' suffix is added so the earlier archive is kept.
                     If IO.File.Exists(fileName) Then
                         fName = STR_EXCEL_ERROR_FILENAME
-                        IO.File.Move(fileName, logDirPath + System.IO.Path.DirectorySeparatorChar + fName.Replace(".csv", Formatter.ToYYYYMMDDHHMMSS(Now) + ".csv"))
+                        Dim archiveBase As String = logDirPath + System.IO.Path.DirectorySeparatorChar + fName.Replace(".csv", Formatter.ToYYYYMMDDHHMMSS(Now))
+                        Dim archiveName As String = archiveBase + ".csv"
+                        Dim archiveNo As Integer = 1
+                        While IO.File.Exists(archiveName)
+                            archiveName = archiveBase + "_" + archiveNo.ToString() + ".csv"
+                            archiveNo += 1
+                        End While
+                        IO.File.Move(fileName, archiveName)
                     End If
                     ' Overwrite mode. After the rename above, the file holds only this message.
                     writer = New IO.StreamWriter(fileName, False)
