@@ -17,6 +17,7 @@ Namespace Message
 
         Private Shared m_Catalog As Hashtable               ' index: Message Set (int), value : Hashtable of messages (index: Message ID, value: MessageItem)
         Private Shared m_DaoType As Type
+        Private Shared ReadOnly m_LoadLock As New Object
 
 
         ''' <summary>
@@ -41,8 +42,11 @@ Namespace Message
             ' A new DAO instance is created by reflection for each load and is closed right after
             ' the fetch.
             dao = DirectCast(m_DaoType.InvokeMember(String.Empty, Reflection.BindingFlags.CreateInstance, Nothing, Nothing, Nothing), IMessageCatalogDao)
-            msgs = dao.GetMessageItems(msgSet)
-            dao.Close()
+            Try
+                msgs = dao.GetMessageItems(msgSet)
+            Finally
+                dao.Close()
+            End Try
 
             ' When the DAO returns Nothing the set is not cached, so every later request for it
             ' goes back to the DAO.
@@ -69,7 +73,9 @@ Namespace Message
 
             ' A miss triggers one load attempt. The second Contains check covers a load that
             ' produced nothing.
-            If Not m_Catalog.Contains(msgSet) Then LoadMsgSet(msgSet)
+            SyncLock m_LoadLock
+                If Not m_Catalog.Contains(msgSet) Then LoadMsgSet(msgSet)
+            End SyncLock
             If m_Catalog.Contains(msgSet) Then
                 Tree = m_Catalog.Item(msgSet)
 
