@@ -32,8 +32,11 @@ Namespace Message
             Dim dao As IXlatCatalogDao
 
             dao = DirectCast(m_DaoType.InvokeMember(String.Empty, Reflection.BindingFlags.CreateInstance, Nothing, Nothing, Nothing), IXlatCatalogDao)
-            Xlats = dao.GetXlatItems(fieldName)
-            dao.Close()
+            Try
+                Xlats = dao.GetXlatItems(fieldName)
+            Finally
+                dao.Close()
+            End Try
 
             ' Nothing from the DAO leaves the field uncached, so the next request fetches it
             ' again.
@@ -48,7 +51,7 @@ Namespace Message
             ' Reserved key; a FieldValue equal to "__SOURCE_ARRAY" collides with it and makes Add
             ' throw.
             Tree.Add("__SOURCE_ARRAY", Xlats)
-            Hashtable.Synchronized(m_Catalog).Add(fieldName, Tree)
+            Hashtable.Synchronized(m_Catalog).Item(fieldName) = Tree
         End Sub
 
 #Region "Public Static Methods"
