@@ -24,8 +24,8 @@ Namespace Resource
 #End Region
 
         ''' <summary>
-        ''' Returns Nothing when the vendor key is absent. Returns an empty string when the product
-        ''' key exists but has no value with that name. Keys are opened read-only.
+        ''' Returns Nothing when the vendor or product key is absent. Returns an empty string when
+        ''' the product key exists but has no value with that name. Keys are opened read-only.
         ''' </summary>
         Public Shared Function GetRegConfig(ByVal parameter As String) As String
 
@@ -35,23 +35,27 @@ Namespace Resource
             ' The existence check works on its own opened keys, so the path is opened again here
             ' from the root.
             If Not IsRegConfigExist(Rk) Then Return Nothing
-            Rk = Rk.OpenSubKey("SOFTWARE")
-            Rk = Rk.OpenSubKey(m_RegKeyVendor)
-            Rk = Rk.OpenSubKey(m_RegKeyProduct)
-            Return Rk.GetValue(parameter, String.Empty)
+            Using Sw As RegistryKey = Rk.OpenSubKey("SOFTWARE")
+                Using Vn As RegistryKey = Sw.OpenSubKey(m_RegKeyVendor)
+                    Using Pr As RegistryKey = Vn.OpenSubKey(m_RegKeyProduct)
+                        Return Pr.GetValue(parameter, String.Empty)
+                    End Using
+                End Using
+            End Using
         End Function
 
         Public Shared Function IsRegConfigExist(ByVal rk As RegistryKey) As Boolean
 
             If rk Is Nothing Then Return False
-            rk = rk.OpenSubKey("SOFTWARE")
-            If Not rk Is Nothing Then rk = rk.OpenSubKey(m_RegKeyVendor)
-            If Not rk Is Nothing Then
-                rk = rk.OpenSubKey(m_RegKeyProduct)
-                Return True
-            Else
-                Return False
-            End If
+            Using Sw As RegistryKey = rk.OpenSubKey("SOFTWARE")
+                If Sw Is Nothing Then Return False
+                Using Vn As RegistryKey = Sw.OpenSubKey(m_RegKeyVendor)
+                    If Vn Is Nothing Then Return False
+                    Using Pr As RegistryKey = Vn.OpenSubKey(m_RegKeyProduct)
+                        Return Pr IsNot Nothing
+                    End Using
+                End Using
+            End Using
         End Function
 
         ''' <summary>
@@ -66,17 +70,20 @@ Namespace Resource
 
             Try
                 Rk = Registry.LocalMachine
-                Rk = Rk.CreateSubKey("SOFTWARE")
-                If Not Rk Is Nothing Then
-                    Rk = Rk.CreateSubKey(m_RegKeyVendor)
-                    If Not rk Is Nothing Then
-                        Rk = Rk.CreateSubKey(m_RegKeyProduct)
-                        If Not Rk Is Nothing Then
-                            Rk.SetValue(regKey, regValue)
-                            Rtn = True
-                        End If
+                Using Sw As RegistryKey = Rk.CreateSubKey("SOFTWARE")
+                    If Not Sw Is Nothing Then
+                        Using Vn As RegistryKey = Sw.CreateSubKey(m_RegKeyVendor)
+                            If Not Vn Is Nothing Then
+                                Using Pr As RegistryKey = Vn.CreateSubKey(m_RegKeyProduct)
+                                    If Not Pr Is Nothing Then
+                                        Pr.SetValue(regKey, regValue)
+                                        Rtn = True
+                                    End If
+                                End Using
+                            End If
+                        End Using
                     End If
-                End If
+                End Using
             Catch E As Exception
                 Throw E
             End Try
@@ -409,12 +416,14 @@ Namespace Resource
                         Logging.Logger.LogWarning(Msg)
                     End If
                 Next
+                Return True
 
             Catch ex As Exception
                 Msg = "Error occurred when loading statements: " & ex.ToString
                 Logging.Logger.LogError(Msg)
                 Logging.Logger.LogErrorEvent(Msg)
             End Try
+            Return False
         End Function
 
         ''' <summary>
@@ -457,12 +466,16 @@ Namespace Resource
         Public Shared Function GetStatement(ByVal stmtId As String, _
                                             Optional ByVal dbms As Data.DBVendor = Data.DBVendor.DefaultDbmsVendor) As String
 
+            Dim DbmsKey As String = dbms.ToString.ToUpper
+
             ' Returns Nothing and logs when Init found no statements.
             If m_StmtLib Is Nothing Then
                 Logging.Logger.LogError(String.Format("Statement {0} not found as statement catalog hasn't been loaded.", stmtId))
                 Return Nothing
-            ElseIf m_StmtLib.Contains(stmtId) Then
-                Return m_StmtLib.Item(stmtId)
+            ElseIf StatementExists(stmtId.ToUpper, DbmsKey) Then
+                Return DirectCast(m_StmtLib.Item(DbmsKey), Hashtable).Item(stmtId.ToUpper)
+            ElseIf StatementExists(stmtId.ToUpper, "DEFAULT") Then
+                Return DirectCast(m_StmtLib.Item("DEFAULT"), Hashtable).Item(stmtId.ToUpper)
             Else
                 Logging.Logger.LogError(String.Format("Statement {0} not found in statement catalog.", stmtId))
                 Return Nothing
