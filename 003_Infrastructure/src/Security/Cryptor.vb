@@ -71,7 +71,7 @@ Public Class Cryptor
 		Try
 			strNumber = strNumber.Trim()
 			strReplacedString = ""
-			For intCounter = 0 To strNumber.Length
+			For intCounter = 0 To strNumber.Length - 1
 				strReplacedString = strReplacedString & MapNumber(strNumber.Chars(intCounter))
 			Next intCounter
 		Catch ex As Exception
@@ -117,7 +117,7 @@ Public Class Cryptor
 		Try
 			strInput = strInput.Trim()
 			strReturnNumber = ""
-			For intCounter = 0 To strInput.Length
+			For intCounter = 0 To strInput.Length - 1
 				strReturnNumber = strReturnNumber + MapString(strInput.Chars(intCounter))
 			Next intCounter
 		Catch ex As Exception
@@ -172,7 +172,7 @@ Friend Class CRC32
 #Region "Overriden methods"
 	Protected Overrides Sub HashCore(ByVal array() As Byte, ByVal ibStart As Integer, ByVal cbSize As Integer)
 		Dim lookupIndex As Integer
-		For i As Integer = ibStart To cbSize - 1
+		For i As Integer = ibStart To ibStart + cbSize - 1
 			lookupIndex = (result And &HFF) Xor array(i)
 			result = ((result And &HFFFFFF00) \ &H100) And &HFFFFFF 'shift out the low 8 bits of the result that were used
 			result = result Xor crcLookup(lookupIndex) 'And XOR with value from table
