@@ -57,9 +57,8 @@ Public Class UniqueChecker
 
         If m_List.Count > 1 Then
             While (Not blnFound And intRecord < intCount)
-                objRecord = m_List(0)
-                intIndex = m_List.IndexOf(objRecord, 1)
-                m_List.RemoveAt(0)
+                objRecord = m_List(intRecord)
+                intIndex = m_List.IndexOf(objRecord, intRecord + 1)
 
                 If intIndex <> -1 Then
                     blnFound = True
