@@ -182,15 +182,15 @@ Public Class DOMMenuAdapter
     If blankItem Then
       str.Append(oItem.ItemSeq)
       str.Append(", new domMenu_Hash('contents','")
-      str.Append(oItem.Label) : str.Append("'")
+      str.Append(JsString(oItem.Label)) : str.Append("'")
 
     ElseIf oItem.ItemID <> 0 Then
       str.Append(oItem.ItemSeq)
       str.Append(", new domMenu_Hash(")
-      str.Append("'contents', '") : str.Append(oItem.Label) : str.Append("',")
+      str.Append("'contents', '") : str.Append(JsString(oItem.Label)) : str.Append("',")
       ' AppRoot and URL are joined with no separator, so one of them must supply the slash.
-      str.Append("'uri', '") : str.Append(m_AppRoot) : str.Append(oItem.URL) : str.Append("',")
-      str.Append("'statusText', '") : str.Append(oItem.Label) : str.Append("'")
+      str.Append("'uri', '") : str.Append(JsString(m_AppRoot)) : str.Append(JsString(oItem.URL)) : str.Append("',")
+      str.Append("'statusText', '") : str.Append(JsString(oItem.Label)) : str.Append("'")
 
     Else
       str.Append("domMenu_data.setItem('")
@@ -200,6 +200,11 @@ Public Class DOMMenuAdapter
     End If
 
     Return str.ToString
+  End Function
+
+  Private Shared Function JsString(ByVal s As String) As String
+    If s Is Nothing Then Return String.Empty
+    Return s.Replace("\", "\\").Replace("'", "\'")
   End Function
 
 End Class
