@@ -21,7 +21,9 @@ Public Class MenuManager
 
     ' A Nothing result is not cached, so that function ID goes back to the DAO on every call.
     If Not paths Is Nothing Then
-      m_MenuPaths.Add(funcId, paths)
+      SyncLock m_MenuPaths.SyncRoot
+        m_MenuPaths(funcId) = paths
+      End SyncLock
     End If
   End Sub
 
