@@ -55,9 +55,10 @@ Public Class SortHelper
   Public Sub SetSortColumn(ByVal column As Integer, ByVal fieldName As String, ByVal sortOrderType As SortOrderTypeEnum)
     Dim sp As SortProp
 
-    ' A column is accepted only when its index is at least the number of columns already set. With
-    ' 0 and 1 set, 2 is accepted and 0 throws, so columns must be added in rising order.
-    If column > (m_columns.Count - 1) Then
+    ' A column is accepted when it is already set or its index is at least the number of columns
+    ' already set. With 0 and 1 set, 0 is replaced and 2 is accepted, so new columns must be added
+    ' in rising order.
+    If column > (m_columns.Count - 1) OrElse m_columns.ContainsKey(column) Then
       sp = New SortProp(fieldName, sortOrderType)
 
       If m_columns.ContainsKey(column) Then
