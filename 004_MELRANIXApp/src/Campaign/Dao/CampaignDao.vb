@@ -193,7 +193,7 @@ Public Class CampaignDao
             canCreate = False
         End If
 
-        Return Not (canCreate)
+        Return canCreate
     End Function
 
     Public Function MailListTableExist(ByVal strTableName As String) As Boolean
