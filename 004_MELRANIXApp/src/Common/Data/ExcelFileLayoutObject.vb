@@ -35,6 +35,7 @@ Namespace Common.Data
                 Else
                     excelWb.SaveAs(path)
                 End If
+                Return True
             Catch ex As Exception
                 If (exceptionThrown) Then
                     Throw ex
@@ -71,6 +72,7 @@ Namespace Common.Data
                     End If
                 Next
             Next
+            Return True
         End Function
 
         Public Function Read(ByVal path As String, ByVal tbl As TableObject, ByVal exceptionThrown As Boolean) As Boolean
@@ -107,6 +109,7 @@ Namespace Common.Data
                     strSQL = strSQL & " )"
                     adoConn.InsertWorkSheet(strSQL)
                 Next
+                Return True
 
             Catch ex As Exception
                 Throw ex
@@ -126,7 +129,7 @@ Namespace Common.Data
                 Dim cols As ArrayList = ReadToADO(tbl.ActiveRecord(0))
 
                 If adoConn.CreateWorkSheet(campaignName, cols) Then
-                    Me.Write(tbl, adoConn, campaignName)
+                    Return Me.Write(tbl, adoConn, campaignName)
                 End If
             Catch ex As Exception
                 Throw ex
@@ -181,7 +184,7 @@ Namespace Common.Data
                 excelApp = New Excel.Application
                 excelWb = excelApp.Workbooks.Open(path)
                 workSheet = CType(excelWb.Sheets.Item(1), Excel.Worksheet)
-                Read(workSheet.UsedRange, tbl, exceptionThrown, limitOfRecord)
+                Return Read(workSheet.UsedRange, tbl, exceptionThrown, limitOfRecord)
             Catch ex As Exception
                 If (exceptionThrown) Then
                     Throw ex
@@ -230,6 +233,7 @@ Namespace Common.Data
                     Next
                     count += 1
                 Next
+                Return True
             Catch ex As Exception
                 If (exceptionThrown) Then
                     Throw ex
@@ -267,6 +271,7 @@ Namespace Common.Data
                     Next
                     count += 1
                 Next
+                Return True
             Catch ex As Exception
                 If (exceptionThrown) Then
                     Throw ex
