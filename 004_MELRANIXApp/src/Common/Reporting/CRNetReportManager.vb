@@ -13,6 +13,7 @@ Namespace Common.Reporting
 
         Public Overrides Sub OpenReport(ByVal reportName As String)
             ' A new document is created on each call, replacing the one held before.
+            If Not crReportDocument Is Nothing Then crReportDocument.Close()
             crReportDocument = New ReportDocument
             crReportDocument.Load(reportName)
         End Sub
@@ -95,7 +96,7 @@ Namespace Common.Reporting
 
                     ' A Nothing or empty schema leaves the location as is. Otherwise "dbo" and
                     ' "Orders" give "dbo.Orders".
-                    If Not schema Is Nothing Then
+                    If Not schema Is Nothing AndAlso String.Compare(crTable.Location, "Command", True) <> 0 Then
                         If Not schema.Equals("") Then
                             crTable.Location = schema + "." + crTable.Location
                         End If
