@@ -220,6 +220,7 @@ Namespace Email.Handler
             Dim aElement As IHTMLElement
             For Each aElement In imgElementCollection
                 Dim imgSrcString As String = aElement.getAttribute(attType, 0)
+                Dim isFileUri As Boolean = False
 
                 If imgSrcString IsNot Nothing AndAlso imgSrcString.Length <> 0 Then
                     Try
@@ -230,13 +231,14 @@ Namespace Email.Handler
                         Select Case imgUri.Scheme
                             Case Uri.UriSchemeFile
                                 imgSrcString = imgUri.LocalPath
+                                isFileUri = True
                         End Select
                     Catch e As Exception
                         ' Nothing necessary 
                     End Try
 
-                    ' For example, C:\My%20Pics\a.jpg becomes C:\My Pics\a.jpg.
-                    imgSrcString = HttpUtility.UrlDecode(imgSrcString)
+                    ' LocalPath is already unescaped, so only other strings are unescaped here.
+                    If Not isFileUri Then imgSrcString = Uri.UnescapeDataString(imgSrcString)
                     ' This is set for every element with a non-empty attribute, before merge
                     ' substitution and whether or not the file exists. Only the body pass passes
                     ' in the caller's variable, so if there are several body elements the last one
@@ -249,7 +251,7 @@ Namespace Email.Handler
                         ' The content ID num must match the cid: value written to the attribute
                         ' below.
                         Dim imageAttachment As New DotNetOpenMail.FileAttachment(fi, num.ToString)
-                        imageAttachment.ContentType = "image/jpeg"
+                        imageAttachment.ContentType = MimeMapping.GetMimeMapping(fi.Name)
                         message.AddRelatedAttachment(imageAttachment)
                         aElement.setAttribute(attType, "cid:" & num, 1)
                         num += 1
