@@ -257,7 +257,7 @@ Namespace MailServerConfig.Handler
 			Try
 				If Me.GetSMTPServerConfig(serverType, config) = True Then
 					bccRate = Formatter.ParseIntObj(config.FLD_SETTING_15)
-					If bccRate = 0 AndAlso bccRate < 100 Then
+					If bccRate <= 0 OrElse bccRate > 100 Then
 						Return False
 					Else
 						Return True
