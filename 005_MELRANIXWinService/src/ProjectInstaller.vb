@@ -66,6 +66,7 @@ Imports System.Configuration.Install
 	End Sub
 
 	Public Overrides Sub Commit(ByVal savedState As System.Collections.IDictionary)
+		MyBase.Commit(savedState)
 
 	End Sub
 
@@ -155,6 +156,10 @@ Imports System.Configuration.Install
 
 			ExceptionLogger.WinServiceLogError("ProjectInstaller.vb", ex)
 
+		Finally
+
+			If (Not IsNothing(objController)) Then objController.Dispose()
+
 		End Try
 
 	End Sub
@@ -202,6 +207,10 @@ Imports System.Configuration.Install
 
 			ExceptionLogger.WinServiceLogError("ProjectInstaller.vb", ex)
 
+		Finally
+
+			If (Not IsNothing(objController)) Then objController.Dispose()
+
 		End Try
 
 	End Sub
@@ -228,7 +237,7 @@ Imports System.Configuration.Install
 	Protected Overrides Sub OnBeforeRollback(ByVal savedState As System.Collections.IDictionary)
 		MyBase.OnBeforeRollback(savedState)
 
-		Me.ValidateService()
+		Me.StopService()
 
 	End Sub
 
