@@ -94,8 +94,8 @@ Namespace Base
             ' Numbering must restart at 0 on every load before any subclass assigns indexes.
             ResetTabIndex()
             SetBeginTabIndex()
-            SetEndTabIndex()
             InitTabIndexes()
+            SetEndTabIndex()
         End Sub
 
         ' Sub classes overide this
