@@ -73,6 +73,7 @@ Public Class BounceTypeMessageForm
         Catch ex As System.Exception
 
             Common.Message.MessageHelper.ShowExceptionWithLog(ex, Me.Name, ex.Message)
+            Return CType(dgBounceType.DataSource, DataTable)
 
         Finally
             bounceMsgListHandler.Remove()
