@@ -24,6 +24,7 @@ Public Class SMTPClient
             Try
                 m_Remote = New System.Net.IPEndPoint(Dns.Resolve(Value).AddressList(0), m_Port)
             Catch ex As Exception
+                Throw New Exception("Invalid server address" & vbCrLf & ex.Message)
             End Try
 
         End Set
@@ -105,6 +106,7 @@ Public Class SMTPClient
             Throw New Exception("Invalid server address" & vbCrLf & ex.Message)
         End Try
 
+        m_Port = RemoteServerPort
         m_User = UserName
         m_Pass = Password
     End Sub
@@ -244,13 +246,29 @@ Public Class SMTPClient
             bufferSend = System.Text.Encoding.ASCII.GetBytes(Command & vbCrLf)
             sockSMTP.Send(bufferSend)
             If m_WaitBeforeReceive Then Threading.Thread.Sleep(1000)
-            Array.Clear(bufferReceive, 0, BufferLength)
-            sockSMTP.Receive(bufferReceive)
 
-            Return bufferReceive
+            Return ReadReply()
         Catch ex As Exception
             Throw New Exception("Error In Sending Command To Server:" & vbCrLf & ex.Message)
         End Try
+    End Function
+
+    Private Function ReadReply() As Byte()
+        Dim received As New System.IO.MemoryStream
+        Do
+            Array.Clear(bufferReceive, 0, BufferLength)
+            Dim count As Integer = sockSMTP.Receive(bufferReceive)
+            If count <= 0 Then Exit Do
+            received.Write(bufferReceive, 0, count)
+            Dim text As String = System.Text.Encoding.ASCII.GetString(received.ToArray())
+            If text.EndsWith(vbCrLf) Then
+                Dim lines() As String = text.Substring(0, text.Length - 2).Split(New String() {vbCrLf}, StringSplitOptions.None)
+                Dim last As String = lines(lines.Length - 1)
+                If last.Length < 4 OrElse last.Chars(3) <> "-"c Then Exit Do
+            End If
+        Loop
+        If received.Length = 0 Then Return bufferReceive
+        Return received.ToArray()
     End Function
 
     Private Function CorrectedResponse(ByVal ReceivedBytes() As Byte, Optional ByRef Message As String = "") As Boolean
@@ -269,9 +287,11 @@ Public Class SMTPClient
     Public Function Connect() As Boolean
         Try
             If sockSMTP.Connected Then Return True
+            sockSMTP.Close()
+            sockSMTP = New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
             sockSMTP.Connect(m_Remote)
             If sockSMTP.Connected Then
-                sockSMTP.Receive(bufferReceive)
+                ReadReply()
                 SendCommand("HELO " & RemoteServerAddress)
                 Return True
             Else
