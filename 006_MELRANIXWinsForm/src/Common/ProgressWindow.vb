@@ -190,8 +190,7 @@ Namespace Common
         Private Sub CmdResume_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdResume.Click
             Try
                 m_isParse = False
-                Me.CmdParse.Visible = True
-                Me.CmdResume.Visible = True
+                DisableButton()
                 If Not m_optout Then
                     m_objfrm.PopConnectionTimer.Start()
                     m_objfrm.SendEmail()
