@@ -80,16 +80,17 @@ Public Class SelectPrinterForm
     Private Sub SelectLastPrinter()
         Try
             Dim lastPrinter As String = Nothing
-            Dim key As RegistryKey = Registry.CurrentUser
-            key = key.OpenSubKey("SOFTWARE")
+            Using softwareKey As RegistryKey = Registry.CurrentUser.OpenSubKey("SOFTWARE")
 
-            If key IsNot Nothing Then
-                key = key.OpenSubKey("Northwind Form")
-                If key IsNot Nothing Then
-                    lastPrinter = CStr(key.GetValue("Last Printer Name"))
+                If softwareKey IsNot Nothing Then
+                    Using key As RegistryKey = softwareKey.OpenSubKey("Northwind Form")
+                        If key IsNot Nothing Then
+                            lastPrinter = CStr(key.GetValue("Last Printer Name"))
+                        End If
+                    End Using
+
                 End If
-
-            End If
+            End Using
 
             If lastPrinter IsNot Nothing Then
                 For available As Integer = 0 To LstPrinters.Items.Count - 1
@@ -110,17 +111,17 @@ Public Class SelectPrinterForm
     ''' </summary>
     Private Sub SaveLastPrinter(ByVal printerName As String)
         Try
-            Dim key As RegistryKey
-            key = Registry.CurrentUser
-            key = key.CreateSubKey("SOFTWARE")
+            Using softwareKey As RegistryKey = Registry.CurrentUser.CreateSubKey("SOFTWARE")
 
-            If key IsNot Nothing Then
-                key = key.CreateSubKey("Northwind Form")
-                If key IsNot Nothing Then
-                    key.SetValue("Last Printer Name", printerName)
+                If softwareKey IsNot Nothing Then
+                    Using key As RegistryKey = softwareKey.CreateSubKey("Northwind Form")
+                        If key IsNot Nothing Then
+                            key.SetValue("Last Printer Name", printerName)
+                        End If
+                    End Using
+
                 End If
-
-            End If
+            End Using
         Catch ex As Exception
             Message.MessageHelper.ShowExceptionWithLog(ex, Me.Name, ex.Message)
         End Try
