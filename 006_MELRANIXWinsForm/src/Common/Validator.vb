@@ -113,7 +113,7 @@ Public Class Validator
     Public Shared Function ChkNumber(ByVal RangeValue As Object, ByVal totalDigits As Integer, ByVal decimalPlaces As Integer, ByVal FieldName As String, ByVal messageList As MELRANIX.WinsForm.Common.Message.MessageList) As Boolean
         Try
 
-            Dim tmpVal As String = Formatter.ParseDoubleObj(RangeValue).ToString
+            Dim tmpVal As String = Convert.ToString(Formatter.ParseDoubleObj(RangeValue), System.Globalization.CultureInfo.InvariantCulture)
 
             Dim i As Integer = tmpVal.LastIndexOf(".")
             Dim wholeNum As String
@@ -152,7 +152,7 @@ Public Class Validator
     Public Shared Function ChkDdlEmpty(ByVal CbxBox As ComboBox, ByVal FieldName As String, ByVal messageList As MELRANIX.WinsForm.Common.Message.MessageList) As Boolean
 
 
-        If CbxBox.SelectedIndex <> -1 AndAlso Not Trim(CbxBox.Items(CbxBox.SelectedIndex) = "") Then
+        If CbxBox.SelectedIndex <> -1 AndAlso Not Trim(CbxBox.Items(CbxBox.SelectedIndex)) = "" Then
             Return True
         Else
             messageList.AddMessage(String.Format(Message.MessageHelper.GetMessageText(MessageId.MSG0002), FieldName), CbxBox)
@@ -204,7 +204,7 @@ Public Class Validator
                 flag = 1
             Else
                 username = str.Substring(0, inda)
-                domain = str.Substring(indp + 1, str.Length - indp - 1)
+                domain = str.Substring(inda + 1, str.Length - inda - 1)
                 If flag = 0 And (HasNoSpecialChar(username) = False Or HasNoSpecialChar(domain) = False) Then
                     flag = 1
                 End If
