@@ -212,10 +212,16 @@ Public Class WebEmail
         End If
 
         objMessage.To = GetTo()
+        objMessage.Cc = GetCC()
 
         objMessage.Subject = GetSubject()
         objMessage.Body = GetBody()
-        objMessage.Bcc = GetBccList()
+        Dim strBcc As String = GetBcc()
+        If GetBccList() <> "" Then
+            If strBcc <> "" Then strBcc &= "; "
+            strBcc &= GetBccList()
+        End If
+        objMessage.Bcc = strBcc
 
         ' CDO configuration fields are added on every send from the current values. The server
         ' field is added even when no server was set.
