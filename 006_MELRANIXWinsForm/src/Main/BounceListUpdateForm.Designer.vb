@@ -88,7 +88,7 @@ Partial Class BounceListUpdateForm
         Me.dgBounceList.SelectionForeColor = System.Drawing.Color.PaleGreen
         Me.dgBounceList.Size = New System.Drawing.Size(776, 270)
         Me.dgBounceList.TabIndex = 5
-        Me.dgBounceList.TableStyles.AddRange(New System.Windows.Forms.DataGridTableStyle() {Me.NDataGridTableStyle1})
+        Me.dgBounceList.TableStyles.AddRange(New System.Windows.Forms.DataGridTableStyle() {New Dalsadex.WinForms.NDataGridTableStyle})
         '
         'NDataGridTableStyle1
         '
