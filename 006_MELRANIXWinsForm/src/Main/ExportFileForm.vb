@@ -217,8 +217,8 @@ Public Class ExportFileForm
     End Sub
     Public Sub ConfirmExportFile()
 
-        ' An empty mailing list shows a message and writes nothing. By now an existing file has
-        ' already been deleted if the user confirmed the overwrite.
+        ' An empty mailing list shows a message and writes nothing. An existing file is left as
+        ' it is.
         If m_objForm.dtEmail.Rows.Count <= 0 Then
             MessageHelper.ShowMsg(ScreenMessageType.InfoMessage, MessageHelper.GetMessageText(46))
             Return
@@ -338,7 +338,7 @@ Public Class ExportFileForm
         End If
 
         'delete the file if exists
-        If Not DeleteExistedFile() Then
+        If Not (m_isWhichTmpl = "" AndAlso m_objForm.dtEmail.Rows.Count <= 0) AndAlso Not DeleteExistedFile() Then
             Exit Sub
         End If
         ' The separator is taken from the radio buttons only after validation has passed. CSV and
