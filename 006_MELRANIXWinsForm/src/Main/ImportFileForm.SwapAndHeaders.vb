@@ -149,6 +149,7 @@ Namespace Main
                 End If
             Next
 
+            Return roTO
         End Function
 #End Region
 
