@@ -424,7 +424,7 @@ Partial Public Class ImportFileForm
             eTO = ValidateEmail(eTO, eRo)
             ' A count of one or less is treated as nothing to import, and the user is told so
             ' before anything is saved.
-            If eTO Is Nothing Or eTO.ActiveRecordCount <= 1 Then
+            If eTO Is Nothing OrElse eTO.ActiveRecordCount <= 1 Then
                 MessageHelper.ShowMsg(ScreenMessageType.Information, MessageHelper.GetMessageText(44))
                 Me.Cursor = Cursors.Default
                 Exit Sub
