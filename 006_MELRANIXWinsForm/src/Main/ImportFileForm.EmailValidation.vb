@@ -34,9 +34,7 @@ Namespace Main
 
                 optRO = optTO.ActiveRecord(i)
 
-                If optRO.FLD_EMAIL Is Nothing Then
-                    optRO.FLD_EMAIL = Formatter.ReplaceNullString(optRO.FLD_EMAIL).Trim
-                End If
+                optRO.FLD_EMAIL = Formatter.ReplaceNullString(optRO.FLD_EMAIL).Trim
 
                 ' Or does not short-circuit, so all three validators always run and each failing
                 ' check can add its own message to objMsgList.
