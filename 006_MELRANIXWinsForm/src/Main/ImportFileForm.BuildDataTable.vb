@@ -155,14 +155,14 @@ Namespace Main
                         ' A row reused for replacement already belongs to the table, and adding it
                         ' again would throw. Its success was already counted where the duplicate
                         ' was found.
-                        If Not RadAppendReplace.Checked Then
+                        If Not RadAppendReplace.Checked OrElse arrDuplicatePosition.Count = 0 Then
                             m_objForm.dtEmail.Rows.Add(row)
                             m_successCount += 1
                         End If
                     End If
-                    If Not m_isOptOut Then
-                        Call ProgressBarStatus(m_totalRecordCount)
-                    End If
+                End If
+                If Not m_isOptOut Then
+                    Call ProgressBarStatus(m_totalRecordCount)
                 End If
             Next
 
