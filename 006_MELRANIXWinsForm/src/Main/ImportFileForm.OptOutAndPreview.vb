@@ -60,8 +60,6 @@ Partial Public Class ImportFileForm
 
             optHandler.SaveDetail(optAddTO)
 
-        Catch ex As Exception
-            MELRANIX.WinsForm.Common.Message.MessageHelper.ShowExceptionWithLog(ex, Me.Name, ex.Message)
         Finally
             ' The handler is released whether or not the save succeeded.
             optHandler.Remove()
