@@ -227,7 +227,7 @@ Namespace Main
                     ' Missing files are reported only when the name neither starts with "[@" nor
                     ' has "]" at 1-based position Length-6. A name that matches either pattern is
                     ' never reported as missing.
-                    If Not (Mid(Me.LVAttachment.Items.Item(v_index).Text, 1, 2) = "[@") And Not (Mid(Me.LVAttachment.Items.Item(v_index).Text, Me.LVAttachment.Items.Item(v_index).Text.Length - 6, 1) = "]") Then
+                    If Not (Mid(Me.LVAttachment.Items.Item(v_index).Text, 1, 2) = "[@") And Not (Me.LVAttachment.Items.Item(v_index).Text.Length > 6 AndAlso Mid(Me.LVAttachment.Items.Item(v_index).Text, Me.LVAttachment.Items.Item(v_index).Text.Length - 6, 1) = "]") Then
                         msgList.AddMessage("-" + Me.LVAttachment.Items.Item(v_index).Text)
                     End If
                 End If
