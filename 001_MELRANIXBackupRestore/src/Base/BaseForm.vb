@@ -104,10 +104,10 @@ Namespace Base
             ' Set the tab index
             ResetTabIndex()
             ' Numbering starts at 0 and follows call order. For example, two controls set in
-            ' SetBeginTabIndex get 0 and 1, and the first control set in SetEndTabIndex gets 2.
+            ' SetBeginTabIndex get 0 and 1, and the first control set in InitTabIndexes gets 2.
             SetBeginTabIndex()
-            SetEndTabIndex()
             InitTabIndexes()
+            SetEndTabIndex()
         End Sub
 
         ''' <summary>
