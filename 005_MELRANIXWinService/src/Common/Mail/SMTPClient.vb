@@ -41,11 +41,10 @@ Namespace Common.Mail
 			End Get
 			Set(ByVal Value As String)
 				Try
-					' A name that fails to resolve leaves the previous endpoint unchanged without
-					' an error. The endpoint takes the current port.
+					' The endpoint takes the current port.
 					m_Remote = New IPEndPoint(Dns.Resolve(Value).AddressList(0), m_Port)
 				Catch exIP As Exception
-
+					Throw New Exception("Invalid server address" & vbCrLf & exIP.Message)
 				End Try
 			End Set
 		End Property
@@ -116,6 +115,7 @@ Namespace Common.Mail
 			Catch exIP As Exception
 				Throw New Exception("Invalid server address" & vbCrLf & exIP.Message)
 			End Try
+			m_Port = RemoteServerPort
 			m_User = UserName
 			m_Pass = Password
 		End Sub
@@ -226,8 +226,7 @@ Namespace Common.Mail
 
 		Private bufferSend() As Byte
 		''' <summary>
-		''' Returns the shared receive buffer itself, so the next command overwrites what an earlier
-		''' caller got back.
+		''' Returns the whole reply, all its lines, as read by ReadReply.
 		''' </summary>
 		Private Function SendCommand(ByVal Command As String) As Byte()
 			Try
@@ -240,14 +239,33 @@ Namespace Common.Mail
 					' Adds one second to every command while IncreaseNetworkCompatible is set.
 					Thread.Sleep(1000)
 				End If
-				Array.Clear(bufferReceive, 0, BufferLength)
 				'Get response
-				sockSMTP.Receive(bufferReceive)
-				'Return byte array
-				Return bufferReceive
+				Return ReadReply()
 			Catch ex As Exception
 				Throw New Exception("Error In Sending Command To Server:" & vbCrLf & ex.Message)
 			End Try
+		End Function
+
+		''' <summary>
+		''' Reads until the last line of the reply has no "-" after its code, so a multi-line or
+		''' fragmented reply is taken whole.
+		''' </summary>
+		Private Function ReadReply() As Byte()
+			Dim received As New MemoryStream
+			Do
+				Array.Clear(bufferReceive, 0, BufferLength)
+				Dim count As Integer = sockSMTP.Receive(bufferReceive)
+				If count <= 0 Then Exit Do
+				received.Write(bufferReceive, 0, count)
+				Dim text As String = Encoding.ASCII.GetString(received.ToArray())
+				If text.EndsWith(vbCrLf) Then
+					Dim lines() As String = text.Substring(0, text.Length - 2).Split(New String() {vbCrLf}, StringSplitOptions.None)
+					Dim last As String = lines(lines.Length - 1)
+					If last.Length < 4 OrElse last.Chars(3) <> "-"c Then Exit Do
+				End If
+			Loop
+			If received.Length = 0 Then Return bufferReceive
+			Return received.ToArray()
 		End Function
 
 
@@ -273,18 +291,20 @@ Namespace Common.Mail
 				If sockSMTP.Connected = True Then
 					Return True
 				End If
+				sockSMTP.Close()
+				sockSMTP = New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
 				sockSMTP.Connect(m_Remote)
 				If sockSMTP.Connected = True Then
 					' Reads the server greeting before HELO so that HELO's reply is not taken for
 					' it.
-					sockSMTP.Receive(bufferReceive)
+					ReadReply()
 					SendCommand("HELO " & RemoteServerAddress)
 					Return True
 				Else
 					Return False
 				End If
 			Catch ex As Exception
-				' The socket is closed after any failure, so this instance cannot connect again.
+				' The socket is closed after any failure; the next Connect opens a new one.
 				sockSMTP.Close()
 				Throw New Exception("Failed to Connect Host:" & vbCrLf & ex.Message)
 			End Try
