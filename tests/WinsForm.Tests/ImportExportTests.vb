@@ -137,6 +137,21 @@ Public Class ImportExportTests
             Dim log As String = String.Concat(Directory.GetFiles(Path.Combine(TestHost.Root, "Log"), "ImportError*.csv").Select(Function(f) File.ReadAllText(f)))
             Assert.Contains("'ANN@example.com', Duplicate Email Address", log)
             Assert.Contains("'eve@', Invalid Email Format", log)
+
+            ' A CSV appended, duplicates replaced: the known address takes the file's values, the
+            ' new one is added, and one with a "!" in its host name is rejected.
+            File.WriteAllText(csv, "Email,Name,Company" & vbCrLf & "cy@example.com,Cyrus,Cogs" & vbCrLf & "fay@example.com,Fay,Fern" & vbCrLf & "gus@bad!host.com,Gus,Gems" & vbCrLf)
+            import = OpenFrom(main, "MenuImportMail")
+            Part(Of RadioButton)(import, "RadCSV").PerformClick()
+            Part(Of TextBox)(import, "TxtFilePath").Text = csv
+            Part(Of RadioButton)(import, "RadAppend").PerformClick()
+            Part(Of RadioButton)(import, "RadAppendReplace").PerformClick()
+            Assert.Equal("", Press(import, "CmdPreview"))
+            MapColumns(import, "Email", "Name")
+            Assert.Equal(Counts(2, 1, 0), Press(import, "CmdImportFileOK").Trim())
+            WaitFor(Function() main.Enabled)
+            Assert.Equal("ann@example.com,cy@example.com,dee@example.com,fay@example.com", Emails(main))
+            Assert.Equal("Cyrus", main.dtEmail.Rows(1)(CampaignDtlImportRO.FN_USER_NAME))
         Finally
             MainProgramTests.ExitProgram(main)
         End Try
@@ -160,7 +175,7 @@ Public Class ImportExportTests
     Public Sub OptOutImportUnsubscribesTheAddressInEveryCampaign()
         Dim first As String = "O" & Guid.NewGuid().ToString("N").Substring(0, 8)
         Dim second As String = "O" & Guid.NewGuid().ToString("N").Substring(0, 8)
-        AddCampaign(first, "zed@example.com", "amy@example.com")
+        AddCampaign(first, "zed@example.com", "amy@example.com", "kim@example.com")
         AddCampaign(second, "zed@example.com")
         Dim csv As String = Path.Combine(TestHost.Root, "unsubscribe.csv")
         File.WriteAllText(csv, "Email" & vbCrLf & "zed@example.com" & vbCrLf & "no-at-sign" & vbCrLf & "ZED@example.com" & vbCrLf)
@@ -172,6 +187,14 @@ Public Class ImportExportTests
             Part(Of TextBox)(import, "TxtFilePath").Text = csv
             Assert.Equal(Counts(1, 1, 1), Press(import, "CmdOptOut").Trim())
             WaitFor(Function() main.Enabled)
+            ' A text file whose address has a trailing space: it is stored and matched without it.
+            Dim txt As String = Path.Combine(TestHost.Root, "unsubscribe.txt")
+            File.WriteAllText(txt, "Email" & vbCrLf & "kim@example.com " & vbCrLf)
+            import = OpenFrom(main, "MenuImportOptOut")
+            Part(Of RadioButton)(import, "RadTAB").PerformClick()
+            Part(Of TextBox)(import, "TxtFilePath").Text = txt
+            Assert.Equal(Counts(1, 0, 0), Press(import, "CmdOptOut").Trim())
+            WaitFor(Function() main.Enabled)
             Dim handler As New OptOutHandler(MainProgramTests.NewSession())
             Try
                 Assert.True(handler.KeyExist(New OptOutRO With {.FLD_EMAIL = "zed@example.com"}))
@@ -182,18 +205,19 @@ Public Class ImportExportTests
             Assert.Equal("0", CampaignTests.SavedRecipient(first, "zed@example.com").FLD_SUBSCRIBE)
             Assert.Equal("0", CampaignTests.SavedRecipient(second, "zed@example.com").FLD_SUBSCRIBE)
             Assert.Equal("1", CampaignTests.SavedRecipient(first, "amy@example.com").FLD_SUBSCRIBE)
+            Assert.Equal("0", CampaignTests.SavedRecipient(first, "kim@example.com").FLD_SUBSCRIBE)
         Finally
             MainProgramTests.ExitProgram(main)
         End Try
     End Sub
 
     ''' <summary>Opens the export window from the menu, chooses the format and the file and presses Export.</summary>
-    Private Shared Function Export(ByVal main As MainForm, ByVal menu As String, ByVal format As String, ByVal file As String, Optional ByVal delimiter As String = "") As String
+    Private Shared Function Export(ByVal main As MainForm, ByVal menu As String, ByVal format As String, ByVal file As String, Optional ByVal delimiter As String = "", Optional ByVal answer As DialogResult = DialogResult.OK) As String
         Dim window As Form = OpenFrom(main, menu)
         Part(Of RadioButton)(window, format).PerformClick()
         Part(Of TextBox)(window, "TxtDelimiter").Text = delimiter
         Part(Of TextBox)(window, "TxtFilePath").Text = file
-        Dim shown As String = Press(window, "CmdExportFileOK")
+        Dim shown As String = Answering(answer, Sub() Part(Of Button)(window, "CmdExportFileOK").PerformClick())
         WaitFor(Function() main.Enabled)
         Assert.True(window.IsDisposed, "export window left open")
         Return shown
@@ -216,6 +240,12 @@ Public Class ImportExportTests
         Directory.CreateDirectory(folder)
         Dim main As MainForm = OpenMainWindow()
         Try
+            ' An empty list writes nothing, and a file of that name is kept even though the
+            ' overwrite is confirmed.
+            File.WriteAllText(Path.Combine(folder, "kept.csv"), "kept")
+            Assert.Equal(MessageText.GetString("46", CultureInfo.GetCultureInfo("en-US")), Export(main, "MenuExportMail", "RadCSV", Path.Combine(folder, "kept.csv"), answer:=DialogResult.Yes).Trim())
+            Assert.Equal("kept", File.ReadAllText(Path.Combine(folder, "kept.csv")))
+
             For Each email As String In {"pat@example.com", "quin@example.com"}
                 Dim row As DataRow = main.dtEmail.NewRow()
                 row(CampaignDtlImportRO.FN_EMAIL) = email

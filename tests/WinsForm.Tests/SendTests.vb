@@ -166,6 +166,8 @@ Public Class SendTests
             Assert.False(Part(Of Timer)(main, "Timer1").Enabled)
             Assert.True(main.m_timerChecker)
             Part(Of Button)(main.m_progress, "CmdResume").PerformClick()
+            Assert.True(Part(Of Button)(main.m_progress, "CmdParse").Visible)
+            Assert.False(Part(Of Button)(main.m_progress, "CmdResume").Visible)
             Assert.True(Part(Of Timer)(main, "Timer1").Enabled)
             Assert.False(Part(Of Timer)(main, "PopConnectionTimer").Enabled)
             Part(Of Button)(main.m_progress, "CmdStop").PerformClick()
