@@ -380,7 +380,7 @@ Public Class LicenseInfoForm
 
     Public Sub SetControlMaxLength()
 
-        '2004/08/01 Defect #56 Change max text length as 255 across forms.
+        '2004/08/01 Change max text length as 255 across forms.
         TxtRegistrationName.MaxLength = 255
         ' MaxLength limits typing only; text set in code, as LoadDetail does, is not cut.
         TxtContactPhone.MaxLength = 255
@@ -392,7 +392,7 @@ Public Class LicenseInfoForm
         TxtLiveSN.MaxLength = 50
     End Sub
 
-    '2004/07/31 defect #33
+    '2004/07/31
     'Add new button to validation if it is live version
     'it will confirm the data is online validated in EPA login page.
     Private Sub CmdOnlineValidation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOnlineValidation.Click
