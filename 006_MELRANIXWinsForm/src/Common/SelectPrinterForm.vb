@@ -81,14 +81,12 @@ Public Class SelectPrinterForm
         Try
             Dim lastPrinter As String = Nothing
             Using softwareKey As RegistryKey = Registry.CurrentUser.OpenSubKey("SOFTWARE")
-
                 If softwareKey IsNot Nothing Then
                     Using key As RegistryKey = softwareKey.OpenSubKey("Northwind Form")
                         If key IsNot Nothing Then
                             lastPrinter = CStr(key.GetValue("Last Printer Name"))
                         End If
                     End Using
-
                 End If
             End Using
 
@@ -112,14 +110,12 @@ Public Class SelectPrinterForm
     Private Sub SaveLastPrinter(ByVal printerName As String)
         Try
             Using softwareKey As RegistryKey = Registry.CurrentUser.CreateSubKey("SOFTWARE")
-
                 If softwareKey IsNot Nothing Then
                     Using key As RegistryKey = softwareKey.CreateSubKey("Northwind Form")
                         If key IsNot Nothing Then
                             key.SetValue("Last Printer Name", printerName)
                         End If
                     End Using
-
                 End If
             End Using
         Catch ex As Exception
