@@ -64,9 +64,9 @@ Public Class MELRANIXEmailHandler
         End Try
     End Sub
 
-    Private Sub InitSMTPEmailHandler(ByVal _HostName As String, ByVal _PortNo As String, ByVal _UserName As String, ByVal _Password As String, ByVal _CharSet As EmailHandler.sendCharSet, ByVal _Encoding As EmailHandler.sendMessageEncoding)
+    Private Sub InitSMTPEmailHandler(ByVal hostName As String, ByVal portNo As String, ByVal userName As String, ByVal password As String, ByVal charSet As EmailHandler.sendCharSet, ByVal encoding As EmailHandler.sendMessageEncoding)
         _InitSuccess = True
-        emailHldr = New SMTPEmailHandler(_HostName, _PortNo, _UserName, _Password, _CharSet, _Encoding)
+        emailHldr = New SMTPEmailHandler(hostName, portNo, userName, password, charSet, encoding)
     End Sub
 
     Public Function SendEmail(ByVal htmlDocument As HTMLDocument) As Boolean
@@ -193,24 +193,24 @@ Public Class MELRANIXEmailHandler
     ''' </summary>
     Private Sub ReplaceOptOutMsgWithEmail(ByRef htmlDocument As HTMLDocument, ByVal campaignDtlSendToTO As CampaignDtlTO)
         Dim campaignDtlRO As CampaignDtlRO
-        Dim UserName As String
-        Dim OptOutEmailAddress As String
-        Dim CharSet, Encoding As String
-        Dim showImportanceHigh As Boolean = False
+        Dim optOutEmailAddress As String
+        Dim optOutLine As String
+        Dim linkDescription, footer As String
+        Dim needOptOut As Boolean = False
 
         Dim mailConfigHldr As New MailServerConfigHandler(New Infrastructure.Application.AppSession)
         Try
             campaignDtlRO = campaignDtlSendToTO.ActiveRecord(0)
-            If mailConfigHldr.GetOptOutEmailConfig(_MailService, OptOutEmailAddress, CharSet, Encoding, UserName, showImportanceHigh) = True Then
+            If mailConfigHldr.GetOptOutEmailConfig(_MailService, optOutLine, linkDescription, footer, optOutEmailAddress, needOptOut) = True Then
                 If Not htmlDocument.body.innerHTML Is Nothing Then
                     Dim unsubscribeFromMailingList As String = ""
-                    ' A "+" at the first position is not counted. The configured address only
-                    ' decides which marker text is searched for and is not written into the body.
-                    If OptOutEmailAddress.IndexOf("+") > 0 Then
+                    ' A "+" at the first position is not counted. The configured opt-out subject
+                    ' only decides which marker text is searched for and is not written into the body.
+                    If optOutLine.IndexOf("+") > 0 Then
                         ' Only way to keep the + symbols... :(
-                        OptOutEmailAddress = "***+Please+do+not+change+this+line+*** Unsubscribe From Mailing List"
+                        optOutLine = "***+Please+do+not+change+this+line+*** Unsubscribe From Mailing List"
                     Else
-                        OptOutEmailAddress = "*** Please do not change this line *** Unsubscribe From Mailing List"
+                        optOutLine = "*** Please do not change this line *** Unsubscribe From Mailing List"
                     End If
 
                     unsubscribeFromMailingList = "*** Please do not change this line *** Unsubscribe From Mailing List"
@@ -221,13 +221,13 @@ Public Class MELRANIXEmailHandler
                     Dim isGmail As Boolean = campaignDtlRO.FLD_EMAIL.IndexOf("@gmail.com") > 0
 
                     If isGmail Then
-                        unsubscribeFromMailingList = HttpUtility.UrlEncode(OptOutEmailAddress)
+                        unsubscribeFromMailingList = HttpUtility.UrlEncode(optOutLine)
                     End If
 
                     ' The marker becomes the replacement text followed by the recipient in
                     ' brackets, e.g. "...Unsubscribe From Mailing List[recipient address]". Only
                     ' the first active record is used.
-                    htmlDocument.body.innerHTML = htmlDocument.body.innerHTML.Replace(OptOutEmailAddress, unsubscribeFromMailingList + "[" + campaignDtlRO.FLD_EMAIL + "]")
+                    htmlDocument.body.innerHTML = htmlDocument.body.innerHTML.Replace(optOutLine, unsubscribeFromMailingList + "[" + campaignDtlRO.FLD_EMAIL + "]")
                 End If
             End If
         Catch ex As Exception
@@ -270,7 +270,7 @@ Public Class MELRANIXEmailHandler
         Dim strColumnName As String
         Dim i, j As Integer
 
-        strContent = CType(htmldocument, HTMLDocument).body.innerHTML
+        strContent = htmldocument.body.innerHTML
         strContent = Formatter.ReplaceNullString(strContent).Trim
         strSubject = Formatter.ReplaceNullString(strSubject).Trim
 
@@ -315,7 +315,7 @@ Public Class MELRANIXEmailHandler
                 End If
             Next j
         Next i
-        CType(htmldocument, HTMLDocument).body.innerHTML = strContent
+        htmldocument.body.innerHTML = strContent
     End Sub
     ''' <summary>
     ''' Returns the field name of the first non-blank caption equal to strColumnCaption ignoring
@@ -323,16 +323,14 @@ Public Class MELRANIXEmailHandler
     ''' </summary>
     Private Function SearchColumnNameByCaption(ByVal strColumnCaption As String, ByVal campaignDtlHeaderRO As CampaignDtlRO) As String
         Dim i As Integer
-        Dim dataFieldName As String = ""
         Dim hearder As String
         For i = 0 To campaignDtlHeaderRO.DataFieldNames.Length - 1
             hearder = Formatter.ReplaceNullString(campaignDtlHeaderRO.DataFieldValue(campaignDtlHeaderRO.DataFieldNames(i)))
             If String.Compare(hearder, "", True) <> 0 And String.Compare(hearder, strColumnCaption, True) = 0 Then
-                dataFieldName = campaignDtlHeaderRO.DataFieldNames(i)
-                Return dataFieldName
+                Return campaignDtlHeaderRO.DataFieldNames(i)
             End If
         Next i
-        Return dataFieldName
+        Return ""
     End Function
 
     ''' <summary>
