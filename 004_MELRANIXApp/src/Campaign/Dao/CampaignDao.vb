@@ -7,24 +7,11 @@ Public Class CampaignDao
 
 
     Public Function SearchByField(ByVal sKeyValues As MELRANIX.App.Campaign.Entity.CampaignRO) As DataTable
-        Dim orderBy As String
-
-        orderBy = Entity.CampaignRO.FN_CAMPAIGN_NAME
-        Return SearchByField(sKeyValues, orderBy)
+        Return SearchByField(sKeyValues, Entity.CampaignRO.FN_CAMPAIGN_NAME)
 
     End Function
     Public Function SearchExistByField(ByVal sKeyValues As MELRANIX.App.Campaign.Entity.CampaignRO) As Boolean
-        Dim orderBy As String
-        Dim dt As DataTable
-        Dim isExist As Boolean = False
-
-        orderBy = Entity.CampaignRO.FN_CAMPAIGN_NAME
-        dt = SearchByField(sKeyValues, orderBy)
-        If dt.Rows.Count > 0 Then
-            isExist = True
-        End If
-
-        Return isExist
+        Return SearchByField(sKeyValues, Entity.CampaignRO.FN_CAMPAIGN_NAME).Rows.Count > 0
 
     End Function
 
@@ -247,58 +234,58 @@ Public Class CampaignDao
     'Purpose: Create the email SQL string for updating Mail_List and    Deal_Email
     Public Function GetDeadEmailSQLString(ByVal bounceList As ArrayList)
         Dim arrBounceEmail() As String
-        Dim unbounceEmailSQL As String = ""
-        Dim nCount As Integer
-        Dim arrRemoveList As ArrayList
+        Dim emailCondition As String = ""
+        Dim batchSize As Integer
+        Dim batch As ArrayList
 
         If bounceList.Count > 0 Then
             Do While bounceList.Count > 0
                 If bounceList.Count > 100 Then
-                    arrRemoveList = bounceList.GetRange(0, 100)
-                    nCount = 100
+                    batch = bounceList.GetRange(0, 100)
+                    batchSize = 100
                 Else
-                    arrRemoveList = bounceList.GetRange(0, bounceList.Count)
-                    nCount = bounceList.Count
+                    batch = bounceList.GetRange(0, bounceList.Count)
+                    batchSize = bounceList.Count
                 End If
 
-                arrBounceEmail = CType(arrRemoveList.ToArray(Type.GetType("System.String")), String())
+                arrBounceEmail = CType(batch.ToArray(Type.GetType("System.String")), String())
 
                 For nIndex As Integer = 0 To arrBounceEmail.Length - 1
                     arrBounceEmail(nIndex) = Replace(arrBounceEmail(nIndex), "'", "''")
                 Next
 
-                If unbounceEmailSQL.Trim.Length > 0 Then
-                    unbounceEmailSQL = unbounceEmailSQL & " or "
+                If emailCondition.Trim.Length > 0 Then
+                    emailCondition = emailCondition & " or "
                 End If
 
-                unbounceEmailSQL = unbounceEmailSQL & " email in ('" & String.Join("' , '", arrBounceEmail) & "')"
+                emailCondition = emailCondition & " email in ('" & String.Join("' , '", arrBounceEmail) & "')"
 
-                arrRemoveList.RemoveRange(0, nCount)
+                batch.RemoveRange(0, batchSize)
             Loop
         End If
 
-        Return unbounceEmailSQL
+        Return emailCondition
 
     End Function
 
     Public Sub UpdateDeadMailStatus(ByVal mailListTableName As ArrayList, ByVal softBounce As ArrayList, ByVal hardBounce As ArrayList)
-        Dim unbounceEmailSQL As String = ""
-        Dim bounceEmailSQL As String
+        Dim softBounceSQL As String = ""
+        Dim hardBounceSQL As String
         Dim nCounter As Integer
 
-        bounceEmailSQL = ""
-        unbounceEmailSQL = GetDeadEmailSQLString(softBounce)
-        bounceEmailSQL = GetDeadEmailSQLString(hardBounce)
+        hardBounceSQL = ""
+        softBounceSQL = GetDeadEmailSQLString(softBounce)
+        hardBounceSQL = GetDeadEmailSQLString(hardBounce)
 
         Try
             For nCounter = 0 To mailListTableName.Count - 1
                 ' Do soft bounce only
-                If Formatter.ReplaceNullString(unbounceEmailSQL).Trim.Length > 0 Then
-                    m_dbConn.ExecuteNonQuery(GetDeadMailListUpdateSQL(mailListTableName(nCounter), "0", unbounceEmailSQL, False))
+                If Formatter.ReplaceNullString(softBounceSQL).Trim.Length > 0 Then
+                    m_dbConn.ExecuteNonQuery(GetDeadMailListUpdateSQL(mailListTableName(nCounter), InfConstant.STR_NOT_DEAD_EMAIL, softBounceSQL, False))
                 End If
 
-                If Formatter.ReplaceNullString(bounceEmailSQL).Trim.Length > 0 Then
-                    m_dbConn.ExecuteNonQuery(GetDeadMailListUpdateSQL(mailListTableName(nCounter), "1", bounceEmailSQL, True))
+                If Formatter.ReplaceNullString(hardBounceSQL).Trim.Length > 0 Then
+                    m_dbConn.ExecuteNonQuery(GetDeadMailListUpdateSQL(mailListTableName(nCounter), InfConstant.STR_DEAD_EMAIL, hardBounceSQL, True))
                 End If
 
             Next nCounter
