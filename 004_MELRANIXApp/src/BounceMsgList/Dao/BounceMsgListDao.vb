@@ -4,24 +4,11 @@ Public Class BounceMsgListDao
 
 
     Public Function SearchByField(ByVal sKeyValues As MELRANIX.App.BounceMsgList.Entity.BounceMsgListRO) As DataTable
-        Dim orderBy As String
-
-        orderBy = Entity.BounceMsgListRO.FN_BOUNCE_MSG
-        Return SearchByField(sKeyValues, orderBy)
+        Return SearchByField(sKeyValues, Entity.BounceMsgListRO.FN_BOUNCE_MSG)
 
     End Function
     Public Function SearchExistByField(ByVal sKeyValues As MELRANIX.App.BounceMsgList.Entity.BounceMsgListRO) As Boolean
-        Dim orderBy As String
-        Dim dt As DataTable
-        Dim isExist As Boolean = False
-
-        orderBy = Entity.BounceMsgListRO.FN_BOUNCE_MSG
-        dt = SearchByField(sKeyValues, orderBy)
-        If dt.Rows.Count > 0 Then
-            isExist = True
-        End If
-
-        Return isExist
+        Return SearchByField(sKeyValues, Entity.BounceMsgListRO.FN_BOUNCE_MSG).Rows.Count > 0
 
     End Function
 

@@ -12,22 +12,14 @@ Namespace MailServerConfig.Dao
         ''' </summary>
         ''' <param name="sKeyValues">Specifies which fields as search condition</param>
         Public Function SearchByField(ByVal sKeyValues As MELRANIX.App.MailServerConfig.Entity.MailServerConfigRO) As DataTable
-            Dim orderBy As String = MailServerConfigRO.FN_SERVER_TYPE
-            Return SearchByField(sKeyValues, orderBy)
+            Return SearchByField(sKeyValues, MailServerConfigRO.FN_SERVER_TYPE)
         End Function
 
         ''' <summary>
         ''' True when at least one row matches the fields set in sKeyValues.
         ''' </summary>
         Public Function SearchExistByField(ByVal sKeyValues As MELRANIX.App.MailServerConfig.Entity.MailServerConfigRO) As Boolean
-            Dim dt As DataTable
-            Dim orderBy As String = MailServerConfigRO.FN_SERVER_TYPE
-            Dim ret As Boolean = False
-            dt = SearchByField(sKeyValues, orderBy)
-            If dt.Rows.Count > 0 Then
-                ret = True
-            End If
-            Return ret
+            Return SearchByField(sKeyValues, MailServerConfigRO.FN_SERVER_TYPE).Rows.Count > 0
         End Function
 
         ''' <summary>
@@ -78,22 +70,14 @@ Namespace MailServerConfig.Dao
         ''' </summary>
         ''' <param name="sKeyValues">Specifies which fields as search condition</param>
         Public Function SearchByField(ByVal sKeyValues As MELRANIX.App.MailServerConfig.Entity.SendingSpeedConfigRO) As DataTable
-            Dim orderBy As String = SendingSpeedConfigRO.FN_SPEED_ID
-            Return SearchByField(sKeyValues, orderBy)
+            Return SearchByField(sKeyValues, SendingSpeedConfigRO.FN_SPEED_ID)
         End Function
 
         ''' <summary>
         ''' True when at least one send_speed row matches.
         ''' </summary>
         Public Function SearchExistByField(ByVal sKeyValues As MELRANIX.App.MailServerConfig.Entity.SendingSpeedConfigRO) As Boolean
-            Dim dt As DataTable
-            Dim orderBy As String = SendingSpeedConfigRO.FN_SPEED_ID
-            Dim ret As Boolean = False
-            dt = SearchByField(sKeyValues, orderBy)
-            If dt.Rows.Count > 0 Then
-                ret = True
-            End If
-            Return ret
+            Return SearchByField(sKeyValues, SendingSpeedConfigRO.FN_SPEED_ID).Rows.Count > 0
         End Function
 
         ''' <summary>

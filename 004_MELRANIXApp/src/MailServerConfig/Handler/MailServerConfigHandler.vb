@@ -25,8 +25,7 @@ Namespace MailServerConfig.Handler
 		End Sub
 
 		Public Function SearchCount(ByVal criteria As MailServerConfigRO) As Long
-			Dim cnt As Long = m_Dao.SelectCount(criteria.TableName, criteria, True)
-			Return cnt
+			Return m_Dao.SelectCount(criteria.TableName, criteria, True)
 		End Function
 
 		Public Function Search(ByVal criteria As MailServerConfigRO) As DataTable
@@ -86,7 +85,6 @@ Namespace MailServerConfig.Handler
 
 		Public Function GetOptOutDestinationAddress(ByVal recordType As String) As String
 
-			Dim destAddress As String = ""
 			Dim keyRec As New MailServerConfigRO
 			keyRec.FLD_SERVER_TYPE = recordType
 			Dim record As New MailServerConfigRO
@@ -98,9 +96,7 @@ Namespace MailServerConfig.Handler
 				record.FLD_SETTING_13 = ""
 			End If
 
-			destAddress = Formatter.ReplaceNullString(record.FLD_SETTING_13)
-
-			Return destAddress
+			Return Formatter.ReplaceNullString(record.FLD_SETTING_13)
 
 		End Function
 
@@ -415,7 +411,6 @@ Namespace MailServerConfig.Handler
 
 		End Function
 
-		' 2008-07-23
 		Public Function IsPopB4SendRequest(ByVal serverType As String) As Boolean
 
 			Dim config As MailServerConfigRO
@@ -430,7 +425,6 @@ Namespace MailServerConfig.Handler
 
 		End Function
 
-		' 2008-07-23
 		Public Function GetPopB4SendConfig(ByVal serverType As String, ByRef hostName As String, ByRef portNo As Short, ByRef userName As String, ByRef password As String, _
 		ByRef waitInterval As Long, ByRef popInterval As Long) As Boolean
 

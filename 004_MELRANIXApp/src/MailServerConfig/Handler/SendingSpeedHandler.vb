@@ -23,8 +23,7 @@ Namespace MailServerConfig.Handler
 		End Sub
 
 		Public Function SearchCount(ByVal criteria As SendingSpeedConfigRO) As Long
-			Dim cnt As Long = m_Dao.SelectCount(criteria.TableName, criteria, True)
-			Return cnt
+			Return m_Dao.SelectCount(criteria.TableName, criteria, True)
 		End Function
 
 		Public Function Search(ByVal criteria As SendingSpeedConfigRO) As DataTable
