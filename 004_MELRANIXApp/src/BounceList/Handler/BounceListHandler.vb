@@ -189,12 +189,12 @@ Public Class BounceListHandler
         Dim bounceUndetermineObj As Entity.BounceUndetermineListRO
         Dim removeIdList As Collections.ArrayList
         Dim oldIdList As Collections.ArrayList
-        Dim tempIdList As Collections.ArrayList
+        Dim currentIdList As Collections.ArrayList
         Dim newIdList As Collections.ArrayList
         Try
             removeIdList = New Collections.ArrayList
             oldIdList = New Collections.ArrayList
-            tempIdList = New Collections.ArrayList
+            currentIdList = New Collections.ArrayList
             newIdList = New Collections.ArrayList
 
             ' copy original list into oldIdList
@@ -203,17 +203,17 @@ Public Class BounceListHandler
                 oldIdList.Add(originalBounceUndetermineListTO.ActiveRecord(i).FLD_EMAIL_ID)
             Next
 
-            ' add new email into temp list
+            ' collect the e-mail IDs still in the grid
             For i = 0 To bounceUndetermineListDT.Rows.Count - 1
                 strEmailId = bounceUndetermineListDT.Rows(i).Item(Entity.BounceUndetermineListRO.FN_EMAIL_ID).ToString.Trim
-                If (String.Compare(Formatter.ReplaceNullString(strEmailId), "") <> 0) AndAlso (Not tempIdList.Contains(strEmailId)) Then
-                    tempIdList.Add(bounceUndetermineListDT.Rows(i).Item(Entity.BounceUndetermineListRO.FN_EMAIL_ID).ToString.Trim)
+                If (String.Compare(Formatter.ReplaceNullString(strEmailId), "") <> 0) AndAlso (Not currentIdList.Contains(strEmailId)) Then
+                    currentIdList.Add(bounceUndetermineListDT.Rows(i).Item(Entity.BounceUndetermineListRO.FN_EMAIL_ID).ToString.Trim)
                 End If
             Next i
 
             ' search out those Email_ID has been remove from oldIdList
             For i = 0 To oldIdList.Count - 1
-                If Not tempIdList.Contains(oldIdList(i)) Then
+                If Not currentIdList.Contains(oldIdList(i)) Then
                     removeIdList.Add(oldIdList(i))
                 End If
             Next

@@ -85,9 +85,9 @@ Namespace Common.Data
             Dim fld As RecordFieldObject
             Dim strSQL As String
             Dim objEmptyRecord As New RecordObject
-            Dim objEmptyRO As RecordObject
+            Dim headerRecord As RecordObject
             strSQL = ""
-            objEmptyRO = tbl.ActiveRecord(0)
+            headerRecord = tbl.ActiveRecord(0)
 
             Try
                 For idx = 1 To tbl.ActiveRecordCount - 1
@@ -96,7 +96,7 @@ Namespace Common.Data
                     For jdx = 0 To Me.m_Fields.Count - 1
                         fld = CType(m_Fields(jdx), RecordFieldObject)
                         If (rec.HasDataField(fld.FieldName)) AndAlso _
-                        (Not (String.Compare(Formatter.ReplaceNullString(objEmptyRO.DataFieldValue(fld.FieldName)), "") = 0)) Then
+                        (Not (String.Compare(Formatter.ReplaceNullString(headerRecord.DataFieldValue(fld.FieldName)), "") = 0)) Then
                             strSQL += Formatter.ToSQLString(Left(Trim(CType(rec.DataFieldValue(fld.FieldName), String)), 255))
 
                             If jdx <> rec.DataFields.Length - 1 Then strSQL += ","
