@@ -213,13 +213,13 @@ Namespace Email.Handler
         End Function
 
         ''' <summary>
-        ''' For each element, embeds the local file named by attType as a related attachment and
-        ''' points the attribute at it. num is the next content ID and is advanced for the caller.
+        ''' For each element, embeds the local file named by attributeName as a related attachment and
+        ''' points the attribute at it. contentId is the next content ID and is advanced for the caller.
         ''' </summary>
-        Private Sub GetProcessImageCollection(ByRef message As DotNetOpenMail.EmailMessage, ByVal imgElementCollection As IHTMLElementCollection, ByVal captureImageEmailAddress As String, ByVal attType As String, ByRef num As Long, Optional ByRef backgroundSrc As String = "")
+        Private Sub GetProcessImageCollection(ByRef message As DotNetOpenMail.EmailMessage, ByVal elements As IHTMLElementCollection, ByVal captureImageEmailAddress As String, ByVal attributeName As String, ByRef contentId As Long, Optional ByRef backgroundSrc As String = "")
             Dim aElement As IHTMLElement
-            For Each aElement In imgElementCollection
-                Dim imgSrcString As String = aElement.getAttribute(attType, 0)
+            For Each aElement In elements
+                Dim imgSrcString As String = aElement.getAttribute(attributeName, 0)
                 Dim isFileUri As Boolean = False
 
                 If imgSrcString IsNot Nothing AndAlso imgSrcString.Length <> 0 Then
@@ -248,13 +248,13 @@ Namespace Email.Handler
                     ' Add file to message object need to have the full path of the file
                     If File.Exists(imgSrcString) Then
                         Dim fi As FileInfo = New System.IO.FileInfo(imgSrcString)
-                        ' The content ID num must match the cid: value written to the attribute
+                        ' The content ID must match the cid: value written to the attribute
                         ' below.
-                        Dim imageAttachment As New DotNetOpenMail.FileAttachment(fi, num.ToString)
+                        Dim imageAttachment As New DotNetOpenMail.FileAttachment(fi, contentId.ToString)
                         imageAttachment.ContentType = MimeMapping.GetMimeMapping(fi.Name)
                         message.AddRelatedAttachment(imageAttachment)
-                        aElement.setAttribute(attType, "cid:" & num, 1)
-                        num += 1
+                        aElement.setAttribute(attributeName, "cid:" & contentId, 1)
+                        contentId += 1
                     End If
                 End If
 
