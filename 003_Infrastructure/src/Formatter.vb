@@ -520,20 +520,20 @@ Public Class Formatter
         ' MyPadCharacter is appended once per missing position, so a longer pad string overshoots,
         ' e.g. "ab" padded with "xy" to 4 gives "abxyxy". Nothing counts as length 0 and pads to
         ' the full length.
-        Dim lDiff, lCounter As Integer
+        Dim currentLength, lCounter As Integer
         Dim MyPadding As New System.Text.StringBuilder(MyValue)
 
         ' calculate how long MyValue is
-        lDiff = Len(MyValue)
+        currentLength = Len(MyValue)
 
         ' if MyValue is longer than MyPaddedLength,
         ' there is no need to pad it...
-        If lDiff < MyPaddedLength Then
+        If currentLength < MyPaddedLength Then
 
             ' the difference between the length of the
             ' string and the length to pad it to is how
             ' long the padding needs to be.
-            For lCounter = lDiff To MyPaddedLength - 1
+            For lCounter = currentLength To MyPaddedLength - 1
                 ' append the pad character once per missing position
                 MyPadding.Append(MyPadCharacter)
             Next
@@ -635,7 +635,6 @@ Public Class Formatter
             Return Decimal.Zero
         End If
 
-        Dim dclValue As Decimal
         Dim dataType As Type = data.GetType
         If dataType.Equals(GetType(Boolean)) Then
             If CBool(data) Then
@@ -644,7 +643,7 @@ Public Class Formatter
                 Return Decimal.Zero
             End If
         End If
-        Return dclValue
+        Return Decimal.Zero
     End Function
 
     ''' <summary>
@@ -656,7 +655,6 @@ Public Class Formatter
             Return False
         End If
 
-        Dim blnValue As Boolean
         Dim dataType As Type = data.GetType
         If dataType.Equals(GetType(Decimal)) Then
             If data > 0 Then
@@ -665,6 +663,6 @@ Public Class Formatter
                 Return False
             End If
         End If
-        Return blnValue
+        Return False
     End Function
 End Class

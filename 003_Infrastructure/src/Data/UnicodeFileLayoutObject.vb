@@ -108,9 +108,9 @@ Namespace Data
         Public Overloads Sub DecodeLine(ByVal lineStr As String, ByVal rec As RecordObject)
             Dim identifyCount As Integer
             Dim ch As Char
-            Dim identifier() As Char
+            Dim fieldChars() As Char
             Dim identifierString As String
-            Dim strRemove As String
+            Dim fieldText As String
             Dim separater() As Char
             separater = New Char(0) {Me.m_ColumnSeparater}
             Dim fld As RecordFieldObject
@@ -129,16 +129,16 @@ Namespace Data
                         If fldEnumerator.MoveNext Then
                             fld = CType(fldEnumerator.Current, RecordFieldObject)
                             ' Only leading whitespace is trimmed here.
-                            strRemove = tokens(i).TrimStart()
-                            If strRemove <> "" Then
-                                identifier = strRemove.ToCharArray
+                            fieldText = tokens(i).TrimStart()
+                            If fieldText <> "" Then
+                                fieldChars = fieldText.ToCharArray
                                 identifyCount = -1
                                 identifierString = GetIdentifier(fld.DataType)
                                 ch = CChar(identifierString)
                                 If Not Formatter.IsEmpty(identifierString) Then
                                     While identifyCount <> 0
                                         identifyCount = 0
-                                        For Each ch In identifier
+                                        For Each ch In fieldChars
                                             If ch = CChar(identifierString) Then
                                                 identifyCount += 1
                                             End If
@@ -155,8 +155,8 @@ Namespace Data
                                                 Exit While
                                             End If
                                             i += 1
-                                            strRemove &= Me.m_ColumnSeparater & tokens(i)
-                                            identifier = strRemove.ToCharArray
+                                            fieldText &= Me.m_ColumnSeparater & tokens(i)
+                                            fieldChars = fieldText.ToCharArray
                                         End If
                                     End While
                                 End If
@@ -164,7 +164,7 @@ Namespace Data
 
                             ' Layout fields missing from the record are parsed but dropped.
                             If rec.HasDataField(fld.FieldName) Then
-                                rec(fld.FieldName) = Me.MakeText(Me.RemoveIdentifier(strRemove, fld.DataType))
+                                rec(fld.FieldName) = Me.MakeText(Me.RemoveIdentifier(fieldText, fld.DataType))
                             End If
                         End If
                     Next
@@ -176,11 +176,11 @@ Namespace Data
                         ' Each field takes fld.Length characters from the front and is then
                         ' trimmed both ways. A line shorter than the total field length makes
                         ' Substring throw.
-                        strRemove = strToProcess.ToString.Substring(0, fld.Length).Trim
+                        fieldText = strToProcess.ToString.Substring(0, fld.Length).Trim
                         strToProcess.Remove(0, fld.Length)
 
                         If rec.HasDataField(fld.FieldName) Then
-                            rec(fld.FieldName) = Me.MakeText(Me.RemoveIdentifier(strRemove, fld.DataType))
+                            rec(fld.FieldName) = Me.MakeText(Me.RemoveIdentifier(fieldText, fld.DataType))
                         End If
                     Next
             End Select

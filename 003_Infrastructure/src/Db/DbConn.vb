@@ -164,8 +164,8 @@ Namespace Db
         ''' parameter in the prepared command.
         ''' </summary>
         Public Function AddParameter(ByVal name As String, ByVal value As Object, ByVal type As DataType) As Integer
-            Dim p As OleDbParameter
-            Dim p2 As OracleParameter
+            Dim oleParam As OleDbParameter
+            Dim oracleParam As OracleParameter
 
             Dim sb As New StringBuilder()
             sb.Append("[Parameter] [TYPE=")
@@ -182,12 +182,12 @@ Namespace Db
                 Case AbstractDbConnector.DbConnectorType.dbctOleDb
                     ' OLE DB binds parameters by position, so the order of AddParameter calls must
                     ' match the placeholders; the name is not used for matching.
-                    p = New OleDbParameter(name, value)
-                    Return m_pcmd.Parameters.Add(p)
+                    oleParam = New OleDbParameter(name, value)
+                    Return m_pcmd.Parameters.Add(oleParam)
                 Case AbstractDbConnector.DbConnectorType.dbctOracleDb
                     ' Oracle binds by name, so name must match the placeholder in the SQL.
-                    p2 = New OracleParameter(name, value)
-                    Return m_pcmd.Parameters.Add(p2)
+                    oracleParam = New OracleParameter(name, value)
+                    Return m_pcmd.Parameters.Add(oracleParam)
                 Case Else
                     Throw New Exception(MSG_INVALID_CONN_TYPE)
 

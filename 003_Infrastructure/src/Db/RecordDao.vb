@@ -97,12 +97,10 @@ Namespace Db
 
         Public Function DeleteAll(ByVal recordObj As Infrastructure.Data.RecordObject, ByVal tableName As String) As Integer
             If recordObj Is Nothing Then Return 0
-            Dim count As Integer = 0
             Dim deleteStatement As String = m_SqlBuilder.CreateDeleteAllStatement(recordObj, tableName)
             Try
                 InitDbConn()
-                count = m_dbConn.ExecuteNonQuery(deleteStatement)
-                Return count
+                Return m_dbConn.ExecuteNonQuery(deleteStatement)
             Catch ex As Exception
                 Throw ex
             End Try

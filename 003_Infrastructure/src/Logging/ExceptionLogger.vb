@@ -95,10 +95,6 @@ Namespace Logging
             Dim logDirPath As String = Nothing
             Dim fileName As String = Nothing
             Dim writer As IO.StreamWriter = Nothing
-            Dim fName As String
-            Dim errMsg As String
-            fName = Nothing
-            errMsg = logMsg
 
             Try
                 logDirPath = util.GetAppPath() + "..\Log"
@@ -117,8 +113,7 @@ Namespace Logging
                     ' value before .csv. If a file with that name already exists, a numbered
                     ' suffix is added so the earlier archive is kept.
                     If IO.File.Exists(fileName) Then
-                        fName = STR_EXCEL_ERROR_FILENAME
-                        Dim archiveBase As String = logDirPath + System.IO.Path.DirectorySeparatorChar + fName.Replace(".csv", Formatter.ToYYYYMMDDHHMMSS(Now))
+                        Dim archiveBase As String = logDirPath + System.IO.Path.DirectorySeparatorChar + STR_EXCEL_ERROR_FILENAME.Replace(".csv", Formatter.ToYYYYMMDDHHMMSS(Now))
                         Dim archiveName As String = archiveBase + ".csv"
                         Dim archiveNo As Integer = 1
                         While IO.File.Exists(archiveName)
@@ -129,7 +124,7 @@ Namespace Logging
                     End If
                     ' Overwrite mode. After the rename above, the file holds only this message.
                     writer = New IO.StreamWriter(fileName, False)
-                    writer.WriteLine(errMsg)
+                    writer.WriteLine(logMsg)
                     bResult = True
                 Catch ex1 As Exception
                     bResult = False
@@ -175,11 +170,8 @@ Namespace Logging
         Public Shared Function TempLog(ByVal logMsg As String) As Boolean
             Dim bResult As Boolean = False
             Dim util As New FileSystemUtility
-            Dim errMsg As String
             Dim logDirPath As String = Nothing
             Dim writer As IO.StreamWriter = Nothing
-
-            errMsg = logMsg
 
             Try
                 logDirPath = util.GetAppPath() + "..\Log"
@@ -197,7 +189,7 @@ Namespace Logging
                     ' removed by hand.
                     logDirPath = logDirPath + System.IO.Path.DirectorySeparatorChar + "templog.log"
                     writer = New IO.StreamWriter(logDirPath, True)
-                    writer.WriteLine(errMsg)
+                    writer.WriteLine(logMsg)
                     bResult = True
                 Catch ex1 As Exception
                     bResult = False

@@ -138,21 +138,21 @@ Namespace Message
         ''' <summary>
         ''' Tries the section-specific name first, e.g. "COLOR" and "01" give "COLOR_01". Falls back
         ''' to the plain field when that table is missing or has no rows beyond the blank one, which
-        ''' is why Compare is 1 when withBlank is set.
+        ''' is why blankRowCount is 1 when withBlank is set.
         ''' </summary>
         Public Shared Function GetXlatTable4VehType(ByVal fieldName As String, _
                                                     ByVal sectionCD As String, _
                                                     ByVal withBlank As Boolean) As DataTable
 
-            Dim Compare As Integer
+            Dim blankRowCount As Integer
             Dim Tbl As DataTable
             Dim FldName As String
 
 
-            If withBlank Then Compare = 1 Else Compare = 0
+            If withBlank Then blankRowCount = 1 Else blankRowCount = 0
             FldName = GetFieldName4VehType(fieldName, sectionCD)
             Tbl = GetXlatTable(FldName, withBlank)
-            If Tbl Is Nothing OrElse Tbl.Rows.Count <= Compare Then
+            If Tbl Is Nothing OrElse Tbl.Rows.Count <= blankRowCount Then
                 Return GetXlatTable(fieldName, withBlank)
             Else
                 Return Tbl

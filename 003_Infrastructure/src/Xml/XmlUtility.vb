@@ -19,9 +19,7 @@ Namespace Xml
             If node Is Nothing Then
                 Return Nothing
             Else
-                ' chg 20080104, to avoid returning zero length string
-                ' but null for missing nodes.
-                ' from node.innerText to "ToNullString(node.innerText)"
+                ' Returns Nothing rather than an empty string when the node has no text.
                 Return Formatter.ToNullString(node.InnerText)
             End If
         End Function

@@ -24,7 +24,7 @@ Public Class SqlEffDtCondition
         m_RecordObj = rec
         m_TableAlias = tableAlias
         m_TableSubqueryAlias = tableAlias & "1"
-        Dim s() As String = rec.PrimaryKeyNames
+        Dim pkNames() As String = rec.PrimaryKeyNames
         Dim i As Integer
         Dim effDtIdx As Integer
         Dim effSeqIdx As Integer
@@ -32,25 +32,25 @@ Public Class SqlEffDtCondition
             Case EffDtType.AbsoluteLatest
                 m_EffDtNeeded = True
                 m_EffSeqNeeded = True
-                effDtIdx = Array.BinarySearch(s, m_EffDtName)
+                effDtIdx = Array.BinarySearch(pkNames, m_EffDtName)
                 If (effDtIdx < 0) Then m_EffDtNeeded = False
-                effSeqIdx = Array.BinarySearch(s, m_EffSeqName)
+                effSeqIdx = Array.BinarySearch(pkNames, m_EffSeqName)
                 If (effSeqIdx < 0) Then m_EffSeqNeeded = False
             Case EffDtType.LatestEffDt
                 m_EffDtNeeded = True
                 m_EffSeqNeeded = False
-                effDtIdx = Array.BinarySearch(s, m_EffDtName)
+                effDtIdx = Array.BinarySearch(pkNames, m_EffDtName)
                 If (effDtIdx < 0) Then m_EffDtNeeded = False
             Case EffDtType.LatestEffSeq
                 m_EffDtNeeded = False
                 m_EffSeqNeeded = True
-                effSeqIdx = Array.BinarySearch(s, m_EffSeqName)
+                effSeqIdx = Array.BinarySearch(pkNames, m_EffSeqName)
                 If (effSeqIdx < 0) Then m_EffSeqNeeded = False
         End Select
 
-        For i = 0 To s.Length - 1
-            If (s(i) <> m_EffDtName) And (s(i) <> m_EffSeqName) Then m_EffDtKeys.Add(s(i))
-            If (s(i) <> m_EffSeqName) Then m_EffSeqKeys.Add(s(i))
+        For i = 0 To pkNames.Length - 1
+            If (pkNames(i) <> m_EffDtName) And (pkNames(i) <> m_EffSeqName) Then m_EffDtKeys.Add(pkNames(i))
+            If (pkNames(i) <> m_EffSeqName) Then m_EffSeqKeys.Add(pkNames(i))
         Next i
     End Sub
 
@@ -59,14 +59,14 @@ Public Class SqlEffDtCondition
     End Sub
 
     Public Overrides Function ToSqlText(ByVal sb As SqlBuilder) As String
-        Dim s As String
+        Dim sqlText As String
         Dim condGrp As SqlConditionGroup
         Dim i As Integer
         If (m_EffDtNeeded Or m_EffSeqNeeded) Then
-            s = String.Empty
+            sqlText = String.Empty
             Dim condStr As String
             If (m_EffDtNeeded) Then
-                s = s & m_TableAlias & "." & m_EffDtName & " = (SELECT MAX(" & _
+                sqlText = sqlText & m_TableAlias & "." & m_EffDtName & " = (SELECT MAX(" & _
                     m_EffDtName & ")" & vbCrLf & "FROM " & _
                     m_RecordObj.TableName & " " & _
                     m_TableSubqueryAlias
@@ -79,13 +79,13 @@ Public Class SqlEffDtCondition
                 Next i
                 condStr = condGrp.ToSqlText(sb)
 
-                If (Not (condStr Is Nothing)) Then s = s & vbCrLf & "WHERE " & condStr
-                s = s & ")"
+                If (Not (condStr Is Nothing)) Then sqlText = sqlText & vbCrLf & "WHERE " & condStr
+                sqlText = sqlText & ")"
             End If
 
             If (m_EffSeqNeeded) Then
-                If (s.Length > 0) Then s = s & " AND "
-                s = s & m_TableAlias & "." & m_EffSeqName & " = (SELECT MAX(" & _
+                If (sqlText.Length > 0) Then sqlText = sqlText & " AND "
+                sqlText = sqlText & m_TableAlias & "." & m_EffSeqName & " = (SELECT MAX(" & _
                    m_EffSeqName & ")" & vbCrLf & "FROM " & _
                    m_RecordObj.TableName & " " & _
                    m_TableSubqueryAlias
@@ -98,13 +98,13 @@ Public Class SqlEffDtCondition
                 Next i
                 condStr = condGrp.ToSqlText(sb)
 
-                If (Not (condStr Is Nothing)) Then s = s & vbCrLf & "WHERE " & condStr
-                s = s & ")"
+                If (Not (condStr Is Nothing)) Then sqlText = sqlText & vbCrLf & "WHERE " & condStr
+                sqlText = sqlText & ")"
             End If
         Else
             Return Nothing
         End If
-        Return s
+        Return sqlText
     End Function
 
 End Class

@@ -126,15 +126,15 @@ Public Class MenuItem
   Public Property Authorized() As Boolean
     Get
       If iItemType = MenuItemType.Menu Then
-        Dim bRet As Boolean = True
+        Dim noChildAuthorized As Boolean = True
         For Each m As MenuItem In oSubItems
           If m.Authorized() Then
-            bRet = False
+            noChildAuthorized = False
             Exit For
           End If
         Next
 
-        Return Not bRet
+        Return Not noChildAuthorized
 
       Else
         Return bAuthorized
