@@ -194,9 +194,9 @@ Public Class WinSerBounceHandler
 					bounceListRO.FLD_LAST_MODIFY_DTTM = currentDateTime
 					bounceListRO.FLD_EMAIL_SUBJECT = emailSource.Subject
 					bounceListRO.FLD_EMAIL_CONTENT = emailSource.Body.Trim()
-					' Compares the text forms, so only bounce type 0 adds to the hard count. Every
+					' Compares the text forms, so only the hard bounce type adds to the hard count. Every
 					' other value adds to the soft count.
-					If String.Compare(bounceType, 0) = 0 Then
+					If String.Compare(bounceType, Infrastructure.InfConstant.BOUNCE_HARD_TYPE) = 0 Then
 						bounceListRO.FLD_COUNT_HARD_BOUNCE += bouncePerMonth
 					Else
 						bounceListRO.FLD_COUNT_SOFT_BOUNCE += bouncePerMonth
@@ -208,7 +208,7 @@ Public Class WinSerBounceHandler
 				bounceListRO.FLD_LAST_MODIFY_DTTM = currentDateTime
 				bounceListRO.FLD_EMAIL_CONTENT = emailSource.Body.Trim()
 				bounceListRO.FLD_EMAIL_SUBJECT = emailSource.Subject
-				If String.Compare(bounceType, 0) = 0 Then
+				If String.Compare(bounceType, Infrastructure.InfConstant.BOUNCE_HARD_TYPE) = 0 Then
 					bounceListRO.FLD_COUNT_HARD_BOUNCE = bouncePerMonth
 				Else
 					bounceListRO.FLD_COUNT_SOFT_BOUNCE = bouncePerMonth

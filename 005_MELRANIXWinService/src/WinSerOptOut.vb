@@ -243,10 +243,10 @@ Public Class WinSerOptOut
                                 bounceStatus = 1
 
                                 If winSerBounceListHandler.IsHardBounce(email.HtmlDataString) Then
-                                    bounceStatus = 0
+                                    bounceStatus = Infrastructure.InfConstant.BOUNCE_HARD_TYPE
                                 ElseIf bounceStatus <> 0 Then
                                     If winSerBounceListHandler.IsSoftBounce(newEmail.Body) Then
-                                        bounceStatus = 1
+                                        bounceStatus = Infrastructure.InfConstant.BOUNCE_SOFT_TYPE
                                     End If
                                 End If
                                 Dim mailCollection As New ArrayList
@@ -301,10 +301,10 @@ Public Class WinSerOptOut
                     bounceMail = pop3BounceList(i)
                     bounceMail = m_POP3.RetrieveMail(bounceMail.UniqueID)
                     If winSerBounceListHandler.IsHardBounce(bounceMail.SourceCode) Then
-                        bounceStatus = 0
+                        bounceStatus = Infrastructure.InfConstant.BOUNCE_HARD_TYPE
                     ElseIf bounceStatus <> 0 Then
                         If winSerBounceListHandler.IsSoftBounce(bounceMail.SourceCode) Then
-                            bounceStatus = 1
+                            bounceStatus = Infrastructure.InfConstant.BOUNCE_SOFT_TYPE
                         End If
                     End If
                     mailCollection = New ArrayList

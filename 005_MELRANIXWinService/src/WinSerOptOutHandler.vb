@@ -87,7 +87,7 @@ Public Class WinSerOptOutHandler
         Dim optoutHandler As OptOutHandler = Nothing
         Dim optOutTO As New OptOutTO
         Dim systemDate As Date = SystemUtility.GetSystemDateTime
-        Dim iOptOutType As Object = 0
+        Dim iOptOutType As Object = Infrastructure.InfConstant.OPTOUT_TYPE_BY_APPLICATION
 
         Try
             optoutHandler = New OptOutHandler(m_MELRANIXSession)

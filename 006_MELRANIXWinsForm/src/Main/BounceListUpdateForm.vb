@@ -108,7 +108,7 @@ Public Class BounceListUpdateForm
         dtTable.Columns.Add(BounceListRO.FN_EMAIL_SUBJECT)
         dtTable.Columns.Add(BounceListRO.FN_EMAIL_CONTENT)
 
-        dtTable.Columns(BounceListRO.FN_BOUNCE_TYPE).DefaultValue = 0.ToString
+        dtTable.Columns(BounceListRO.FN_BOUNCE_TYPE).DefaultValue = Infrastructure.InfConstant.BOUNCE_HARD_TYPE.ToString
 
         Return dtTable
     End Function
@@ -618,9 +618,9 @@ Public Class BounceListUpdateForm
             ElseIf CbxSelect.SelectedIndex = 2 Then
                 ' The Integer argument is implicitly converted to the string "0" to compare with
                 ' the string-typed bounce type.
-                CheckAllAction(True, 0) ' dead email
+                CheckAllAction(True, Infrastructure.InfConstant.BOUNCE_HARD_TYPE) ' dead email
             ElseIf CbxSelect.SelectedIndex = 3 Then
-                CheckAllAction(True, 1) 'Soft Bounce
+                CheckAllAction(True, Infrastructure.InfConstant.BOUNCE_SOFT_TYPE) 'Soft Bounce
             End If
         End If
     End Sub

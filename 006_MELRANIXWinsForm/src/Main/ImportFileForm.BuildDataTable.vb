@@ -73,7 +73,7 @@ Namespace Main
                 'Validate email format +  Check email Is empty Or not + chkMaxLength On email
                 If Not Validator.chkEmail(optRO.FLD_EMAIL, optRO.FN_EMAIL, True, msgList, Nothing) _
                     Or Not Validator.ChkEmpty(optRO.FLD_EMAIL, optRO.FN_EMAIL, msgList) _
-                    Or Not Validator.ChkLength(optRO.FLD_EMAIL, 255, optRO.FN_EMAIL, msgList) Then
+                    Or Not Validator.ChkLength(optRO.FLD_EMAIL, Infrastructure.InfConstant.LENGTH_EMAIL, optRO.FN_EMAIL, msgList) Then
 
                     ' Or, not OrElse, runs all three validators, so msgList can collect a message
                     ' from each check before the row is counted as failed.
@@ -84,7 +84,7 @@ Namespace Main
                 Else
                     ' The lookup key is cut to 255 characters, the same limit used when the
                     ' address is stored.
-                    Dim emailKey As String = Strings.Left(ReplaceNullString(optRO.FLD_EMAIL), 255)
+                    Dim emailKey As String = Strings.Left(ReplaceNullString(optRO.FLD_EMAIL), Infrastructure.InfConstant.LENGTH_EMAIL)
                     arrDuplicatePosition = GetDuplicatePosition(emailKey)
 
                     If arrDuplicatePosition.Count > 0 Then
@@ -109,7 +109,7 @@ Namespace Main
                     ' touching any row.
                     If Not ((RadAppendIgnoreDup.Checked OrElse RadOverwrite.Checked) AndAlso arrDuplicatePosition.Count > 0) Then
 
-                        row.Item(CampaignDtlImportRO.FN_EMAIL) = Strings.Left(Trim(optRO.FLD_EMAIL), 255)
+                        row.Item(CampaignDtlImportRO.FN_EMAIL) = Strings.Left(Trim(optRO.FLD_EMAIL), Infrastructure.InfConstant.LENGTH_EMAIL)
                         row.Item(CampaignDtlImportRO.FN_USER_NAME) = Strings.Left(Trim(optRO.FLD_USER_NAME), 255)
 
                         If IsAppendMode() Then

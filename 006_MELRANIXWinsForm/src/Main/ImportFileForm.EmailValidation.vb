@@ -40,7 +40,7 @@ Namespace Main
                 ' check can add its own message to objMsgList.
                 If Not Validator.chkEmail(optRO.FLD_EMAIL, optRO.FN_EMAIL, True, objMsgList) Or _
                        Not Validator.ChkEmpty(optRO.FLD_EMAIL, optRO.FN_EMAIL, objMsgList) Or _
-                       Not Validator.ChkLength(optRO.FLD_EMAIL, 255, optRO.FN_EMAIL, objMsgList) Then
+                       Not Validator.ChkLength(optRO.FLD_EMAIL, Infrastructure.InfConstant.LENGTH_EMAIL, optRO.FN_EMAIL, objMsgList) Then
 
                     failList.Add(optRO)
                     m_failCount += 1

@@ -510,7 +510,7 @@ Partial Public Class ImportFileForm
 
     Private Sub SetControlMaxLength()
         ' The delimiter is a single character; this repeats the designer limit at load time.
-        TxtDelimiter.MaxLength = 1
+        TxtDelimiter.MaxLength = Infrastructure.InfConstant.LENGTH_DELIMITER
     End Sub
 
     ''' <summary>Set Lable Text</summary>

@@ -20,7 +20,7 @@ Partial Public Class ImportFileForm
         ' The timestamp is read once, so every record in one import gets the same modify time and
         ' the same opt-out type.
         sysDateTime = Infrastructure.SystemUtility.GetSystemDateTime
-        Dim intOptOutType As Object = 1
+        Dim intOptOutType As Object = Infrastructure.InfConstant.OPTOUT_TYPE_BY_USER
 
         Dim optHandler As New OptOutHandler(m_MELRANIXSession)
 
@@ -106,7 +106,7 @@ Partial Public Class ImportFileForm
 
                         ' Addresses are sent in batches of 50 per UpdateOptOut call. For example,
                         ' 120 addresses give calls with 50, 50 and then 20 addresses.
-                        If batchCount >= 50 Then
+                        If batchCount >= Infrastructure.InfConstant.SQL_OR_MAXIMUM_COUNT Then
                             campHandler.UpdateOptOut(strFilter)
                             batchCount = 0
 
@@ -183,17 +183,17 @@ Partial Public Class ImportFileForm
 
         If RadExcel.Checked Then
             Dim iFLO As New CampaignDtlImportXFLO
-            iFLO.Read(GetXLSDataSetFromWorkSheet(), iTO, True, 10)
+            iFLO.Read(GetXLSDataSetFromWorkSheet(), iTO, True, Infrastructure.InfConstant.PREVIEW_LIMIT_OF_RECORD)
 
         ElseIf RadCSV.Checked Then
             Dim iFLO As New CampaignDtlImportXFLO
-            iFLO.Read(GetCSVDataTable(), iTO, True, 10)
+            iFLO.Read(GetCSVDataTable(), iTO, True, Infrastructure.InfConstant.PREVIEW_LIMIT_OF_RECORD)
 
         Else
             Dim iFLO As New CampaignDtlImportFLO
             iFLO.ColumnSeparater = Me.m_column_Separater
             iFLO.TextIdentifier = Me.m_TextIdentifier
-            iFLO.Read(TxtFilePath.Text, iTO, True, 10, charSets)
+            iFLO.Read(TxtFilePath.Text, iTO, True, Infrastructure.InfConstant.PREVIEW_LIMIT_OF_RECORD, charSets)
 
             ' After a delimited read, the separator goes back to a comma until SetColumnSeperater
             ' runs again.

@@ -161,33 +161,33 @@ Namespace Main
         ''' </summary>
         Private Sub FunctionCmd(ByVal btnIndex As Integer)
             Select Case btnIndex
-                Case 0
+                Case InfConstant.TB_CMD_IDX_NEW
                     NewCampaginForm(True)
-                Case 1
+                Case InfConstant.TB_CMD_IDX_OPEN
                     LoadCampaign()
-                Case 2
+                Case InfConstant.TB_CMD_IDX_SAVE
                     DoSaveEditAction()
-                Case 5
+                Case InfConstant.TB_CMD_IDX_SEND
                     SendEmail()
-                Case 6
+                Case InfConstant.TB_CMD_IDX_SYN_MAIL_LIST_SUBSCRIPTION_STATUS
                     SynMailListSubscriptionStatus()
-                Case 9
+                Case InfConstant.TB_CMD_IDX_IMPORT_MAIL_LIST
                     ShowImportExportFrm(New ImportFileForm(MELRANIXSession))
-                Case 10, 11
+                Case InfConstant.TB_CMD_IDX_EXPORT_MAIL_LIST, InfConstant.TB_CMD_IDX_EXPORT_MAIL_LIST_TEMPLATE
                     If Not IsTrailVerson Then
                         Dim v_exportFileForm As New ExportFileForm(MELRANIXSession)
-                        v_exportFileForm.m_isWhichTmpl = IIf(btnIndex = 10, "", "ExportTemplate")
+                        v_exportFileForm.m_isWhichTmpl = IIf(btnIndex = InfConstant.TB_CMD_IDX_EXPORT_MAIL_LIST, "", "ExportTemplate")
                         ShowImportExportFrm(v_exportFileForm)
                     End If
-                Case 12
+                Case InfConstant.TB_CMD_IDX_RENAME_FORM
                     ShowRenameForm()
-                Case 15
-                    OpenMailConfigTabPage(0)
-                Case 16
+                Case InfConstant.TB_CMD_IDX_CONFIGURATION
+                    OpenMailConfigTabPage(InfConstant.TAB_CMD_IDX_SMTP)
+                Case InfConstant.TB_CMD_IDX_BOUNCE_MANAGEMENT
                     BounceManagement()
-                Case 17
+                Case InfConstant.TB_CMD_IDX_OPTOUTEMAILLIST
                     OptOutEmailList()
-                Case 20
+                Case InfConstant.TB_CMD_IDX_RESIZE
                     ScreenObjResize()
             End Select
         End Sub

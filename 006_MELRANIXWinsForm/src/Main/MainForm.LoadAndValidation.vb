@@ -123,7 +123,7 @@ Partial Public Class MainForm
         ' and leaves its message in messagelist.
         If Validator.ChkEmpty(strCellValue, dEmail, messagelist) Then
             If Validator.chkEmail(strCellValue, dEmail, True, messagelist, Nothing) Then
-                If Validator.ChkLength(strCellValue, 255, dEmail, messagelist) Then
+                If Validator.ChkLength(strCellValue, Infrastructure.InfConstant.LENGTH_EMAIL, dEmail, messagelist) Then
                     If Not IsEmailDuplicate(strCellValue, messagelist) Then
                         ' The edit is committed only after every check passes, so a rejected
                         ' address never reaches the table.

@@ -351,7 +351,7 @@ Namespace Main
         Private Sub MenuOptOutSetting_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuOptOutSetting.Click
             ' Tab index 2 is the page opened for opt-out settings; index 1 is opened for POP3 and
             ' index 0 from the tray's mail config item.
-            OpenMailConfigTabPage(2)
+            OpenMailConfigTabPage(Infrastructure.InfConstant.TAB_CMD_IDX_OPTOUT)
         End Sub
 
         Private Sub OpenMailConfigTabPage(ByVal intPageIndex As Integer)
@@ -370,11 +370,11 @@ Namespace Main
         End Sub
 
         Private Sub MenuPOP3Management_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuPOP3Management.Click
-            OpenMailConfigTabPage(1)
+            OpenMailConfigTabPage(Infrastructure.InfConstant.TAB_CMD_IDX_POP3)
         End Sub
 
         Private Sub MenuSMTPConfigure_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuSMTPConfigure.Click
-            OpenMailConfigTabPage(0)
+            OpenMailConfigTabPage(Infrastructure.InfConstant.TAB_CMD_IDX_SMTP)
         End Sub
 
         Private Sub MenuResetSentToNotSend_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuResetAllToNotSent.Click
@@ -594,7 +594,7 @@ Namespace Main
 
         Private Sub MenuTrayMailConfig_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuTrayMailConfig.Click
             LoadFromTray()
-            OpenMailConfigTabPage(0)
+            OpenMailConfigTabPage(Infrastructure.InfConstant.TAB_CMD_IDX_SMTP)
         End Sub
 
         Private Sub MenuTrayNew_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuTrayNew.Click
