@@ -118,7 +118,7 @@ Namespace Main
                 Dim v_headerRO As New CampaignDtlRO
                 v_headerRO.CopyFieldValues(m_CampaignDtlHeaderRO)
                 v_headerRO.TableName = tableName
-                v_headerRO.FLD_LIST_TYPE = "0"
+                v_headerRO.FLD_LIST_TYPE = InfConstant.STR_LIST_TYPE_HEADER
                 v_campaignHandler.Save(v_headerRO)
 
                 For Each row As DataRow In dtEmail.Rows
@@ -126,7 +126,7 @@ Namespace Main
                     v_campaignDtlRO.LoadData(row)
                     v_campaignDtlRO.FLD_EMAIL = Formatter.ReplaceNullString(v_campaignDtlRO.FLD_EMAIL)
                     v_campaignDtlRO.TableName = tableName
-                    v_campaignDtlRO.FLD_LIST_TYPE = "1"
+                    v_campaignDtlRO.FLD_LIST_TYPE = InfConstant.STR_LIST_TYPE_CONTENT
                     v_campaignHandler.Save(v_campaignDtlRO)
                     v_campaignDtlTO.AddRecord(v_campaignDtlRO)
                 Next

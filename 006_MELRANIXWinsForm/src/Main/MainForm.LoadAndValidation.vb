@@ -197,7 +197,7 @@ Partial Public Class MainForm
         dt.Columns(CampaignDtlRO.FN_DEAD_EMAIL).DefaultValue = "0"
 
         dt.Columns.Add(CampaignDtlRO.FN_STATUS)
-        dt.Columns(CampaignDtlRO.FN_STATUS).DefaultValue = "1"
+        dt.Columns(CampaignDtlRO.FN_STATUS).DefaultValue = Infrastructure.InfConstant.STR_STATUS_NOTSENT
 
 
         dt.Columns.Add(CampaignDtlImportRO.FN_EMAIL)

@@ -394,26 +394,26 @@ Namespace Main
             UIUtility.ApplyDataGridChanges(dgEmail)
             If MessageHelper.ConfirmMsg(MessageHelper.GetMessageText(88), MessageBoxButtons.YesNo) = MsgBoxResult.Yes Then
                 For i As Integer = 0 To dtEmail.Rows.Count - 1
-                    If String.Compare(strResetStatus, "2") = 0 Then
+                    If String.Compare(strResetStatus, InfConstant.STR_STATUS_ERROR) = 0 Then
                         ' CStr throws on a DBNull status, so the filtered resets need a status
                         ' value in every row they visit.
-                        If String.Compare(CStr(dtEmail.Rows(i)(CampaignDtlRO.FN_STATUS)), "2") = 0 Then
+                        If String.Compare(CStr(dtEmail.Rows(i)(CampaignDtlRO.FN_STATUS)), InfConstant.STR_STATUS_ERROR) = 0 Then
                             alEmail.Add(dtEmail.Rows(i)(CampaignDtlImportRO.FN_EMAIL))
-                            dtEmail.Rows(i)(CampaignDtlRO.FN_STATUS) = "1"
+                            dtEmail.Rows(i)(CampaignDtlRO.FN_STATUS) = InfConstant.STR_STATUS_NOTSENT
                         End If
-                    ElseIf String.Compare(strResetStatus, "0") = 0 Then
-                        If String.Compare(CStr(dtEmail.Rows(i)(CampaignDtlRO.FN_STATUS)), "0") = 0 Then
+                    ElseIf String.Compare(strResetStatus, InfConstant.STR_STATUS_SENT) = 0 Then
+                        If String.Compare(CStr(dtEmail.Rows(i)(CampaignDtlRO.FN_STATUS)), InfConstant.STR_STATUS_SENT) = 0 Then
                             alEmail.Add(dtEmail.Rows(i)(CampaignDtlImportRO.FN_EMAIL))
-                            dtEmail.Rows(i)(CampaignDtlRO.FN_STATUS) = "1"
+                            dtEmail.Rows(i)(CampaignDtlRO.FN_STATUS) = InfConstant.STR_STATUS_NOTSENT
                         End If
-                    ElseIf String.Compare(strResetStatus, "3") = 0 Then
-                        If String.Compare(CStr(dtEmail.Rows(i)(CampaignDtlRO.FN_STATUS)), "3") = 0 Then
+                    ElseIf String.Compare(strResetStatus, InfConstant.STR_STATUS_IGNORE) = 0 Then
+                        If String.Compare(CStr(dtEmail.Rows(i)(CampaignDtlRO.FN_STATUS)), InfConstant.STR_STATUS_IGNORE) = 0 Then
                             alEmail.Add(dtEmail.Rows(i)(CampaignDtlImportRO.FN_EMAIL))
-                            dtEmail.Rows(i)(CampaignDtlRO.FN_STATUS) = "1"
+                            dtEmail.Rows(i)(CampaignDtlRO.FN_STATUS) = InfConstant.STR_STATUS_NOTSENT
                         End If
                     Else
                         alEmail.Add(dtEmail.Rows(i)(CampaignDtlImportRO.FN_EMAIL))
-                        dtEmail.Rows(i)(CampaignDtlRO.FN_STATUS) = "1"
+                        dtEmail.Rows(i)(CampaignDtlRO.FN_STATUS) = InfConstant.STR_STATUS_NOTSENT
                     End If
                 Next
             End If

@@ -47,7 +47,7 @@ Namespace Main
 
         Private Sub MenuResetErrorToNotSend_Click(ByVal sender As System.Object, _
                                              ByVal e As System.EventArgs) Handles MenuResetErrorToNotSent.Click
-            ResetSendStatus("2")
+            ResetSendStatus(InfConstant.STR_STATUS_ERROR)
         End Sub
 
 #End Region
@@ -256,11 +256,11 @@ Namespace Main
 #End Region
 
         Private Sub MenuResetSentToNotSent_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuResetSentToNotSent.Click
-            ResetSendStatus("0")
+            ResetSendStatus(InfConstant.STR_STATUS_SENT)
         End Sub
 
         Private Sub MenuResetIgnoreToNotSent_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuResetIgnoreToNotSent.Click
-            ResetSendStatus("3")
+            ResetSendStatus(InfConstant.STR_STATUS_IGNORE)
         End Sub
 
 

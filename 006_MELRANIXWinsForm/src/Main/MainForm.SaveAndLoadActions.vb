@@ -174,7 +174,7 @@ Namespace Main
                 'to put the value into the record object
                 v_campaignDtlRO.TableName = CStr(v_campaignHandler.GetTableName(m_CampaignRO.FLD_CAMPAIGN_ID.ToString))
                 ' List type "0" holds the header record. Only its first record is used.
-                v_campaignDtlRO.FLD_LIST_TYPE = "0"
+                v_campaignDtlRO.FLD_LIST_TYPE = InfConstant.STR_LIST_TYPE_HEADER
                 m_CampaignDtlTO = v_campaignHandler.FindDtlByField(v_campaignDtlRO)
                 If Not m_CampaignDtlTO Is Nothing Then
                     m_CampaignDtlHeaderRO = m_CampaignDtlTO.ActiveRecord(0)
@@ -190,7 +190,7 @@ Namespace Main
                 ' The same object is reused for list type "1", and m_CampaignDtlTO is overwritten
                 ' with the contact rows. If no header was found, m_CampaignDtlHeaderRO keeps its
                 ' previous value.
-                v_campaignDtlRO.FLD_LIST_TYPE = "1"
+                v_campaignDtlRO.FLD_LIST_TYPE = InfConstant.STR_LIST_TYPE_CONTENT
                 m_CampaignDtlTO = v_campaignHandler.FindDtlByField(v_campaignDtlRO)
 
                 v_attachmentRO.FLD_CAMPAIGN_ID = m_CampaignRO.FLD_CAMPAIGN_ID

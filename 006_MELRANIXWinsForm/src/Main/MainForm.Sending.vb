@@ -161,7 +161,7 @@ Namespace Main
                 m_progress.SetText(StatusPanel1.Text)
 
                 Dim sent As Boolean = SendComposedEmail(RecipientTO(row))
-                row(CampaignDtlRO.FN_STATUS) = IIf(sent, "0", "2")
+                row(CampaignDtlRO.FN_STATUS) = IIf(sent, InfConstant.STR_STATUS_SENT, InfConstant.STR_STATUS_ERROR)
                 If sent Then m_SendSuccess += 1 Else m_SendFail += 1
                 SaveSendStatus(email, sent)
 
@@ -204,7 +204,7 @@ Namespace Main
                 For Each row As DataRow In dtEmail.Rows
                     If Formatter.ReplaceNullString(row(CampaignDtlRO.FN_SUBSCRIBE)) = "1" AndAlso _
                         Formatter.ReplaceNullString(row(CampaignDtlRO.FN_DEAD_EMAIL)) <> "1" AndAlso _
-                        Formatter.ReplaceNullString(row(CampaignDtlRO.FN_STATUS)) = "1" Then
+                        Formatter.ReplaceNullString(row(CampaignDtlRO.FN_STATUS)) = InfConstant.STR_STATUS_NOTSENT Then
                         Dim optOutRO As New OptOutRO
                         optOutRO.FLD_EMAIL = Formatter.ReplaceNullString(row(CampaignDtlImportRO.FN_EMAIL))
                         If ignoreOptOut OrElse Not optOutHldr.KeyExist(optOutRO) Then rows.Add(row)
@@ -307,7 +307,7 @@ Namespace Main
             Try
                 Dim conn As DbConn = tran.GetDbConn()
                 conn.PrepareCommand("UPDATE " & CStr(v_campaignHandler.GetTableName(TxtCampaignID.Text)) & " SET status = ? WHERE email = ? AND list_type = ?")
-                conn.AddParameter("status", IIf(sent, "0", "2"), DbConn.DataType.DATA_TYPE_STRING)
+                conn.AddParameter("status", IIf(sent, InfConstant.STR_STATUS_SENT, InfConstant.STR_STATUS_ERROR), DbConn.DataType.DATA_TYPE_STRING)
                 conn.AddParameter("email", email, DbConn.DataType.DATA_TYPE_STRING)
                 conn.AddParameter("list_type", "1", DbConn.DataType.DATA_TYPE_STRING)
                 conn.ExecuteNonQueryWithPCmd()
