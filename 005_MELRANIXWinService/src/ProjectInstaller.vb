@@ -116,7 +116,7 @@ Imports System.Configuration.Install
 	''' throw is caught below, so a failed start is only logged and the install still completes.
 	''' </summary>
 	Protected Sub ValidateService()
-		Dim objNow As Date
+		Dim startTime As Date
 
 		Dim objController As ServiceProcess.ServiceController
 
@@ -128,9 +128,9 @@ Imports System.Configuration.Install
 
 				objController.Start()
 
-				objNow = Date.Now
+				startTime = Date.Now
 
-				Do While (Date.Now.Subtract(objNow).TotalSeconds <= Me.ServiceWaitTime)
+				Do While (Date.Now.Subtract(startTime).TotalSeconds <= Me.ServiceWaitTime)
 
 					objController.Refresh()
 
@@ -169,7 +169,7 @@ Imports System.Configuration.Install
 	''' starting, a timeout is logged, not raised.
 	''' </summary>
 	Protected Sub StopService()
-		Dim objNow As Date
+		Dim startTime As Date
 
 		Dim objController As ServiceProcess.ServiceController
 
@@ -181,9 +181,9 @@ Imports System.Configuration.Install
 
 				objController.Stop()
 
-				objNow = Date.Now
+				startTime = Date.Now
 
-				Do While (Date.Now.Subtract(objNow).TotalSeconds <= Me.ServiceWaitTime)
+				Do While (Date.Now.Subtract(startTime).TotalSeconds <= Me.ServiceWaitTime)
 
 					objController.Refresh()
 

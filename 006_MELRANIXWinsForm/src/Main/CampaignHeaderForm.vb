@@ -108,10 +108,10 @@ Public Class CampaignHeaderForm
         Return status
     End Function
 
-    Protected Function GetMailConfigPrimaryKey(ByVal str As String) As App.MailServerConfig.Entity.MailServerConfigRO
+    Protected Function GetMailConfigPrimaryKey(ByVal serverType As String) As App.MailServerConfig.Entity.MailServerConfigRO
         Dim PK As New App.MailServerConfig.Entity.MailServerConfigRO
         ' The lookup key carries only the trimmed server type.
-        PK.FLD_SERVER_TYPE = Trim(str)
+        PK.FLD_SERVER_TYPE = Trim(serverType)
         Return PK
     End Function
 

@@ -143,20 +143,20 @@ Namespace Main
             Try
                 Dim sc As New ServiceController("PR-MMM Service")
                 If IsNothing(sc) = False Then
-                    Dim t As DateTime
-                    Dim nt As DateTime
-                    Dim periodT As TimeSpan
+                    Dim startTime As DateTime
+                    Dim currentTime As DateTime
+                    Dim elapsed As TimeSpan
                     ' A service that is already running needs no start, so the result is True.
                     If Not sc.Status = ServiceControllerStatus.Running Then
                         Call sc.Start()
 
                         ' Polls about every 2 seconds and gives up roughly 60 seconds after Start,
                         ' so the calling thread can be blocked for up to about a minute.
-                        t = DateTime.Now
+                        startTime = DateTime.Now
                         Do
-                            nt = DateTime.Now
-                            periodT = nt.Subtract(t)
-                            If periodT.TotalSeconds > InfConstant.MELRANIX_WIN_SERVICE_WAIT_TIME Then
+                            currentTime = DateTime.Now
+                            elapsed = currentTime.Subtract(startTime)
+                            If elapsed.TotalSeconds > InfConstant.MELRANIX_WIN_SERVICE_WAIT_TIME Then
                                 Exit Do
                             End If
 
@@ -195,16 +195,16 @@ Namespace Main
             Try
                 Dim sc As New ServiceController("PR-MMM Service")
                 If IsNothing(sc) = False Then
-                    Dim t As DateTime
-                    Dim nt As DateTime
-                    Dim periodT As TimeSpan
+                    Dim startTime As DateTime
+                    Dim currentTime As DateTime
+                    Dim elapsed As TimeSpan
                     If sc.Status = ServiceControllerStatus.Running Then
                         Call sc.Stop()
-                        t = DateTime.Now
+                        startTime = DateTime.Now
                         Do
-                            nt = DateTime.Now
-                            periodT = nt.Subtract(t)
-                            If periodT.TotalSeconds > InfConstant.MELRANIX_WIN_SERVICE_WAIT_TIME Then
+                            currentTime = DateTime.Now
+                            elapsed = currentTime.Subtract(startTime)
+                            If elapsed.TotalSeconds > InfConstant.MELRANIX_WIN_SERVICE_WAIT_TIME Then
                                 Exit Do
                             End If
 

@@ -111,18 +111,18 @@ Public Class OpenHtmlForm
 
         ' The folder name is the date and time with dashes and colons removed, so conversions in
         ' the same second share one folder.
-        Dim APath As String = String.Concat(myFSU.GetAppPath, "..\DocToHTML\", _
+        Dim conversionFolder As String = String.Concat(myFSU.GetAppPath, "..\DocToHTML\", _
                                            Replace(Replace(DateString & TimeString, "-", ""), ":", ""))
-        Dim myCCT As System.IO.DirectoryInfo = System.IO.Directory.CreateDirectory(APath)
+        System.IO.Directory.CreateDirectory(conversionFolder)
 
         Try
             Dim OldFile As String = filePath
-            Dim NewFile As String = String.Concat(APath, "\File.html")
+            Dim NewFile As String = String.Concat(conversionFolder, "\File.html")
             Dim IgnorePassword As Object = False
             Dim IgnoreWordRev As Object = False
             Dim DocFileFormat As Object = 8
             Dim optional1 As Object = System.Reflection.Missing.Value
-            Dim htmlpath As String = String.Concat(APath, "\File.html")
+            Dim htmlpath As String = String.Concat(conversionFolder, "\File.html")
             Dim myWordApp As Object
             Dim thisDocument As Object
             Me.Cursor = Cursors.WaitCursor
@@ -137,14 +137,14 @@ Public Class OpenHtmlForm
             System.Threading.Thread.Sleep(3000)
             ' imgPath becomes the last subfolder Word wrote. If there is none, it keeps its
             ' earlier value.
-            Dim MyStrArray() As String = System.IO.Directory.GetDirectories(APath)
-            For Each MyStr As String In MyStrArray
-                imgPath = MyStr
+            Dim subFolders() As String = System.IO.Directory.GetDirectories(conversionFolder)
+            For Each subFolder As String In subFolders
+                imgPath = subFolder
             Next
 
             sr = New StreamReader(NewFile, myHEH.Item(index))
             HtmlEditorControl.BodyHtml = sr.ReadToEnd()
-            Dim searchstr As String = Replace(imgPath, String.Concat(APath, "\"), "")
+            Dim searchstr As String = Replace(imgPath, String.Concat(conversionFolder, "\"), "")
             Dim imgText As String
             Dim IsExist As Integer
             Dim ImgNo As String

@@ -155,11 +155,11 @@ Namespace Common.Message
                 ByVal title As String)
 
             Dim i As Integer
-            Dim message As String = ""
+            Dim bullet As String = ""
             ' The "- " bullet is used only for two or more messages. A single message is shown
             ' bare.
             If msgList.Count > 1 Then
-                message = "- "
+                bullet = "- "
             End If
             Dim img As MsgBoxStyle
             ' Any other type leaves img at 0, which shows no icon.
@@ -177,7 +177,7 @@ Namespace Common.Message
                 ' Fetch the join message
                 Dim msg As New System.Text.StringBuilder
                 For i = 0 To msgList.Count - 1
-                    msg.Append(message & msgList.GetMessage(i))
+                    msg.Append(bullet & msgList.GetMessage(i))
                     ' A newline goes between entries but not after the last. For example, "A" and
                     ' "B" give "- A", a newline, then "- B".
                     If i <> msgList.Count - 1 Then
