@@ -97,7 +97,7 @@ Public Class WinSerOptOutHandler
             ' An existing address is loaded first so its other fields are kept; only the type
             ' and timestamp change.
             If optoutHandler.KeyExist(optOutRO) Then
-                optOutRO = DirectCast(optoutHandler.FindByPrimaryKey(optOutRO), OptOutRO)
+                optOutRO = optoutHandler.FindByPrimaryKey(optOutRO)
                 If Not optOutRO Is Nothing Then
                     optOutRO.FLD_OPT_OUT_TYPE = CStr(iOptOutType)
                     optOutRO.FLD_LAST_MODIFY_DTTM = systemDate
@@ -148,14 +148,14 @@ Public Class WinSerOptOutHandler
     ''' ending _0000000003 and _0000000007 the result is "0000000008"; an empty list gives
     ''' "0000000001".
     ''' </summary>
-    Private Function GetFileID(ByVal fileName As String(), ByVal location As String, ByVal emailValue As String) As String
+    Private Function GetFileID(ByVal filePaths As String(), ByVal location As String, ByVal emailValue As String) As String
         Dim i As Integer
         Dim HighestID As Long = 0
         Dim ID As Long = 0
         Dim fileIDStr As String
 
-        For i = 0 To fileName.Length - 1
-            fileIDStr = fileName(i)
+        For i = 0 To filePaths.Length - 1
+            fileIDStr = filePaths(i)
             fileIDStr = fileIDStr.Replace(location, "")
             fileIDStr = fileIDStr.Replace(emailValue, "")
             fileIDStr = fileIDStr.Replace("_", "")

@@ -64,8 +64,6 @@ Public Class SelectPrinterForm
     End Sub
 
     Private Sub InitPrinterList()
-        Dim installedPrinters As PrinterSettings = New PrinterSettings
-
         LstPrinters.Clear()
         For Each printer As String In PrinterSettings.InstalledPrinters
             LstPrinters.Items.Add(printer)

@@ -309,8 +309,6 @@ Public Class ExportFileForm
                 iTO.AddRecord(iRO)
             Catch ex As Exception
                 'not necessry, for display warning.
-                Dim msg As String
-                msg = ex.Message.ToString
             End Try
 
         Next

@@ -32,14 +32,9 @@ Namespace Main
             ' is the header row and every later record is one recipient. The counters and
             ' m_failEmail add to their current values and are not reset here.
             Dim msgList As New MessageList
-            Dim intMapping As ArrayList = New ArrayList
-            Dim intMappingRemove As ArrayList = New ArrayList
             Dim invalidRow As String
             Dim row As DataRow
-            Dim rowCounter As Long = 0
             Dim arrDuplicatePosition As ArrayList
-            Dim isPositionFixed As Boolean = False
-            Dim arrPosition As New ArrayList
             Dim columnMapping As ArrayList
 
 

@@ -74,7 +74,6 @@ Namespace Main
         ''' </summary>
         Private m_progress As ProgressWindow = New MELRANIX.WinsForm.Common.ProgressWindow()
 
-        Private m_arraylist2 As ArrayList = New ArrayList()
         Public m_OptOutListTO As OptOutTO
 
         Private m_importing As Long = 0

@@ -137,7 +137,6 @@ Partial Public Class MainForm
     End Function
 
     Private Function IsEmailDuplicate(ByVal strEmail As String, ByRef messagelist As MessageList, Optional ByVal index As Integer = 0) As Boolean
-        Dim optOutRO As New ArrayList()
         Dim duplicateCount As Integer = 0
         ' On an empty table, or an index past the last row, nothing is checked and the result is
         ' False.

@@ -28,19 +28,13 @@ Namespace Main
         ''' text in one place and adds an attachment in another.
         ''' </summary>
         Private Sub MailMergeContextMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
-            Dim ctrMenu As New MenuItem
-            ctrMenu = CType(sender, MenuItem)
+            Dim ctrMenu As MenuItem = CType(sender, MenuItem)
             Dim MailMergeVariable As String = GenMailMergeVariable(ctrMenu.Text)
             If Me.MailMergeContextMenu.SourceControl.Name Is TxtSubject.Name Then
                 TxtSubject.SelectedText = MailMergeVariable
             ElseIf Me.MailMergeContextMenu.SourceControl.Name Is LVAttachment.Name Then
-                Dim strEmailAdr As String = "[@Send Date]"
-                strEmailAdr = "[@Send Time]"
-                strEmailAdr = "[@Send Date Time]"
                 Dim attachment As String = Nothing
                 For i As Integer = 0 To m_CampaignDtlHeaderRO.DataFieldNames.Length - 1
-                    strEmailAdr = "[@Email]"
-                    strEmailAdr = "[@Name]"
                     Dim fieldCaption As String = CStr(m_CampaignDtlHeaderRO.DataFieldValue(m_CampaignDtlHeaderRO.DataFieldNames(i)))
                     Dim strAttchmntName As String = ""
                     Dim headerText As String = Formatter.ReplaceNullString(m_CampaignDtlHeaderRO.DataFieldValue(m_CampaignDtlHeaderRO.DataFieldNames(i)))
@@ -71,14 +65,12 @@ Namespace Main
         End Sub
         'Mail merge menu for Content and Subject
         Private Sub MailMergeContentMainMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
-            Dim ctrMenu As New MenuItem
-            ctrMenu = CType(sender, MenuItem)
+            Dim ctrMenu As MenuItem = CType(sender, MenuItem)
             Dim MailMergeVariable As String = GenMailMergeVariable(ctrMenu.Text)
             HtmlEditorControl.SelectedText = MailMergeVariable
         End Sub
         Private Sub MailMergeSubjectMainMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
-            Dim ctrMenu As New MenuItem
-            ctrMenu = CType(sender, MenuItem)
+            Dim ctrMenu As MenuItem = CType(sender, MenuItem)
             Dim MailMergeVariable As String = GenMailMergeVariable(ctrMenu.Text)
             TxtSubject.SelectedText = MailMergeVariable
         End Sub
@@ -377,7 +369,7 @@ Namespace Main
             OpenMailConfigTabPage(Infrastructure.InfConstant.TAB_CMD_IDX_SMTP)
         End Sub
 
-        Private Sub MenuResetSentToNotSend_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuResetAllToNotSent.Click
+        Private Sub MenuResetAllToNotSent_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuResetAllToNotSent.Click
             ResetSendStatus()
         End Sub
         ''' <summary>
@@ -387,8 +379,6 @@ Namespace Main
         ''' </summary>
         Public Sub ResetSendStatus(Optional ByVal strResetStatus As String = "")
             Dim alEmail As New ArrayList
-            Dim lngSizeOfFile As Long = 0
-            Dim lngTotSize As Long = 0
             ' Commits a cell still being edited in the grid, so that edit is in dtEmail before the
             ' statuses are rewritten.
             UIUtility.ApplyDataGridChanges(dgEmail)
@@ -455,9 +445,9 @@ Namespace Main
         ''' <summary>
         ''' Builds a key-only entity, with the server type trimmed, for FindByPK.
         ''' </summary>
-        Private Function GetMailConfigPrimaryKey(ByVal str As String) As MELRANIX.App.MailServerConfig.Entity.MailServerConfigRO
+        Private Function GetMailConfigPrimaryKey(ByVal serverType As String) As MELRANIX.App.MailServerConfig.Entity.MailServerConfigRO
             Dim MailConfigRO As New MELRANIX.App.MailServerConfig.Entity.MailServerConfigRO
-            MailConfigRO.FLD_SERVER_TYPE = Trim(str)
+            MailConfigRO.FLD_SERVER_TYPE = Trim(serverType)
             Return MailConfigRO
         End Function
         ''' <summary>

@@ -129,11 +129,10 @@ Namespace Common.Mail
 		''' sender, recipient or DATA replies throw instead. Every failure sends RSET first.
 		''' </summary>
 		Function SendMail(ByVal MailToSend As EMail) As Int16
-			Dim MailToDelimited As String = MailToSend.To
 			Dim i As Integer
 			' Addresses are ';'-separated, so "a;b" gives two RCPT TO commands. A trailing ';'
 			' gives an empty entry that is still sent.
-			Dim MailAddresses() As String = MailToDelimited.Split(";")
+			Dim MailAddresses() As String = MailToSend.To.Split(";")
 			Dim CCAddresses() As String
 			Dim BCCAddresses() As String
 			If CorrectedResponse(SendCommand("MAIL FROM:" & MailToSend.From)) = False Then
