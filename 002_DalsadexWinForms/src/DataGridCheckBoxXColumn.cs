@@ -478,8 +478,8 @@ namespace Dalsadex.WinForms
                 {
                     try
                     {
-                        Object tmpValue = dataView[rowNum][this.MappingName];
-                        if (tmpValue != value)
+                        Object storedValue = dataView[rowNum][this.MappingName];
+                        if (storedValue != value)
                             dataView[rowNum][this.MappingName] = value;
                         if (source.Count > dvCount) dataView.Delete(dvCount);
                         source.Refresh();
@@ -609,10 +609,10 @@ namespace Dalsadex.WinForms
 
             // The check area is clipped out before the fill, so the background is not painted
             // under the box that is drawn next.
-            Region bak = g.Clip;
+            Region savedClip = g.Clip;
             g.ExcludeClip(rect);
             g.FillRectangle(backBrush, bounds);
-            g.Clip = bak;
+            g.Clip = savedClip;
 
             if (curCheckState == CheckState.Indeterminate)
                 ControlPaint.DrawMixedCheckBox(g, rect, ButtonState.Checked);

@@ -332,7 +332,7 @@ namespace Dalsadex.WinForms
             }
             else
             {
-                //if no value member then we are done
+                //with a value member, look the value up in the item list
                 if (valueMember.Length > 0)
                 {
                     //write the object to its text representation
@@ -555,9 +555,9 @@ namespace Dalsadex.WinForms
                 }
                 else
                 {
-                    object o = dv[rowNum][this.MappingName];
+                    object storedValue = dv[rowNum][this.MappingName];
                     //avoid the delete-refresh below
-                    if (o != value)
+                    if (storedValue != value)
                         dv[rowNum][this.MappingName] = value;
 
                     //don't know what would cause the row to increase, but it is known now that cell update

@@ -142,11 +142,11 @@ namespace Dalsadex.WinForms
 				// The width of one "c" is taken as the cell width of every character, so narrower
 				// letters may leave space and wider ones may overflow.
 				SizeF sizeChar=g.MeasureString("c",paintArgs.TextFont,20,StringFormat.GenericTypographic);
-				int lenChar = Convert.ToInt32(Math.Ceiling(sizeChar.Width));
+				int charWidth = Convert.ToInt32(Math.Ceiling(sizeChar.Width));
 				string str=paintArgs.CellValue.ToString();
 				// For example, a 75-pixel cell with 8-pixel characters shows at most 9 characters.
 				int numVisibleChars=Math.Min(str.Length,
-					(bounds.Width/lenChar));
+					(bounds.Width/charWidth));
 				g.DrawString (str.Substring(0,numVisibleChars) , paintArgs.TextFont, foreBrush, bounds.X,bounds.Y+2);
 			}
 			else
@@ -193,8 +193,8 @@ namespace Dalsadex.WinForms
 				{
 					// This is a reference comparison, so boxed values that are equal still get
 					// written again.
-					object test=dv[rowNum][this.MappingName];
-					if (test!=value)
+					object storedValue=dv[rowNum][this.MappingName];
+					if (storedValue!=value)
 						dv[rowNum][this.MappingName]=value;
 					if (source.Count>countBefore)
 						dv.Delete (countBefore);

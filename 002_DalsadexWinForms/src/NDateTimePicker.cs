@@ -88,19 +88,19 @@ namespace Dalsadex.WinForms
 				{
 					try
 					{
-						DateTime oldTest=_oldValue;
-						DateTime newTest=oldTest;
+						DateTime previousValue=_oldValue;
+						DateTime newValue=previousValue;
 						if ((typeof(DateTime))==(value.GetType()))
-							newTest=(DateTime)value;
+							newValue=(DateTime)value;
 						else
-							newTest=DateTime.Parse(value.ToString());
+							newValue=DateTime.Parse(value.ToString());
 						// The value is compared with the last bound value, so setting the same
 						// date twice raises BindingValueChanged only once.
-						if (!oldTest.Equals(newTest))
+						if (!previousValue.Equals(newValue))
 						{
-							_oldValue=newTest;
-							if (!this.Value.Equals(newTest))
-								this.Value=newTest;
+							_oldValue=newValue;
+							if (!this.Value.Equals(newValue))
+								this.Value=newValue;
 							OnBindingValueChanged(EventArgs.Empty);
 						}
 					}
