@@ -439,22 +439,14 @@ Namespace Db
                     ' A pending transaction is rolled back before closing, so uncommitted work is
                     ' discarded rather than committed.
                     If (Not oleConn.State = ConnectionState.Closed) Then
-                        If (Not m_transaction Is Nothing) Then
-                            m_transaction.Rollback()
-                            m_transaction.Dispose()
-                            m_transaction = Nothing
-                        End If
+                        RollbackTrans()
                         oleConn.Close()
                     End If
                 Case AbstractDbConnector.DbConnectorType.dbctOracleDb
                     Dim oraConn As OracleConnection
                     oraConn = m_conn
                     If (Not oraConn.State = ConnectionState.Closed) Then
-                        If (Not m_transaction Is Nothing) Then
-                            m_transaction.Rollback()
-                            m_transaction.Dispose()
-                            m_transaction = Nothing
-                        End If
+                        RollbackTrans()
                         oraConn.Close()
                     End If
                 Case Else

@@ -164,7 +164,6 @@ Namespace Db
         End Function
 
         Public Function SearchDataTable(ByRef resultTable As DataTable, ByVal criteria As Infrastructure.Data.RecordObject, ByVal orderByClause As String, ByVal startIndex As Integer, ByVal maxRecords As Integer) As Boolean
-
             Dim whereClause As String
             Dim data As DataSet
             Dim selectStatement As String = m_SqlBuilder.CreateSelectStatement(criteria)
