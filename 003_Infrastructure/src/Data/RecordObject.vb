@@ -78,22 +78,6 @@ Namespace Data
 #End Region
 
 #Region " Internal Functions "
-        'Adds database table field name to class field name. Enables the ability to add more class fields if needed
-        ''' <summary>
-        ''' Transforms the table field name to the class field name. Enables the ability to add more class fields if needed.
-        ''' </summary>
-        ''' <param name="name">
-        ''' Database table field name.
-        ''' </param>
-        ''' <returns>
-        ''' Resultant text string which is the class field name.
-        ''' </returns>
-        Protected Shared Function ToObjectFieldName(ByVal name As String) As String
-            ' Get and set match class fields through ToDataFieldName, so the name after FLD_ may
-            ' be in any case. FLD_AMOUNT and FLD_Amount are both reached as AMOUNT.
-            Return FIELD_PREFIX & name
-        End Function
-
         'Removes field name prefix
         Protected Shared Function ToDataFieldName(ByVal name As String) As String
             ' Exactly four characters are removed, which is the length of FIELD_PREFIX, so
