@@ -216,12 +216,9 @@ Public Class WebEmail
 
         objMessage.Subject = GetSubject()
         objMessage.Body = GetBody()
-        Dim strBcc As String = GetBcc()
-        If GetBccList() <> "" Then
-            If strBcc <> "" Then strBcc &= "; "
-            strBcc &= GetBccList()
-        End If
-        objMessage.Bcc = strBcc
+        Dim bcc As New ArrayList(sendBcc)
+        If GetBccList() <> "" Then bcc.Add(GetBccList())
+        objMessage.Bcc = GetList(bcc)
 
         ' CDO configuration fields are added on every send from the current values. The server
         ' field is added even when no server was set.
