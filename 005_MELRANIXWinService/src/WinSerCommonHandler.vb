@@ -30,8 +30,9 @@ Public Class WinSerCommonHandler
 		Dim endindex As Integer
 
 		If String.Compare(ReplaceNullString(emailSubject), "") <> 0 AndAlso _
-		String.Compare(emailSubject, "Unsubscribe From Mailing List[", True) <> 0 AndAlso emailSubject.EndsWith("]") Then
-			startIndex = emailSubject.IndexOf("[")
+		emailSubject.IndexOf("Unsubscribe From Mailing List[") >= 0 AndAlso emailSubject.EndsWith("]") Then
+			' The address is the text between the marker's bracket and the closing bracket.
+			startIndex = emailSubject.LastIndexOf("Unsubscribe From Mailing List[") + "Unsubscribe From Mailing List".Length
 			endindex = emailSubject.LastIndexOf("]")
 			address = emailSubject.Substring((startIndex + 1), endindex - (startIndex + 1))
 			Return address

@@ -194,7 +194,7 @@ Public Class WinSerOptOut
                                     mb.Name, mb.Address)
                                 Next
 
-                                If email.HtmlData Is Nothing Then
+                                If email.HtmlData IsNot Nothing Then
                                     Console.WriteLine(email.HtmlDataString)
                                 Else
                                     Console.WriteLine(email.TextDataString)
@@ -225,7 +225,7 @@ Public Class WinSerOptOut
                                     newEmail.To = newEmail.To + mailBox.Address + ";"
                                 Next
 
-                                If email.HtmlData Is Nothing Then
+                                If email.HtmlData IsNot Nothing Then
                                     newEmail.Body = email.HtmlDataString
                                     newEmail.BodyContent = email.HtmlDataString
                                     newEmail.m_SourceCode = DirectCast(email, ISmtpMail).GetSmtpData
@@ -240,7 +240,6 @@ Public Class WinSerOptOut
                                 winSerBounceListHandler = New WinSerBounceHandler(m_MELRANIXSession, m_DBConn)
                                 Dim bounceStatus As Int32
                                 bounceStatus = 2
-                                bounceStatus = 1
 
                                 If winSerBounceListHandler.IsHardBounce(email.HtmlDataString) Then
                                     bounceStatus = Infrastructure.InfConstant.BOUNCE_HARD_TYPE
@@ -432,7 +431,7 @@ Public Class WinSerOptOut
                                     mb.Name, mb.Address)
                                 Next
 
-                                If email.HtmlData Is Nothing Then
+                                If email.HtmlData IsNot Nothing Then
                                     Console.WriteLine(email.HtmlDataString)
                                 Else
                                     Console.WriteLine(email.TextDataString)
@@ -463,7 +462,7 @@ Public Class WinSerOptOut
                                 For Each mailBox As Lesnikowski.Mail.Headers.MailBox In email.To
                                     optoutMail.To = optoutMail.To + mailBox.Address + ";"
                                 Next
-                                If email.HtmlData Is Nothing Then
+                                If email.HtmlData IsNot Nothing Then
                                     optoutMail.Body = email.HtmlDataString
                                     optoutMail.BodyContent = email.HtmlDataString
                                     optoutMail.m_SourceCode = DirectCast(email, ISmtpMail).GetSmtpData
@@ -574,7 +573,8 @@ Public Class WinSerOptOut
             Return Nothing
         End If
         Dim fullPath As String = System.IO.Path.GetFullPath(System.IO.Path.Combine(baseFolder, name))
-        If Not fullPath.StartsWith(baseFolder, StringComparison.OrdinalIgnoreCase) Then
+        ' A file of that name that is already there is never overwritten.
+        If Not fullPath.StartsWith(baseFolder, StringComparison.OrdinalIgnoreCase) OrElse System.IO.File.Exists(fullPath) Then
             Return Nothing
         End If
         Return fullPath

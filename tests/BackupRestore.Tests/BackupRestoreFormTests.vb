@@ -140,4 +140,13 @@ Public Class BackupRestoreFormTests
         Assert.Contains("No backup has been recorded.", m_Shown)
         Assert.DoesNotContain("The database has been restored from the newest backup.", m_Shown)
     End Sub
+
+    <Fact>
+    Public Sub Restore_OfADatabaseThatCannotBeRead_ShowsTheError()
+        File.WriteAllText(Path.Combine(m_Root, "PR-MMM.dbm"), "not a database")
+
+        Click("CmdRestore")
+
+        Assert.Contains(m_Shown, Function(text) text.Contains("not a database"))
+    End Sub
 End Class

@@ -48,4 +48,13 @@ Public Class TableObjectTests
         Assert.Equal(0, tbl.ActiveRecordCount)
         Assert.Equal(3, tbl.RecordCount)
     End Sub
+
+    <Fact>
+    Public Sub Cursor_PastTheLastActiveRecord_StaysOnTheLastOne()
+        Dim tbl As TableObject = Retrieved("a", "b", "c")
+        tbl.CursorIndex = 3
+        Assert.Equal("c", tbl.Cursor(ItemRO.FN_ITEM_ID))
+        tbl.RemoveRecord(2)
+        Assert.Equal("b", tbl.Cursor(ItemRO.FN_ITEM_ID))
+    End Sub
 End Class

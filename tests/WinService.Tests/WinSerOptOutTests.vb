@@ -80,14 +80,17 @@ Public Class WinSerOptOutTests
     Public Sub OptOutMailbox_UnsubscribeReplyIsOptedOutAndOtherMailIsUndetermined(ByVal ssl As Boolean)
         m_Mail.Deliver("optout", "reader@example.com", "Re: Unsubscribe From Mailing List[reader@example.com]", "Please take me off.")
         m_Mail.Deliver("optout", "friend@example.com", "Hello", "Not a reply to the list.")
+        m_Mail.Deliver("optout", "tagged@example.com", "[External] Re: Unsubscribe From Mailing List[tagged@example.com]", "Me too.")
 
         Tick(ssl)
 
         Assert.Equal(1, Rows(New OptOutRO, " WHERE email = ?", "reader@example.com").Rows.Count)
+        Assert.Equal(1, Rows(New OptOutRO, " WHERE email = ?", "tagged@example.com").Rows.Count)
         ' The archived mail is the whole mail, headers included.
         Assert.Contains("Subject: Re: Unsubscribe From Mailing List", File.ReadAllText(Path.Combine(TestHost.Root, "OptOut", "reader@example.com", "reader@example.com_0000000001.eml")))
         Dim undetermined As DataTable = Rows(New OptOutUndetermineListRO, "")
         Assert.Equal("Hello", undetermined.Rows.Cast(Of DataRow).Single()("email_subject"))
+        Assert.Equal("Not a reply to the list.", CStr(undetermined.Rows(0)("email_content")).Trim())
         Assert.True(File.Exists(Path.Combine(TestHost.Root, "OptOut_Undetermine", undetermined.Rows(0)("email_id") & ".eml")))
         Assert.Empty(m_Mail.Messages("optout"))
     End Sub
@@ -102,12 +105,17 @@ Public Class WinSerOptOutTests
         m_Mail.Deliver("bounce", "mailer-daemon@example.net", "Undelivered Mail", "This is the mail system." & vbCrLf & "<dead@example.com>: " & hardPhrase)
         m_Mail.Deliver("bounce", "mailer-daemon@example.net", "Undelivered Mail", "<postmaster@example.net>: " & hardPhrase)
         m_Mail.Deliver("bounce", "mailer-daemon@example.net", "Delivery report", "Your message was delayed.")
+        ' An ordinary reply that names one address is no bounce of it.
+        m_Mail.Deliver("bounce", "reader@example.com", "Re: News", "Thanks, please add colleague@example.com too.")
 
         Tick(ssl)
 
         Assert.Equal(3, CInt(Rows(New BounceListRO, " WHERE email = ?", "dead@example.com").Rows(0)("count_hard_bounce")))
-        Assert.Equal(2, Rows(New BounceUndetermineListRO, "").Rows.Count)
-        Assert.Equal(2, Directory.GetFiles(Path.Combine(TestHost.Root, "Bounce_Undetermine"), "*.eml").Length)
+        Assert.Empty(Rows(New BounceListRO, " WHERE email = ?", "colleague@example.com").Rows)
+        Dim undetermined As DataTable = Rows(New BounceUndetermineListRO, "")
+        Assert.Equal(3, undetermined.Rows.Count)
+        Assert.Equal("Your message was delayed.", CStr(undetermined.Select("email_subject = 'Delivery report'")(0)("email_content")).Trim())
+        Assert.Equal(3, Directory.GetFiles(Path.Combine(TestHost.Root, "Bounce_Undetermine"), "*.eml").Length)
         Assert.Empty(m_Mail.Messages("bounce"))
     End Sub
 End Class

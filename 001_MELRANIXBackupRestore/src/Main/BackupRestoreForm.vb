@@ -17,6 +17,9 @@ Public Class BackupRestoreForm
     Inherits BaseForm
 
     Private m_BackupName As String = ""
+    ' Set once this restore or compact has copied the live database whole to Temp; only then is
+    ' that copy put back over the live database after a failure.
+    Private m_LiveDbCopied As Boolean
     Private m_MainFormLabel As ResourceManager = New ResourceManager("MELRANIX.BackupRestore.MainLabel", GetType(BackupRestoreForm).Assembly)
 
     Public Sub New()
@@ -112,6 +115,7 @@ Public Class BackupRestoreForm
         Dim IsSuccess As Boolean = False
         Dim msgList As New MessageList
         If MessageHelper.ConfirmMsg(MessageHelper.GetMessageText(112), MessageBoxButtons.YesNo) = MsgBoxResult.Yes Then
+            m_LiveDbCopied = False
             Try
                 Me.Cursor = Cursors.WaitCursor
                 If Not PrevInstance(msgList) Then
@@ -124,11 +128,13 @@ Public Class BackupRestoreForm
                     End If
                 End If
             Catch ex As Exception
-                ' Any exception during restore copies the Temp copy back over the live database.
+                MessageHelper.AddMessageListWithLog(ex, Me.Name, ex.Message, msgList)
+                ' An exception once this restore's Temp copy is made copies it back over the live
+                ' database.
                 Try
-                    RollBackProcess(msgList)
+                    If m_LiveDbCopied Then RollBackProcess(msgList)
                 Catch ex1 As Exception
-                    MessageHelper.AddMessageListWithLog(ex, Me.Name, ex.Message, msgList)
+                    MessageHelper.AddMessageListWithLog(ex1, Me.Name, ex1.Message, msgList)
                 End Try
             Finally
                 Try
@@ -253,16 +259,16 @@ Public Class BackupRestoreForm
                 Else
                     ' Pruning waits until the new backup is recorded, so a failed save never costs
                     ' an older backup.
-                    DeleteEarliestFile()
                     IsSuccess = True
+                    DeleteEarliestFile()
                 End If
             Else
                 msgList.AddMessage(MessageHelper.GetMessageText(108))
             End If
         Catch ex As Exception
-            ' Removes a partial copy before rethrowing. The caller's Finally still restarts the
-            ' service.
-            utility.DeleteFile(destinationFileName)
+            ' Removes a partial or unrecorded copy before rethrowing; a recorded backup stays. The
+            ' caller's Finally still restarts the service.
+            If Not IsSuccess Then utility.DeleteFile(destinationFileName)
             Throw ex
         End Try
         Return IsSuccess
@@ -291,6 +297,7 @@ Public Class BackupRestoreForm
         Try
             utility.CreateDirectory(appPath & "..\Temp\")
             If utility.CopyFile(sourceFile, tempCopyFile) Then
+                m_LiveDbCopied = True
                 ' Refreshes m_BackupName so the newest recorded backup is restored. With no rows
                 ' the previous value is kept.
                 DoEnquiryQueryAction()
@@ -490,7 +497,7 @@ Public Class BackupRestoreForm
             compact_path = appPath & "..\Temp\" & "PR-MMM.dbm"
             Try
                 utility.CreateDirectory(appPath & "..\Temp\")
-                utility.CopyFile(sourceFile, tempFile)
+                m_LiveDbCopied = utility.CopyFile(sourceFile, tempFile)
                 utility.DeleteFile(compact_path)
                 ' Engine Type is added only to the destination string. It sets the format of the
                 ' compacted file.
@@ -526,6 +533,7 @@ Public Class BackupRestoreForm
     Private Sub CmdCompact_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdCompact.Click
         Dim bSuccess As Boolean = False
         Dim msgList As New MessageList
+        m_LiveDbCopied = False
         Try
             Me.Cursor = Cursors.WaitCursor
             If Not PrevInstance(msgList) Then
@@ -539,8 +547,9 @@ Public Class BackupRestoreForm
             End If
         Catch ex As Exception
             msgList.AddMessage(ex.Message)
-            ' Puts the pre-compact copy back after any exception.
-            RestoreCompactFile()
+            ' Puts this compact's pre-compact copy back after an exception that came once it was
+            ' made.
+            If m_LiveDbCopied Then RestoreCompactFile()
         Finally
             Try
                 StartService(msgList)

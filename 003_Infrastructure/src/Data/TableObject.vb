@@ -96,8 +96,8 @@ Namespace Data
             End Get
             Set(ByVal Value As Integer)
 
-                ' Values above the active count are clamped to it.
-                m_Cursor = Math.Min(Value, m_ActiveRecords.Count)
+                ' Values past the last active record are clamped to it.
+                m_Cursor = Math.Min(Value, m_ActiveRecords.Count - 1)
             End Set
         End Property
 
@@ -255,8 +255,8 @@ Namespace Data
                     m_ActiveRecords.Add(rec)
                 End If
             Next
-            ' The cursor keeps its index, limited by the new active count.
-            m_Cursor = Math.Min(m_ActiveRecords.Count, m_Cursor)
+            ' The cursor keeps its index, limited to the last active record.
+            m_Cursor = Math.Min(m_ActiveRecords.Count - 1, m_Cursor)
         End Sub
 #End Region
 

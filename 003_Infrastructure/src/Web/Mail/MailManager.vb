@@ -4,11 +4,11 @@ Imports Infrastructure.Resource
 Namespace Web.Mail
 ''' <summary>
 ''' Fills SMTP and message defaults from the MAIL_* configuration keys, only where a value is still
-''' missing.
+''' missing. FillMailDefault returns the SMTP client it filled.
 ''' </summary>
 Public Class MailManager
 
-  Public Shared Sub FillMailDefault()
+  Public Shared Function FillMailDefault() As SmtpClient
 
     Dim smtpClient As Object
 
@@ -21,7 +21,8 @@ Public Class MailManager
       smtpClient.Host = ConfigManager.GetConfig("MAIL_SMTP_SERVER")
     End If
 
-  End Sub
+    Return smtpClient
+  End Function
 
   Public Shared Sub FillMessageDefault(ByVal msg As System.Net.Mail.MailMessage)
 

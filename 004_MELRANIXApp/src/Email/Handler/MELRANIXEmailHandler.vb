@@ -96,8 +96,7 @@ Public Class MELRANIXEmailHandler
         Dim campaignDtlRO As New CampaignDtlRO
         campaignDtlRO.FLD_EMAIL = mailTo
         campaignDtlRO.FLD_USER_NAME = ""
-        ' This flag is never reset, so once a test send has run, later campaign sends on this
-        ' instance also skip the mail merge.
+        ' The next SendEmail reads this flag once, skips the mail merge and clears it again.
         _SendTestEmail = True
         campaignDtlTO.AddRecord(campaignDtlRO)
         Return SendEmail(campaignRO, campaignDtlTO, Nothing, htmlDocument, Nothing, poweredBy, attachments, msgContent)
@@ -128,6 +127,7 @@ Public Class MELRANIXEmailHandler
             If String.Compare(campaignRO.FLD_SEND_TYPE, InfConstant.STR_ENABLE_MAIL_MERGE, True) = 0 AndAlso _SendTestEmail = False Then
                 MailMerge(htmlDocument, campaignRO.FLD_EMAIL_SUBJECT, campaignDtlSendToTO.ActiveRecord(0), campaignDtlHeaderRO, attachments)
             End If
+            _SendTestEmail = False
 
             ' With AttachmentIgnore at 0, any entry that is not an existing file stops the send,
             ' and a blank entry counts as missing. The unmerged body is put back and the function
@@ -357,7 +357,7 @@ Public Class MELRANIXEmailHandler
                     For Each a As Lesnikowski.Mail.Headers.MailBox In m1.From
                         Console.WriteLine("From: {0}<{1}>", a.Name, a.Address)
                     Next
-                    If m1.HtmlData Is Nothing Then
+                    If m1.HtmlData IsNot Nothing Then
                         Console.WriteLine(m1.HtmlDataString)
                     Else
                         Console.WriteLine(m1.TextDataString)
@@ -368,11 +368,11 @@ Public Class MELRANIXEmailHandler
                         Dim saveDir As String = System.IO.Path.GetFullPath("c:\")
                         ' GetFileName drops any directory part of the attachment name, and the
                         ' full-path comparison saves only files that land directly in c:\.
-                        ' Nameless attachments are skipped.
+                        ' Nameless attachments, and names already there, are skipped.
                         Dim saveName As String = System.IO.Path.GetFileName(a.FileName)
                         If Not String.IsNullOrEmpty(saveName) Then
                             Dim savePath As String = System.IO.Path.GetFullPath(System.IO.Path.Combine(saveDir, saveName))
-                            If String.Equals(System.IO.Path.GetDirectoryName(savePath), saveDir, StringComparison.OrdinalIgnoreCase) Then
+                            If String.Equals(System.IO.Path.GetDirectoryName(savePath), saveDir, StringComparison.OrdinalIgnoreCase) AndAlso Not System.IO.File.Exists(savePath) Then
                                 a.Save(savePath)
                             End If
                         End If
