@@ -29,10 +29,9 @@ Public Class WinSerCommonHandler
 		Dim startIndex As Integer
 		Dim endindex As Integer
 
-		If String.Compare(ReplaceNullString(emailSubject), "") <> 0 AndAlso _
-		emailSubject.IndexOf("Unsubscribe From Mailing List[") >= 0 AndAlso emailSubject.EndsWith("]") Then
+		If String.Compare(ReplaceNullString(emailSubject), "") <> 0 AndAlso isUnsubscribMail(emailSubject) Then
 			' The address is the text between the marker's bracket and the closing bracket.
-			startIndex = emailSubject.LastIndexOf("Unsubscribe From Mailing List[") + "Unsubscribe From Mailing List".Length
+			startIndex = emailSubject.LastIndexOf(Infrastructure.InfConstant.STR_UNSUBSCRIB_SUBJECT & "[") + Infrastructure.InfConstant.STR_UNSUBSCRIB_SUBJECT.Length
 			endindex = emailSubject.LastIndexOf("]")
 			address = emailSubject.Substring((startIndex + 1), endindex - (startIndex + 1))
 			Return address
